@@ -1,0 +1,59 @@
+Partial Class DocumentsTabPanel
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents DocsPanels As System.Windows.Forms.ToolStrip
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents MenuBa As System.Windows.Forms.ToolStrip
+    Friend WithEvents SaveAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveAllThenExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NoSaveThenExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutTab As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Rmenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ShowInDirs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveMe As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseMeExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DisCardMeExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseNotSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseOthers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TS2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Crashdeal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Settings As System.Windows.Forms.ToolStripMenuItem
+    Protected Friend WithEvents MainMenu As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents FileIcon As System.Windows.Forms.ImageList
+    Friend WithEvents MakeABak As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TS3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents hideMe As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ShowAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WorkGroup As System.Windows.Forms.ToolStripButton
+    Friend WithEvents PasteToSTicks As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OnlyICON As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenInNewProcess As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveMeAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DllMan As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExtraEdit As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CmdEditer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents ExtraCMD As System.Windows.Forms.ToolStrip
+    Friend WithEvents MoreDwgs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CrashFiles As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents OpenAllCrashfiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BakManager As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyToSys As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SysDwg As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents SaveAndCloseAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImgToolTips1 As System.Windows.Forms.ToolTip
+    Friend WithEvents ExTraButtons As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SendMeTo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TS5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RemoteDisk As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents Nothins As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents JSScr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LockMe As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CheckTime As System.Windows.Forms.Timer
+    Friend WithEvents ClipB As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+End Class

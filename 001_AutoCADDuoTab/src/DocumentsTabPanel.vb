@@ -1,0 +1,261 @@
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports System.Drawing.Drawing2D
+Imports System.Runtime.InteropServices
+Imports Microsoft.Win32
+
+Partial Public Class DocumentsTabPanel
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents DownloadNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents sepDown As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MouseMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DwtFiles As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents Batch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LocalMsg As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MagicHook As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Choose As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SetRemark As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChooseAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChooseChain As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddAsGroupFile As System.Windows.Forms.ToolStripMenuItem
+
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents DragTips As System.Windows.Forms.ToolTip
+    Friend WithEvents SynViewButton As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SynTimer As System.Windows.Forms.Timer
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PareToStyle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PareToH As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PareToV As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SetSynPoint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SameSynPoint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CustomSynPoint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MainMenuS As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents BuffTipsButton As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowSysPro As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MouseGesture As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents helpchm As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents pluginMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PluginStore As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CoPlotButton As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PluginButton As System.Windows.Forms.ToolStripDropDownButton
+
+    Public Property ActiveTbn() As ToolstripButtonWithCloseButton
+        Get
+            Return ActiveTbn1
+        End Get
+        Set(ByVal value As ToolstripButtonWithCloseButton)
+            ActiveTbn1 = value
+        End Set
+    End Property
+    Friend Sub IniDocs(ByVal s As Document(), ByVal b As Document)
+
+        Dim c As ToolstripButtonWithCloseButton
+        For Each d As Document In s
+            c = New ToolstripButtonWithCloseButton()
+
+            AddHandler c.MouseUp, AddressOf Tbn_MouseUp
+            AddHandler c.MouseDown, AddressOf Tbn_MouseDown
+            AddHandler c.MouseEnter, AddressOf Tbn_MouseEnter
+            AddHandler c.MouseLeave, AddressOf Tbn_MouseLeave
+            AddHandler c.HtextChanged, AddressOf Tbn_HTextChange
+            AddHandler c.MouseHover, AddressOf Tbn_MouseHover
+            AddHandler c.DragOver, AddressOf Tbn_DragOver
+            AddHandler c.DragEnter, AddressOf Tbn_DragEnter
+            AddHandler c.DragLeave, AddressOf Tbn_DragLeave
+            AddHandler c.DragDrop, AddressOf Tbn_DragDrop
+            AddHandler c.MouseMove, AddressOf Tbn_MouseMove
+            AddHandler c.TextChanged, AddressOf Tbn_TextChanged
+            If IsWhite Then
+                c.ForeColor = Color.White
+            Else
+                c.ForeColor = Color.Black
+            End If
+            If IsShowFileIcon Then
+                c.DisplayStyle = ToolStripItemDisplayStyle.ImageAndText
+            Else
+                c.DisplayStyle = ToolStripItemDisplayStyle.Text
+            End If
+            c.HText = My.Computer.FileSystem.GetName(d.Name)
+            c.Margin = New Padding(2, 1, 0, 1)
+            c.Tag = New DocumentAndThum(d, Nothing, GetDwgVersion(d))
+            c.Margin = New Padding(0)
+            c.Padding = BTpadding
+            DocsPanels.Items.Add(c)
+
+            ' Each tab is marked active in turn, so after the loop ActiveTbn is the last document
+            ' in s.
+            c.ActiveDoc = True
+            c.Checked = True
+            c.AutoToolTip = False
+            ActiveTbn = c
+            ' Edits mark the tab changed through Nots, and finished commands refresh it after a
+            ' save through Sats.
+            AddHandler d.Database.ObjectModified, AddressOf Nots
+            AddHandler d.CommandEnded, AddressOf Sats
+            AddHandler d.Editor.PointMonitor, AddressOf BuffTipsClass.ed_PointMonitor
+            GestureClass.AddGesture(d.Window.Handle)
+        Next
+
+    End Sub
+
+    Friend Sub AddDocs(ByVal s As Document)
+        ' ActiveTbn must already be set, so this can only run after IniDocs has created at least
+        ' one tab.
+        ActiveTbn.ActiveDoc = False
+        ActiveTbn.Checked = False
+        Dim c As New ToolstripButtonWithCloseButton
+        c.AutoToolTip = False
+        AddHandler c.MouseEnter, AddressOf Tbn_MouseEnter
+        AddHandler c.MouseUp, AddressOf Tbn_MouseUp
+        AddHandler c.MouseDown, AddressOf Tbn_MouseDown
+        AddHandler c.MouseLeave, AddressOf Tbn_MouseLeave
+        AddHandler c.HtextChanged, AddressOf Tbn_HTextChange
+        AddHandler c.MouseHover, AddressOf Tbn_MouseHover
+        AddHandler c.DragOver, AddressOf Tbn_DragOver
+        AddHandler c.DragEnter, AddressOf Tbn_DragEnter
+        AddHandler c.DragLeave, AddressOf Tbn_DragLeave
+        AddHandler c.DragDrop, AddressOf Tbn_DragDrop
+        AddHandler c.MouseMove, AddressOf Tbn_MouseMove
+        AddHandler c.TextChanged, AddressOf Tbn_TextChanged
+        If IsWhite Then
+            c.ForeColor = Color.White
+        Else
+            c.ForeColor = Color.Black
+        End If
+        If IsShowFileIcon Then
+            c.DisplayStyle = ToolStripItemDisplayStyle.ImageAndText
+        Else
+            c.DisplayStyle = ToolStripItemDisplayStyle.Text
+        End If
+        c.HText = My.Computer.FileSystem.GetName(s.Name)
+        c.Margin = New Padding(2, 1, 0, 1)
+        c.Tag = New DocumentAndThum(s, Nothing, GetDwgVersion(s))
+        c.Margin = New Padding(0)
+
+        c.Padding = BTpadding
+        If ShowDataChange Then
+            Dim stri As String
+            stri = My.Computer.FileSystem.GetParentPath(s.Name)
+            If stri.Contains(":") Then
+                ' Walk backwards to find the last tab whose drawing is in the same folder, and
+                ' insert after it so drawings from one folder stay together. Paths without a colon
+                ' have no drive, so they are never grouped and go to the end.
+                For num As Integer = DocsPanels.Items.Count - 1 To 0 Step -1
+                    Dim doc As Document = DirectCast(DocsPanels.Items(num).Tag.doc, Document)
+                    Dim strr As String
+                    strr = My.Computer.FileSystem.GetParentPath(doc.Name)
+                    If strr.Contains(":") AndAlso strr = stri Then
+                        DocsPanels.Items.Insert(num + 1, CType(c, ToolStripItem))
+                        ' Jump past the fallback Add below so the tab is not added twice.
+                        GoTo sad
+                    End If
+                Next
+                DocsPanels.Items.Add(c)
+            Else
+                DocsPanels.Items.Add(c)
+            End If
+        Else
+            DocsPanels.Items.Add(c)
+        End If
+sad:
+        GetRemarkName(c)
+        c.ActiveDoc = True
+        c.Checked = True
+        AddHandler s.Database.ObjectModified, AddressOf Nots
+        AddHandler s.CommandEnded, AddressOf Sats
+        AddHandler s.Editor.PointMonitor, AddressOf BuffTipsClass.ed_PointMonitor
+        ' The key is opened for writing. The value name is the drawing's full path and the data is
+        ' "Opened", so one entry is kept per file. OpenSubKey returns Nothing if CrashDeal is
+        ' missing, and SetValue would then throw outside any Try.
+        crashs = My.Computer.Registry.CurrentUser.OpenSubKey(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\CrashDeal", True)
+        crashs.SetValue(s.Name, "Opened")
+        crashs.Close()
+        ' A failed thumbnail is ignored so that the tab, its handlers and the gesture hook are
+        ' still set up.
+        Try
+            GetThum()
+        Catch ex As Exception
+
+        End Try
+        GestureClass.AddGesture(s.Window.Handle)
+
+    End Sub
+    Private Sub Nots(ByVal sender As Object, ByVal e As Autodesk.AutoCAD.DatabaseServices.ObjectEventArgs)
+        ' Each tooltip step has its own Try, so a failure in one does not skip the other or the
+        ' change mark.
+        Try
+            BuffTipsClass.Timers.Stop()
+        Catch ex As Exception
+
+        End Try
+        Try
+            BuffTipsClass.T.RemoveAll()
+        Catch ex As Exception
+
+        End Try
+
+        ' Stripping before appending keeps exactly one asterisk however many edits arrive, e.g.
+        ' "A.dwg*" stays "A.dwg*".
+        ActiveTbn.Text = ActiveTbn.Text.Replace("*", "") & "*"
+    End Sub
+
+
+    Private Sub Sats(ByVal sender As Object, ByVal e As Autodesk.AutoCAD.ApplicationServices.CommandEventArgs)
+        Dim s As String
+
+        ' Substring matching catches every command containing SAVE or NEW, e.g. QSAVE and SAVEAS,
+        ' or QNEW.
+        s = UCase(e.GlobalCommandName)
+        If s.Contains("SAVE") Then
+            Dim d As Document = DirectCast(sender, Document)
+            For Each b As ToolstripButtonWithCloseButton In DocsPanels.Items
+                If Object.Equals(d, b.Tag.doc) Then
+                    ' The label is rebuilt from d.Name because a save-as can change the file name.
+                    ' This also drops the change mark.
+                    b.HText = My.Computer.FileSystem.GetName(d.Name)
+
+
+                    ' The tag is replaced to pick up the DWG version the save may have changed,
+                    ' keeping the existing thumbnail.
+                    b.Tag = New DocumentAndThum(b.Tag.Doc, b.Tag.thum, GetDwgVersion(b.Tag.doc))
+                    ' Backups are made only for drawings with a drive path.
+                    If d.Name.Contains(":") Then
+
+                        If SaveBak Then SaveABak(d.Name)
+                    End If
+                    ' Only the first tab holding this document is updated.
+                    Return
+
+                End If
+            Next
+        ElseIf s.Contains("NEW") Then
+            Try
+                GetThum()
+            Catch ex As Exception
+
+            End Try
+
+
+        End If
+
+
+    End Sub
+
+
+    Private Sub StartCommand(ByVal sender As Object, ByVal e As Autodesk.AutoCAD.ApplicationServices.CommandEventArgs)
+        Try
+            ' This runs at the start of every command, and any error from Dispose, such as WGS
+            ' being Nothing, is ignored.
+            Com.WGS.Dispose()
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,71 @@
+''' <summary>
+''' A panel that blinks TipsText. With the defaults of 2 and 20 ms, it shows, hides at tick 1, shows
+''' at tick 2, and is hidden for good at tick 3, about 60 ms in.
+''' </summary>
+Public Class ShowTips
+    Inherits Panel
+
+    Private Text1 As String
+    Property TipsText() As String
+        Get
+            Return Text1
+        End Get
+        Set(ByVal value As String)
+            Text1 = value
+        End Set
+    End Property
+    Private ShowTimes1 As Integer = 2
+    Property ShowTimes() As Integer
+        Get
+            Return ShowTimes1
+        End Get
+        Set(ByVal value As Integer)
+            ShowTimes1 = value
+        End Set
+    End Property
+    Private ShowInteval1 As Integer = 20
+    Property ShowInteval() As Integer
+        Get
+            Return ShowInteval1
+        End Get
+        Set(ByVal value As Integer)
+            ShowInteval1 = value
+        End Set
+    End Property
+
+    Sub New()
+    End Sub
+    Private Sub ShowTips_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+        e.Graphics.DrawString(Text1, Me.Font, New SolidBrush(Me.ForeColor), 2, 2)
+    End Sub
+    Friend Sub Debug()
+        ' Restarts any blink already running. On the first call T is Nothing, and the Catch
+        ' absorbs that.
+        Try
+            T.Stop()
+            T.Dispose()
+        Catch ex As Exception
+        End Try
+        T = New Timer
+        T.Interval = ShowInteval1
+        X = 0
+        AddHandler T.Tick, AddressOf T_Tick
+        Me.Visible = True
+        T.Start()
+    End Sub
+
+    Dim X As Integer = 0
+    Private T As Timer
+    Private Sub T_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+        If X = ShowTimes1 Then
+            T.Stop()
+            Me.Visible = False
+
+        Else
+            Me.Visible = Not Me.Visible
+            X += 1
+        End If
+
+    End Sub
+
+End Class
