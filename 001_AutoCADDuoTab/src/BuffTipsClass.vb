@@ -101,7 +101,7 @@ Partial Public Class BuffTipsClass
     ''' to it; if it were collected, the window's next message would call into freed code.
     ''' </summary>
     Public Shared AcadCallWProc As CallProc
-    Public Shared BuffTipsF As BuffTipsForm = Nothing
+    Friend Shared BuffTipsF As BuffTipsForm = Nothing
     Public Shared CheckType() As System.Type = {GetType(Integer), GetType(String), GetType(Double), GetType(IntPtr), GetType(Point3d), GetType(Point2d), GetType(ObjectId), GetType(Handle), GetType(Boolean), GetType(Autodesk.AutoCAD.Colors.Color)}
     ''' <summary>
     ''' Circle's short name is replaced with {0}, so String.Format with another type name gives that
@@ -156,6 +156,9 @@ Partial Public Class BuffTipsClass
     End Sub
 
     Public Shared Sens As Integer = 20
+
+    Public Shared Sub LoadBuffTips()
+    End Sub
 
     Public Shared Timers As New Windows.Forms.Timer
 

@@ -74,7 +74,7 @@ Public Class CeListView
         ElseIf hasFileIcon1 Then
             ' The key is the four characters starting at the last dot, so "part.dwg" gives
             ' ".dwg".
-            img = FileIcon.Images(e.SubItem.Text.Substring(e.SubItem.Text.LastIndexOf("."), 4))
+            img = Com.TP.FileIcon.Images(e.SubItem.Text.Substring(e.SubItem.Text.LastIndexOf("."), 4))
             e.Graphics.DrawImage(img, e.Bounds.X + 1, e.Bounds.Y + (e.Bounds.Height - img.Height) \ 2, img.Width, img.Height)
             ' The text starts just right of the icon and is centred vertically using
             ' FontHeight.
@@ -84,7 +84,7 @@ Public Class CeListView
             ' This scans the whole list for each drawn cell and stops at the first match.
             For Each subitem As ListViewItem In Checklist1.Items
                 If e.Item.Text = subitem.Text Then
-                    img = FileIcon.Images(e.SubItem.Text.Substring(e.SubItem.Text.LastIndexOf("."), 4))
+                    img = Com.TP.FileIcon.Images(e.SubItem.Text.Substring(e.SubItem.Text.LastIndexOf("."), 4))
                     e.Graphics.DrawImage(img, e.Bounds.X + 1, e.Bounds.Y + (e.Bounds.Height - img.Height) \ 2, img.Width, img.Height)
                     e.Graphics.DrawString(e.SubItem.Text, Font, Brushes.Black, New RectangleF(e.Bounds.X + 1 + img.Width, e.Bounds.Y + (e.Bounds.Height - FontHeight) \ 2, e.Bounds.Width - 2, e.Bounds.Height - 2))
                     Return

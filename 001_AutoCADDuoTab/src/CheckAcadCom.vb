@@ -258,3 +258,7 @@ Public Class CheckAcadCom
             ByRef pExcepInfo As IntPtr, ByRef pArgErr As UInt32)
     End Interface
 End Class
+Public Enum InvokeFlag As UShort
+    DISPATCH_METHOD = 1
+    DISPATCH_PROPERTYGET = 2
+End Enum

@@ -156,6 +156,14 @@ Public Structure ExtraButtonInfo
         Tips = Tip
     End Sub
 End Structure
+''' <summary>
+''' The kinds of an extra command button, in ExtraEditerForm's CMD_kind order.
+''' </summary>
+Public Enum ExtraButtonKind
+    Command = 0
+    ExternalProgram = 1
+    URL = 2
+End Enum
 Public Enum HookType
     ''' <summary>
     ''' Value 2 is the Win32 thread-level keyboard hook. SetHook uses it with the current thread ID,

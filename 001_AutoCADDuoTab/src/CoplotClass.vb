@@ -34,7 +34,7 @@ Public Class CoplotClass
 
     '【字段】-------------------------------------------------------
 
-    Public Shared PlotForm As CoPlotForm = Nothing
+    Friend Shared PlotForm As CoPlotForm = Nothing
 
     ''' --过滤掉孤立的实体ID--
     ''' 对象：由实体ID返回过滤掉孤立实体*的ID

@@ -44,6 +44,40 @@ Partial Public Class DocumentsTabPanel
     Friend WithEvents PluginStore As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CoPlotButton As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PluginButton As System.Windows.Forms.ToolStripDropDownButton
+    Private components As System.ComponentModel.IContainer
+    Private ActiveTbn1 As ToolstripButtonWithCloseButton
+    Friend OneHide, HideMenu, IsShowFileIcon, ShowVer, ShowCloseButton, ShortLab, ShortLabLength, HideExtension, MidClose, UseGesture As Boolean
+    Friend Averagewidth, MaxLabLength As Integer
+    Private MouseMiddlePoint, PO As Point
+    Private MouseMiddleTbn As ToolstripButtonWithCloseButton
+    Private DropFile As DataObject
+    Private PreCheck, IsDropping, NeedInit As Boolean
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The DwgVersion number of the drawing's file from its first 6 characters: 21 R14, 23 2000,
+    ''' 25 2004, 27 2007, 29 2010, 31 2013; 0 for a drawing not saved yet or an unknown code.
+    ''' </summary>
+    Private Function GetDwgVersion(ByVal d As Document) As Int16
+        Dim Codes As String() = {"AC1014", "AC1015", "AC1018", "AC1021", "AC1024", "AC1027"}
+        Try
+            Dim bytes(5) As Byte
+            Using dwgStream As New IO.FileStream(d.Name, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+                dwgStream.Read(bytes, 0, 6)
+            End Using
+            Dim i As Integer = Array.IndexOf(Codes, System.Text.Encoding.ASCII.GetString(bytes))
+            If i >= 0 Then Return 21 + 2 * i
+        Catch ex As Exception
+        End Try
+        Return 0
+    End Function
 
     Public Property ActiveTbn() As ToolstripButtonWithCloseButton
         Get

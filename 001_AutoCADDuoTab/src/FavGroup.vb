@@ -169,3 +169,9 @@ Public Class FavGroup
     End Sub
 
 End Class
+''' <summary>
+''' Where the bar sits, as Com.IsBaseLoc holds it.
+''' </summary>
+Public Enum CreateLocType
+    UnderLeft = 0
+End Enum

@@ -16,6 +16,7 @@ Public Class GestureClass
 
     Public Shared OldDC, OldAfx As IntPtr
 
+    Public Const GWL_WNDPROC As Integer = -4
     Public Const WM_RBUTTONDOWN = &H204
     Public Const WM_RUTTONUP = &H205
     Public Const WM_MOUSEMOVE = &H200
@@ -99,7 +100,7 @@ Public Class GestureClass
         Public Delegate Function EnumChildCallBack(ByVal hwnd As IntPtr, ByVal lParam As Integer) As Boolean
 
         Public Shared Function EnumChildCallBackFunction(ByVal hwnd As IntPtr, ByVal lParam As Integer) As Boolean
-            Dim Lb As New Text.StringBuilder(255) : GetClassName(hwnd, Lb, Lb.Capacity + 1)
+            Dim Lb As New System.Text.StringBuilder(255) : GetClassName(hwnd, Lb, Lb.Capacity + 1)
             If Lb.ToString.StartsWith("Afx:") Then
                 AfxIntPtr = hwnd
                 Return False

@@ -132,3 +132,12 @@ Friend Class MagicHookSub
     End Function
 
 End Class
+''' <summary>
+''' A binding's action, in the order of MagicHookWin's CmdKind.
+''' </summary>
+Public Enum MHStyle
+    SendKey = 0
+    OpenFile = 1
+    OpenDir = 2
+    None = 3
+End Enum

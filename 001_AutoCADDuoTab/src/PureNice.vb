@@ -10,7 +10,7 @@ Public Class PureNice
         Dim rct As New stucts.RECT
         PureSpace.Common.GetWindowRect(PureSpace.Common.AcClientHwnd, rct)
         Me.Width = rct.Right - rct.Left
-        Me.BackColor = BBclr()
+        Me.BackColor = BBclr
 
         ' 在 InitializeComponent() 调用之后添加任何初始化。
 

@@ -43,3 +43,10 @@ Public Class Vector
     End Sub
 
 End Class
+Public Enum VectorDirection
+    None
+    Up
+    Down
+    Left
+    Right
+End Enum

@@ -187,4 +187,11 @@ Friend Class Common
     End Function
 
 End Class
+''' <summary>
+''' The bar's location as Com.IsBaseLoc holds it: 0 on the drawing area's top edge, the bottom
+''' otherwise.
+''' </summary>
+Friend Enum RibbonBaseLoc
+    tool_top = 0
+End Enum
 End Namespace

@@ -1,0 +1,4 @@
+Class AboutTab
+    Inherits Form
+    Friend AboutTabControl As New TabControl
+End Class

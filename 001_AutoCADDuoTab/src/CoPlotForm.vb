@@ -1,0 +1,3 @@
+Class CoPlotForm
+    Inherits Form
+End Class

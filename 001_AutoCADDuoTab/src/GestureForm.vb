@@ -1,0 +1,3 @@
+Class GestureForm
+    Inherits Form
+End Class

@@ -1,0 +1,41 @@
+' Stand-in for AutoCAD's .NET API, namespace Autodesk.AutoCAD.Runtime: the plug-in entry
+' interface, the command attribute and AutoCAD's exception type.
+Namespace Autodesk.AutoCAD.Runtime
+
+    Public Interface IExtensionApplication
+        Sub Initialize()
+        Sub Terminate()
+    End Interface
+
+    <Flags()> _
+    Public Enum CommandFlags
+        Modal = 0
+        Transparent = 1
+        UsePickSet = 2
+        Redraw = 4
+        Session = &H200000
+    End Enum
+
+    <AttributeUsage(AttributeTargets.Method, AllowMultiple:=True)> _
+    Public Class CommandMethodAttribute
+        Inherits Attribute
+        Public ReadOnly GlobalName As String
+        Public ReadOnly Flags As CommandFlags
+        Public Sub New(ByVal globalName As String)
+            Me.GlobalName = globalName
+        End Sub
+        Public Sub New(ByVal globalName As String, ByVal flags As CommandFlags)
+            Me.GlobalName = globalName
+            Me.Flags = flags
+        End Sub
+    End Class
+
+    ''' <summary>The error AutoCAD's API throws; the plug-in catches it by this name.</summary>
+    Public Class Exception
+        Inherits System.Exception
+        Public Sub New(ByVal message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
+End Namespace

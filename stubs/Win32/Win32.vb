@@ -1,0 +1,479 @@
+' Stand-in for the Windows API (user32, shell32, kernel32) that the plug-in declares: the managed
+' side of shim.c. Install fills the shim's table with these functions, which do the work over
+' Windows Forms (Control.FromHandle). Window procedures set with SetWindowLong(GWL_WNDPROC) on a
+' host window receive that window's messages (the host's windows call Dispatch), the thread
+' keyboard hook is called by the host for each key (KeyboardEvent), and clipboard listeners get
+' WM_CLIPBOARDUPDATE when the host changes the clipboard (ClipboardChanged).
+Imports System.Runtime.InteropServices
+
+Namespace Stubs.Win32
+
+    ''' <summary>A host window whose messages go through the procedures set on it.</summary>
+    Public Interface IHostWindow
+        ''' <summary>The class name GetClassName answers.</summary>
+        ReadOnly Property ClassName() As String
+        ''' <summary>The window's own (default) processing of a message.</summary>
+        Sub DefaultProc(ByRef m As Message)
+    End Interface
+
+    Public Module Api
+        Public Delegate Function WndProc(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+        Public Delegate Function HookProc(ByVal nCode As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+        Private Delegate Function EnumProc(ByVal hWnd As IntPtr, ByVal lParam As Integer) As Integer
+
+        Private Delegate Function FnP_P(ByVal a As IntPtr) As IntPtr
+        Private Delegate Function FnP_PP(ByVal a As IntPtr, ByVal b As IntPtr) As IntPtr
+        Private Delegate Function FnI_P(ByVal a As IntPtr) As Integer
+        Private Delegate Function FnI_PP(ByVal a As IntPtr, ByVal b As IntPtr) As Integer
+        Private Delegate Function FnI_PI(ByVal a As IntPtr, ByVal b As Integer) As Integer
+        Private Delegate Function FnI_PPI(ByVal a As IntPtr, ByVal b As IntPtr, ByVal c As Integer) As Integer
+        Private Delegate Function FnI_PIP(ByVal a As IntPtr, ByVal b As Integer, ByVal c As IntPtr) As Integer
+        Private Delegate Function FnP_PI(ByVal a As IntPtr, ByVal b As Integer) As IntPtr
+        Private Delegate Function FnP_I(ByVal a As Integer) As IntPtr
+        Private Delegate Function FnI_I(ByVal a As Integer) As Integer
+        Private Delegate Function FnI_II(ByVal a As Integer, ByVal b As Integer) As Integer
+        Private Delegate Function FnI_III(ByVal a As Integer, ByVal b As Integer, ByVal c As Integer) As Integer
+        Private Delegate Function FnI_IIII(ByVal a As Integer, ByVal b As Integer, ByVal c As Integer, ByVal d As Integer) As Integer
+        Private Delegate Function FnI_IPII(ByVal a As Integer, ByVal b As IntPtr, ByVal c As Integer, ByVal d As Integer) As Integer
+        Private Delegate Function FnI_PIIIIII(ByVal a As IntPtr, ByVal b As Integer, ByVal c As Integer, ByVal d As Integer, ByVal e As Integer, ByVal f As Integer, ByVal g As Integer) As Integer
+        Private Delegate Function FnP_PIPP(ByVal a As IntPtr, ByVal b As Integer, ByVal c As IntPtr, ByVal d As IntPtr) As IntPtr
+        Private Delegate Function FnP_PPIPP(ByVal a As IntPtr, ByVal b As IntPtr, ByVal c As Integer, ByVal d As IntPtr, ByVal e As IntPtr) As IntPtr
+        Private Delegate Function FnP_PPI(ByVal a As IntPtr, ByVal b As IntPtr, ByVal c As Integer) As IntPtr
+        Private Delegate Function FnP_PIIPI(ByVal a As IntPtr, ByVal b As Integer, ByVal c As Integer, ByVal d As IntPtr, ByVal e As Integer) As IntPtr
+        Private Delegate Function FnI() As Integer
+        Private Delegate Sub RegisterFn(ByVal index As Integer, ByVal f As IntPtr)
+
+        <DllImport("libdl.so.2")> _
+        Private Function dlopen(ByVal file As String, ByVal mode As Integer) As IntPtr
+        End Function
+        <DllImport("libdl.so.2")> _
+        Private Function dlsym(ByVal handle As IntPtr, ByVal name As String) As IntPtr
+        End Function
+
+        Public Const GWL_WNDPROC As Integer = -4
+        Public Const WM_CLIPBOARDUPDATE As Integer = &H31D
+        Public Const WM_DRAWCLIPBOARD As Integer = &H308
+
+        ''' <summary>Kept so that the collector never frees a function the shim points at.</summary>
+        Private ReadOnly Keep As New List(Of [Delegate])
+        Private ReadOnly Procs As New Dictionary(Of IntPtr, IntPtr)
+        ''' <summary>The value GetWindowLong gives for a window's own processing, one per window.</summary>
+        Private ReadOnly DefaultTokens As New Dictionary(Of IntPtr, IntPtr)
+        Private ReadOnly Hooks As New List(Of KeyValuePair(Of Integer, HookProc))
+        Private NextHook As Integer = 1
+        Private ReadOnly ClipListeners As New List(Of IntPtr)
+        Private ReadOnly ClipViewers As New List(Of IntPtr)
+        Private ReadOnly DCs As New Dictionary(Of IntPtr, Graphics)
+        Private ReadOnly Icons As New Dictionary(Of IntPtr, Bitmap)
+        Private Installed As String
+
+        ''' <summary>Fills the table of the shim that lies in the plug-in's folder, which its dllmap names.</summary>
+        Public Sub Install(ByVal shimPath As String)
+            If Installed = shimPath Then Return
+            Dim handle As IntPtr = dlopen(shimPath, 2 Or &H100)
+            If handle = IntPtr.Zero Then Throw New DllNotFoundException(shimPath)
+            Dim reg As RegisterFn = Marshal.GetDelegateForFunctionPointer(dlsym(handle, "shim_register"), GetType(RegisterFn))
+            Dim fns As [Delegate]() = { _
+                New FnP_P(AddressOf GetParent), New FnP_PP(AddressOf SetParent), _
+                New FnI_PP(AddressOf GetWindowRect), New FnI_PP(AddressOf GetClientRect), New FnI_PP(AddressOf ClientToScreen), _
+                New FnI_PIIIIII(AddressOf SetWindowPos), New FnI_P(AddressOf SetForegroundWindow), New FnI_P(AddressOf IsWindow), _
+                New FnI_PPI(AddressOf GetClassName), New FnI_PPI(AddressOf EnumChildWindows), New FnP_PIPP(AddressOf SendMessage), _
+                New FnP_PI(AddressOf GetWindowLong), New FnI_PIP(AddressOf SetWindowLong), New FnP_PPIPP(AddressOf CallWindowProc), _
+                New FnI_IPII(AddressOf SetWindowsHookEx), New FnI_IIII(AddressOf CallNextHookEx), New FnI_I(AddressOf UnhookWindowsHookEx), _
+                New FnI_P(AddressOf AddClipboardFormatListener), New FnI_P(AddressOf RemoveClipboardFormatListener), _
+                New FnP_I(AddressOf SetClipboardViewer), New FnI_PP(AddressOf ChangeClipboardChain), _
+                New FnP_P(AddressOf GetDC), New FnI_I(AddressOf GetWindowDC), New FnI_PP(AddressOf ReleaseDC), New FnI_P(AddressOf DestroyIcon), _
+                New FnI_PI(AddressOf KillTimer), New FnI_P(AddressOf UpdateWindow), New FnI_PPI(AddressOf InvalidateRect), _
+                New FnI_III(AddressOf SetClassLong), New FnI_II(AddressOf GetClassLong), _
+                New FnP_PPI(AddressOf ExtractIcon), New FnP_PIIPI(AddressOf ExtractIconEx), New FnI(AddressOf GetCurrentThreadId), _
+                New FnI_P(AddressOf ShellExecuteEx)}
+            For i As Integer = 0 To fns.Length - 1
+                Keep.Add(fns(i))
+                reg(i, Marshal.GetFunctionPointerForDelegate(fns(i)))
+            Next
+            Installed = shimPath
+        End Sub
+
+        Private Function Win(ByVal h As IntPtr) As Control
+            If h = IntPtr.Zero Then Return Nothing
+            Dim c As Control = Control.FromHandle(h)
+            If c IsNot Nothing AndAlso c.IsDisposed Then Return Nothing
+            Return c
+        End Function
+
+        ' ---- windows ----
+
+        Private Function GetParent(ByVal h As IntPtr) As IntPtr
+            Dim c As Control = Win(h)
+            If c Is Nothing Then Return IntPtr.Zero
+            If c.Parent IsNot Nothing Then Return c.Parent.Handle
+            Dim f As Form = TryCast(c, Form)
+            If f IsNot Nothing AndAlso f.Owner IsNot Nothing Then Return f.Owner.Handle
+            Return IntPtr.Zero
+        End Function
+
+        ''' <summary>A top-level form given a parent becomes its child window, as in Windows.</summary>
+        Private Function SetParent(ByVal child As IntPtr, ByVal parent As IntPtr) As IntPtr
+            Dim c As Control = Win(child), p As Control = Win(parent)
+            If c Is Nothing Then Return IntPtr.Zero
+            Dim old As IntPtr = GetParent(child)
+            Dim f As Form = TryCast(c, Form)
+            If f IsNot Nothing AndAlso p IsNot Nothing Then
+                Dim pos As Point = p.PointToClient(f.Location)
+                f.Owner = Nothing
+                f.TopLevel = False
+                f.Location = pos
+                p.Controls.Add(f)
+                f.Show()
+                f.BringToFront()
+            ElseIf p IsNot Nothing Then
+                p.Controls.Add(c)
+            End If
+            Return old
+        End Function
+
+        Private Function ScreenRect(ByVal c As Control) As Rectangle
+            If c.Parent Is Nothing Then Return c.Bounds
+            Return c.Parent.RectangleToScreen(c.Bounds)
+        End Function
+
+        Private Function WriteRect(ByVal p As IntPtr, ByVal r As Rectangle) As Integer
+            Marshal.WriteInt32(p, 0, r.Left) : Marshal.WriteInt32(p, 4, r.Top)
+            Marshal.WriteInt32(p, 8, r.Right) : Marshal.WriteInt32(p, 12, r.Bottom)
+            Return 1
+        End Function
+
+        Private Function GetWindowRect(ByVal h As IntPtr, ByVal rect As IntPtr) As Integer
+            Dim c As Control = Win(h)
+            If c Is Nothing Then
+                If h = IntPtr.Zero Then Return WriteRect(rect, Screen.PrimaryScreen.Bounds)
+                Return 0
+            End If
+            Return WriteRect(rect, ScreenRect(c))
+        End Function
+
+        Private Function GetClientRect(ByVal h As IntPtr, ByVal rect As IntPtr) As Integer
+            Dim c As Control = Win(h)
+            If c Is Nothing Then Return 0
+            Return WriteRect(rect, New Rectangle(Point.Empty, c.DisplayRectangle.Size))
+        End Function
+
+        Private Function ClientToScreen(ByVal h As IntPtr, ByVal pt As IntPtr) As Integer
+            Dim c As Control = Win(h)
+            If c Is Nothing Then Return 0
+            Dim p As Point = c.PointToScreen(New Point(Marshal.ReadInt32(pt, 0), Marshal.ReadInt32(pt, 4)) + New Size(c.Padding.Left, c.Padding.Top))
+            Marshal.WriteInt32(pt, 0, p.X) : Marshal.WriteInt32(pt, 4, p.Y)
+            Return 1
+        End Function
+
+        Private Const SWP_NOSIZE As Integer = 1, SWP_NOMOVE As Integer = 2, SWP_NOZORDER As Integer = 4
+        Private Const SWP_FRAMECHANGED As Integer = &H20, SWP_SHOWWINDOW As Integer = &H40, SWP_HIDEWINDOW As Integer = &H80
+
+        Private Function SetWindowPos(ByVal h As IntPtr, ByVal after As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal flags As Integer) As Integer
+            Dim c As Control = Win(h)
+            If c Is Nothing Then Return 0
+            If (flags And SWP_NOMOVE) = 0 Then c.Location = New Point(x, y)
+            If (flags And SWP_NOSIZE) = 0 Then c.Size = New Size(cx, cy)
+            If (flags And SWP_SHOWWINDOW) <> 0 Then c.Visible = True
+            If (flags And SWP_HIDEWINDOW) <> 0 Then c.Visible = False
+            If (flags And SWP_NOZORDER) = 0 AndAlso after = 0 Then c.BringToFront()
+            ' The frame changed: the host window computes its client area again (NonClient).
+            If (flags And SWP_FRAMECHANGED) <> 0 Then c.PerformLayout()
+            Return 1
+        End Function
+
+        ''' <summary>
+        ''' A host window's client area within its bounds (parent coordinates), as the procedures
+        ''' set on it answer WM_NCCALCSIZE: the host keeps the rest as its non-client area.
+        ''' </summary>
+        Public Function NonClient(ByVal h As IntPtr, ByVal bounds As Rectangle) As Rectangle
+            If Not Procs.ContainsKey(h) Then Return bounds
+            Dim p As IntPtr = Marshal.AllocHGlobal(3 * 16 + IntPtr.Size)
+            Try
+                For i As Integer = 0 To 2
+                    Marshal.WriteInt32(p, i * 16, bounds.Left) : Marshal.WriteInt32(p, i * 16 + 4, bounds.Top)
+                    Marshal.WriteInt32(p, i * 16 + 8, bounds.Right) : Marshal.WriteInt32(p, i * 16 + 12, bounds.Bottom)
+                Next
+                Marshal.WriteIntPtr(p, 48, IntPtr.Zero)
+                Dim m As Message = Message.Create(h, &H83, New IntPtr(1), p)
+                Dispatch(m)
+                Return Rectangle.FromLTRB(Marshal.ReadInt32(p, 0), Marshal.ReadInt32(p, 4), Marshal.ReadInt32(p, 8), Marshal.ReadInt32(p, 12))
+            Finally
+                Marshal.FreeHGlobal(p)
+            End Try
+        End Function
+
+        Private Function SetForegroundWindow(ByVal h As IntPtr) As Integer
+            Dim c As Control = Win(h)
+            If c Is Nothing Then Return 0
+            Dim f As Form = c.FindForm()
+            If f IsNot Nothing Then f.Activate()
+            Return 1
+        End Function
+
+        Private Function IsWindow(ByVal h As IntPtr) As Integer
+            Return If(Win(h) Is Nothing, 0, 1)
+        End Function
+
+        Private Function GetClassName(ByVal h As IntPtr, ByVal buf As IntPtr, ByVal max As Integer) As Integer
+            Dim c As Control = Win(h)
+            If c Is Nothing OrElse max <= 0 Then Return 0
+            Dim hw As IHostWindow = TryCast(c, IHostWindow)
+            Dim name As String = If(hw IsNot Nothing, hw.ClassName, "WindowsForms10.Window.8.app.0")
+            Dim bytes As Byte() = Text.Encoding.UTF8.GetBytes(name)
+            Dim n As Integer = Math.Min(bytes.Length, max - 1)
+            Marshal.Copy(bytes, 0, buf, n)
+            Marshal.WriteByte(buf, n, 0)
+            Return n
+        End Function
+
+        ''' <summary>Calls the callback for every descendant of the window until it answers 0.</summary>
+        Private Function EnumChildWindows(ByVal h As IntPtr, ByVal cb As IntPtr, ByVal lParam As Integer) As Integer
+            Dim c As Control = Win(h)
+            If c Is Nothing Then Return 0
+            Dim f As EnumProc = Marshal.GetDelegateForFunctionPointer(cb, GetType(EnumProc))
+            Dim all As New List(Of Control)
+            Dim walk As Action(Of Control) = Nothing
+            walk = Sub(p As Control)
+                       For Each ch As Control In p.Controls
+                           all.Add(ch) : walk(ch)
+                       Next
+                   End Sub
+            walk(c)
+            For Each ch As Control In all
+                If f(ch.Handle, lParam) = 0 Then Exit For
+            Next
+            Return 1
+        End Function
+
+        ' ---- window procedures ----
+
+        Private Function DefaultToken(ByVal h As IntPtr) As IntPtr
+            If Not DefaultTokens.ContainsKey(h) Then DefaultTokens(h) = New IntPtr(&H7F000000L + DefaultTokens.Count * 16)
+            Return DefaultTokens(h)
+        End Function
+
+        Private Function GetWindowLong(ByVal h As IntPtr, ByVal index As Integer) As IntPtr
+            If index <> GWL_WNDPROC Then Return IntPtr.Zero
+            If Procs.ContainsKey(h) Then Return Procs(h)
+            Return DefaultToken(h)
+        End Function
+
+        Private Function SetWindowLong(ByVal h As IntPtr, ByVal index As Integer, ByVal proc As IntPtr) As Integer
+            If index <> GWL_WNDPROC OrElse Win(h) Is Nothing Then Return 0
+            Dim old As IntPtr = GetWindowLong(h, index)
+            If proc = DefaultToken(h) Then
+                Procs.Remove(h)
+            Else
+                Procs(h) = proc
+            End If
+            Return CInt(old.ToInt64() And &H7FFFFFFFL)
+        End Function
+
+        ''' <summary>Calls a procedure that GetWindowLong gave: a set one, or the window's own processing.</summary>
+        Private Function CallWindowProc(ByVal prev As IntPtr, ByVal h As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+            For Each kv As KeyValuePair(Of IntPtr, IntPtr) In DefaultTokens
+                If kv.Value = prev Then Return DefaultProcess(h, msg, wParam, lParam)
+            Next
+            If prev = IntPtr.Zero Then Return DefaultProcess(h, msg, wParam, lParam)
+            Dim p As WndProc = Marshal.GetDelegateForFunctionPointer(prev, GetType(WndProc))
+            Return p(h, msg, wParam, lParam)
+        End Function
+
+        Private Function DefaultProcess(ByVal h As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+            Dim c As Control = Win(h)
+            If c Is Nothing Then Return IntPtr.Zero
+            Dim m As Message = Message.Create(h, msg, wParam, lParam)
+            Dim hw As IHostWindow = TryCast(c, IHostWindow)
+            If hw IsNot Nothing Then
+                hw.DefaultProc(m)
+            Else
+                Dim args As Object() = {m}
+                GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, args)
+                m = DirectCast(args(0), Message)
+            End If
+            Return m.Result
+        End Function
+
+        ''' <summary>
+        ''' Called by a host window for each of its messages: True when a procedure set on it took
+        ''' the message (m.Result holds its answer), False for the window's own processing.
+        ''' </summary>
+        Public Function Dispatch(ByRef m As Message) As Boolean
+            If Not Procs.ContainsKey(m.HWnd) Then Return False
+            Dim p As WndProc = Marshal.GetDelegateForFunctionPointer(Procs(m.HWnd), GetType(WndProc))
+            m.Result = p(m.HWnd, m.Msg, m.WParam, m.LParam)
+            Return True
+        End Function
+
+        Private Function SendMessage(ByVal h As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+            If Win(h) Is Nothing Then Return IntPtr.Zero
+            Dim m As Message = Message.Create(h, msg, wParam, lParam)
+            If Dispatch(m) Then Return m.Result
+            Return DefaultProcess(h, msg, wParam, lParam)
+        End Function
+
+        Private Function UpdateWindow(ByVal h As IntPtr) As Integer
+            Dim c As Control = Win(h)
+            If c Is Nothing Then Return 0
+            c.Update()
+            Return 1
+        End Function
+
+        Private Function InvalidateRect(ByVal h As IntPtr, ByVal rect As IntPtr, ByVal bErase As Integer) As Integer
+            Dim c As Control = Win(h)
+            If c Is Nothing Then Return 0
+            c.Invalidate(Rectangle.FromLTRB(Marshal.ReadInt32(rect, 0), Marshal.ReadInt32(rect, 4), Marshal.ReadInt32(rect, 8), Marshal.ReadInt32(rect, 12)))
+            Return 1
+        End Function
+
+        ''' <summary>No Win32 timer is ever set here, so there is none to kill.</summary>
+        Private Function KillTimer(ByVal h As IntPtr, ByVal id As Integer) As Integer
+            Return 0
+        End Function
+
+        ''' <summary>A window handle does not fit the Integer the code declares: answers 0.</summary>
+        Private Function SetClassLong(ByVal h As Integer, ByVal index As Integer, ByVal value As Integer) As Integer
+            Return 0
+        End Function
+        Private Function GetClassLong(ByVal h As Integer, ByVal index As Integer) As Integer
+            Return 0
+        End Function
+
+        ' ---- device contexts and icons ----
+
+        Private Function GetDC(ByVal h As IntPtr) As IntPtr
+            Dim g As Graphics = Graphics.FromHwnd(h)
+            Dim dc As IntPtr = g.GetHdc()
+            DCs(dc) = g
+            Return dc
+        End Function
+
+        ''' <summary>A device context does not fit the Integer the code declares: answers 0.</summary>
+        Private Function GetWindowDC(ByVal h As Integer) As Integer
+            Return 0
+        End Function
+
+        Private Function ReleaseDC(ByVal h As IntPtr, ByVal dc As IntPtr) As Integer
+            If Not DCs.ContainsKey(dc) Then Return 0
+            DCs(dc).ReleaseHdc(dc)
+            DCs(dc).Dispose()
+            DCs.Remove(dc)
+            Return 1
+        End Function
+
+        Private Function LoadIcon(ByVal file As String) As IntPtr
+            Try
+                Dim bmp As Bitmap
+                If file.EndsWith(".ico", StringComparison.OrdinalIgnoreCase) Then
+                    bmp = New Icon(file, 16, 16).ToBitmap()
+                Else
+                    bmp = New Bitmap(Icon.ExtractAssociatedIcon(file).ToBitmap(), 16, 16)
+                End If
+                Dim h As IntPtr = bmp.GetHicon()
+                Icons(h) = bmp
+                Return h
+            Catch ex As Exception
+                Return IntPtr.Zero
+            End Try
+        End Function
+
+        Private Function ExtractIcon(ByVal inst As IntPtr, ByVal file As IntPtr, ByVal index As Integer) As IntPtr
+            Return LoadIcon(Marshal.PtrToStringAnsi(file))
+        End Function
+
+        Private Function ExtractIconEx(ByVal file As IntPtr, ByVal index As Integer, ByVal large As Integer, ByVal small As IntPtr, ByVal n As Integer) As IntPtr
+            Dim h As IntPtr = LoadIcon(Marshal.PtrToStringAnsi(file))
+            If small <> IntPtr.Zero Then Marshal.WriteIntPtr(small, h)
+            Return New IntPtr(If(h = IntPtr.Zero, 0, 1))
+        End Function
+
+        Private Function DestroyIcon(ByVal h As IntPtr) As Integer
+            Return If(Icons.Remove(h), 1, 0)
+        End Function
+
+        ' ---- keyboard hook ----
+
+        Private Function SetWindowsHookEx(ByVal id As Integer, ByVal proc As IntPtr, ByVal hmod As Integer, ByVal thread As Integer) As Integer
+            If id <> 2 Then Return 0
+            Dim h As Integer = NextHook
+            NextHook += 1
+            Hooks.Insert(0, New KeyValuePair(Of Integer, HookProc)(h, Marshal.GetDelegateForFunctionPointer(proc, GetType(HookProc))))
+            Return h
+        End Function
+
+        Private Function CallNextHookEx(ByVal hook As Integer, ByVal code As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+            Dim i As Integer = Hooks.FindIndex(Function(kv) kv.Key = hook)
+            If i < 0 OrElse i + 1 >= Hooks.Count Then Return 0
+            Return Hooks(i + 1).Value(code, wParam, lParam)
+        End Function
+
+        Private Function UnhookWindowsHookEx(ByVal hook As Integer) As Integer
+            Return Hooks.RemoveAll(Function(kv) kv.Key = hook)
+        End Function
+
+        Private Function GetCurrentThreadId() As Integer
+            Return Threading.Thread.CurrentThread.ManagedThreadId
+        End Function
+
+        ''' <summary>
+        ''' Called by the host for each key pressed or released in its windows, with Win32's
+        ''' wParam (virtual key) and lParam (repeat count, bit 30 previous state, bit 31 release):
+        ''' True when the hook swallowed the key.
+        ''' </summary>
+        Public Function KeyboardEvent(ByVal vk As Integer, ByVal lParam As Integer) As Boolean
+            If Hooks.Count = 0 Then Return False
+            Return Hooks(0).Value(0, vk, lParam) <> 0
+        End Function
+
+        ' ---- clipboard ----
+
+        Private Function AddClipboardFormatListener(ByVal h As IntPtr) As Integer
+            If Not ClipListeners.Contains(h) Then ClipListeners.Add(h)
+            Return 1
+        End Function
+
+        Private Function RemoveClipboardFormatListener(ByVal h As IntPtr) As Integer
+            Return If(ClipListeners.Remove(h), 1, 0)
+        End Function
+
+        Private Function SetClipboardViewer(ByVal h As Integer) As IntPtr
+            Dim prev As IntPtr = If(ClipViewers.Count > 0, ClipViewers(ClipViewers.Count - 1), IntPtr.Zero)
+            ClipViewers.Add(New IntPtr(h))
+            Return prev
+        End Function
+
+        Private Function ChangeClipboardChain(ByVal remove As IntPtr, ByVal [next] As IntPtr) As Integer
+            Return If(ClipViewers.Remove(remove), 1, 0)
+        End Function
+
+        ''' <summary>Tells the clipboard listeners and viewers that the clipboard changed.</summary>
+        Public Sub ClipboardChanged()
+            For Each h As IntPtr In ClipListeners.ToArray()
+                SendMessage(h, WM_CLIPBOARDUPDATE, IntPtr.Zero, IntPtr.Zero)
+            Next
+            For Each h As IntPtr In ClipViewers.ToArray()
+                SendMessage(h, WM_DRAWCLIPBOARD, IntPtr.Zero, IntPtr.Zero)
+            Next
+        End Sub
+
+        ' ---- shell ----
+
+        ''' <summary>The verb "properties" shows the file's properties in a plain window.</summary>
+        Private Function ShellExecuteEx(ByVal info As IntPtr) As Integer
+            Dim verb As String = Marshal.PtrToStringAnsi(Marshal.ReadIntPtr(info, 16))
+            Dim file As String = Marshal.PtrToStringAnsi(Marshal.ReadIntPtr(info, 24))
+            If LCase(verb) <> "properties" OrElse Not IO.File.Exists(file) Then Return 0
+            Dim fi As New IO.FileInfo(file)
+            Dim f As New Form With {.Text = fi.Name & " 属性", .Size = New Size(420, 220), .FormBorderStyle = FormBorderStyle.FixedToolWindow}
+            Dim l As New Label With {.Dock = DockStyle.Fill, .Padding = New Padding(10)}
+            l.Text = "文件名: " & fi.Name & vbLf & "位置: " & fi.DirectoryName & vbLf & "大小: " & fi.Length & " 字节" & vbLf & _
+                     "创建时间: " & fi.CreationTime & vbLf & "修改时间: " & fi.LastWriteTime & vbLf & "只读: " & fi.IsReadOnly
+            f.Controls.Add(l)
+            f.Show()
+            Return 1
+        End Function
+
+    End Module
+
+End Namespace
