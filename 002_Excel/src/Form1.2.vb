@@ -137,6 +137,7 @@ Partial Public Class Form1
 
     Private Sub Button18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button18.Click
         ListView5.Items.Clear()
+        TextBox14.Text = 0
     End Sub
 
     Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button19.Click
@@ -168,14 +169,13 @@ Partial Public Class Form1
 
     Private Sub Button20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button20.Click
         ToolStripProgresasBar1.Value = 0
-        ' Maximum equals the file count, so the bar advances by one for each workbook.
-        ToolStripProgresasBar1.Maximum = Val(TextBox6.Text)
+        TextBox6.Text = ListView6.Items.Count
         Dim i As Integer = 0
         Dim objApp As Excel.Application = CreateObject("Excel.Application")
         Dim objWorkbook As Workbook
         Dim objWorksheet As Worksheet
-        ' TextBox6 is one running count that both ListView6 and ListView7 loaders add to. Items
-        ' are read by index i, so the count must not exceed the items in the list being processed.
+        ' TextBox6 is one running count that the ListView3, ListView6 and ListView7 loaders add
+        ' to, so it is set above to the items of ListView6, which are read by index i.
         For j As Long = 1 To TextBox6.Text
             objWorkbook = objApp.Workbooks.Open(ListView6.Items(i).Text)
             ToolStripStatusLabel1.Text = "正在处理,请稍后....."
@@ -187,7 +187,7 @@ Partial Public Class Form1
             ' of every listed file.
             objWorksheet.Range(TextBox8.Text).Value = TextBox9.Text
             i = i + 1
-            ToolStripProgresasBar1.Value = j
+            ToolStripProgresasBar1.Value = 100 / Val(TextBox6.Text) * j
             objWorkbook.Save()
             objWorkbook.Close()
         Next
@@ -282,7 +282,7 @@ Partial Public Class Form1
 
     Private Sub Button23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button23.Click
         ToolStripProgresasBar1.Value = 0
-        ToolStripProgresasBar1.Maximum = Val(TextBox6.Text)
+        TextBox6.Text = ListView7.Items.Count
         Dim i As Integer = 0
         Dim objApp As Excel.Application = CreateObject("Excel.Application")
         Dim objWorkbook As Workbook
@@ -298,7 +298,7 @@ Partial Public Class Form1
             ' passed here follow Excel's last-used find/replace settings.
             objWorksheet.UsedRange.Replace(TextBox11.Text, TextBox10.Text)
             i = i + 1
-            ToolStripProgresasBar1.Value = j
+            ToolStripProgresasBar1.Value = 100 / Val(TextBox6.Text) * j
             objWorkbook.Save()
             objWorkbook.Close()
         Next
@@ -333,6 +333,8 @@ Partial Public Class Form1
         Dim Msheet As Worksheet
         Dim objApp As Excel.Application = CreateObject("Excel.Application")
         Mobj = objApp.Workbooks.Open(TextBox1.Text)
+        Msheet = Mobj.Worksheets(1)
+        path = TextBox12.Text & "\"
         fil = "*.*"
         fname = Dir(path & fil)
         Do While Len(fname)
@@ -342,6 +344,7 @@ Partial Public Class Form1
             Msheet.Range("A" & r).Value = path & fname
             fname = Dir
         Loop
+        Mobj.Save()
     End Sub
 
     Private Sub Button27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button27.Click

@@ -325,8 +325,9 @@ Partial Public Class Form1
         Dim iPercent As Double
         Dim FileNum As Long
 
-        ' TextBox6 is kept equal to the number of entries in ListView3 by Button11 and Button12. A
-        ' larger value reads past the end of the list.
+        ' TextBox6 also counts the files of ListView6 and ListView7, so it is set here to the number
+        ' of entries in ListView3.
+        TextBox6.Text = ListView3.Items.Count
         FileNum = TextBox6.Text
 
 
@@ -463,9 +464,9 @@ Partial Public Class Form1
             ' advance together.
             i = i + 1  '第一个循环
             Mybook.Save()
-            MyApp.Quit()
 
         Next
+        MyApp.Quit()
         ToolStripStatusLabel1.Text = "处理完成"
 
         MyApp = Nothing
@@ -480,8 +481,8 @@ Partial Public Class Form1
         Dim FileReName As String
         Dim TotleFileNum As Long
 
-        ' The count continues from TextBox6, so it stays equal to the number of ListView3 entries
-        ' used by Button10.
+        ' The count continues from TextBox6, which the ListView6 and ListView7 loaders add to as
+        ' well. Button10 sets it to the number of ListView3 entries before it reads them.
         TotleFileNum = TextBox6.Text
         Dim NewLi As New ListViewItem
 
