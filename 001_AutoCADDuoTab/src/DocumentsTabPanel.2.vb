@@ -131,9 +131,9 @@ Partial Public Class DocumentsTabPanel
             PreCheck = Pare.Checked
             Pare.Checked = True
             If Pare.Choosed = False Then
-                ' A name with ":" is taken as a full path on disk; otherwise every file-based menu
+                ' A name with a folder is taken as a full path on disk; otherwise every file-based menu
                 ' item is disabled.
-                If CStr(Pare.Tag.doc.name).Contains(":") Then
+                If CStr(Pare.Tag.doc.name).Contains(IO.Path.DirectorySeparatorChar) Then
                     ShowInDirs.Enabled = True
                     OpenInNewProcess.Enabled = True
                     CopyToSys.Enabled = True
@@ -222,7 +222,7 @@ Partial Public Class DocumentsTabPanel
                 If sender.choosed = False Then
                     '如果不是选择状态
                     Dim D As Document = sender.Tag.doc
-                    If D.Name.Contains(":") Then
+                    If D.Name.Contains(IO.Path.DirectorySeparatorChar) Then
                         D.Window.Close()
                     Else
                         D.Window.Close()
@@ -242,7 +242,7 @@ Partial Public Class DocumentsTabPanel
                     For i As Integer = 0 To UBound(tbns)
                         Dim tbn As ToolstripButtonWithCloseButton = tbns(i)
                         Dim D As Document = tbn.Tag.doc
-                        If D.Name.Contains(":") Then
+                        If D.Name.Contains(IO.Path.DirectorySeparatorChar) Then
                             D.Window.Close()
                         Else
                             D.Window.Close()
@@ -273,7 +273,7 @@ Partial Public Class DocumentsTabPanel
                     If sender.choosed = False Then
                         '如果不是选择状态
                         Dim D As Document = sender.Tag.doc
-                        If D.Name.Contains(":") Then
+                        If D.Name.Contains(IO.Path.DirectorySeparatorChar) Then
                             D.Window.Close()
                         Else
                             D.Window.Close()
@@ -290,7 +290,7 @@ Partial Public Class DocumentsTabPanel
                         For i As Integer = 0 To UBound(tbns)
                             Dim tbn As ToolstripButtonWithCloseButton = tbns(i)
                             Dim D As Document = tbn.Tag.doc
-                            If D.Name.Contains(":") Then
+                            If D.Name.Contains(IO.Path.DirectorySeparatorChar) Then
                                 D.Window.Close()
                             Else
                                 D.Window.Close()

@@ -338,9 +338,9 @@ Partial Public Class DocumentsTabPanel
             Try
                 tbn2 = obj
                 doc = tbn2.Tag.doc
-                ' A name containing ":" is treated as a file on disk, so qsave writes it in place.
+                ' A name containing a folder is treated as a file on disk, so qsave writes it in place.
                 ' Other drawings get no command here.
-                If doc.Name.Contains(":") Then
+                If doc.Name.Contains(IO.Path.DirectorySeparatorChar) Then
                     ' The trailing space acts as Enter. The commands are queued and not run at
                     ' this point.
                     doc.SendStringToExecute("qsave close ", False, True, False)
@@ -384,7 +384,7 @@ Partial Public Class DocumentsTabPanel
             Try
                 tbn2 = obj
                 doc = tbn2.Tag.doc
-                If doc.Name.Contains(":") Then
+                If doc.Name.Contains(IO.Path.DirectorySeparatorChar) Then
                     doc.SendStringToExecute("qsave close ", False, True, False)
                 Else
                     doc.Window.Close()
@@ -428,7 +428,7 @@ Partial Public Class DocumentsTabPanel
                 doc = tbn.Tag.doc
                 ' Any "*" is removed from the tab text right away, before the queued save runs.
                 tbn.HText = tbn.Text.Replace("*", "")
-                If doc.Name.Contains(":") Then
+                If doc.Name.Contains(IO.Path.DirectorySeparatorChar) Then
                     doc.SendStringToExecute("qsave ", False, True, False)
                 Else
                     doc.SendStringToExecute("save ", False, True, False)
@@ -588,7 +588,7 @@ Partial Public Class DocumentsTabPanel
         ' tab is saved.
         If Not Pare.Choosed Then
 
-            If Pare.Tag.doc.name.ToString.Contains(":") Then
+            If Pare.Tag.doc.name.ToString.Contains(IO.Path.DirectorySeparatorChar) Then
                 Try
                     Dim doc As Document = Pare.Tag.doc
                     Pare.Tag.doc.SendStringToExecute("qsave ", False, True, False)
@@ -617,7 +617,7 @@ Partial Public Class DocumentsTabPanel
             For i As Integer = 0 To tarr.Length - 1
                 tbn = tarr(i)
 
-                If tbn.Tag.doc.name.ToString.Contains(":") Then
+                If tbn.Tag.doc.name.ToString.Contains(IO.Path.DirectorySeparatorChar) Then
                     Try
                         Dim doc As Document = tbn.Tag.doc
                         doc.SendStringToExecute("qsave ", False, True, False)
@@ -646,7 +646,7 @@ Partial Public Class DocumentsTabPanel
         If Not Pare.Choosed Then
 
             doc = Pare.Tag.doc
-            If doc.Name.Contains(":") Then
+            If doc.Name.Contains(IO.Path.DirectorySeparatorChar) Then
                 Try
                     doc.SendStringToExecute("qsave close ", False, True, False)
                 Catch ex As Exception
@@ -671,7 +671,7 @@ Partial Public Class DocumentsTabPanel
                 tbn = tarr(i)
 
                 doc = tbn.Tag.doc
-                If doc.Name.ToString.Contains(":") Then
+                If doc.Name.ToString.Contains(IO.Path.DirectorySeparatorChar) Then
                     Try
                         doc.SendStringToExecute("qsave close ", False, True, False)
                     Catch ex As Exception

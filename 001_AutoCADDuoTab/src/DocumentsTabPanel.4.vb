@@ -531,7 +531,7 @@ Partial Public Class DocumentsTabPanel
     Dim crashs As Microsoft.Win32.RegistryKey
 
     ''' <summary>
-    ''' Value names under CrashDeal are file paths; a name counts as a path only if it contains ":".
+    ''' Value names under CrashDeal are file paths; a name counts as a path only if it contains a folder.
     ''' CreateSubKey makes the subkey when it is missing.
     ''' </summary>
     Private Sub LoadCrashfiles()
@@ -543,7 +543,7 @@ Partial Public Class DocumentsTabPanel
             Crashdeal.Enabled = False
         ElseIf n = 1 Then
             Dim nam As String() = crashs.GetValueNames
-            If Not nam(0).Contains(":") Then
+            If Not nam(0).Contains(IO.Path.DirectorySeparatorChar) Then
                 Crashdeal.Enabled = False
 
             End If
@@ -552,7 +552,7 @@ Partial Public Class DocumentsTabPanel
             Dim names As String() = crashs.GetValueNames
             For I As Integer = 0 To names.Length - 1
                 ' Only paths that still exist on disk get a menu entry.
-                If names(I).Contains(":") AndAlso File.Exists(names(I)) Then
+                If names(I).Contains(IO.Path.DirectorySeparatorChar) AndAlso File.Exists(names(I)) Then
                     One = CrashFiles.Items.Add(FileIO.FileSystem.GetName(names(I)), Nothing)
                     One.ForeColor = Color.Black
                     One.Tag = names(I)

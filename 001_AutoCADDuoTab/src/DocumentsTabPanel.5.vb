@@ -70,9 +70,9 @@ Partial Public Class DocumentsTabPanel
         If ShowDataChange Then
             '显示树状结构
             Dim parentP As String = FileIO.FileSystem.GetParentPath(C.Tag.doc.Name)
-            ' Only parent paths with a drive colon are compared; a name without a folder gives a
-            ' parent without one, so no tab is chained.
-            If parentP.Contains(":") Then
+            ' Only parent paths holding a folder are compared; a name without a folder gives an
+            ' empty parent, so no tab is chained.
+            If parentP.Contains(IO.Path.DirectorySeparatorChar) Then
                 For Each cc As ToolstripButtonWithCloseButton In DocsPanels.Items
                     ' The hovered tab is skipped so that only its siblings in the same folder get
                     ' Chained.
@@ -171,9 +171,9 @@ Partial Public Class DocumentsTabPanel
                 If c.Choosed Then ReDim Preserve ap(ap.Length) : ap(ap.Length - 1) = c
             Next
             For Each c As ToolstripButtonWithCloseButton In ap
-                ' Only tabs whose name has a drive colon are stored; the others still have their
+                ' Only tabs whose name has a folder are stored; the others still have their
                 ' selection cleared.
-                If CStr(c.Tag.doc.name).Contains(":") Then
+                If CStr(c.Tag.doc.name).Contains(IO.Path.DirectorySeparatorChar) Then
                     Dim L As String = c.Tag.doc.name
                     Dim Key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey _
                     (Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
@@ -389,9 +389,9 @@ Done:
         Dim CurD As Document = Pare.Tag.doc
         Dim Curf As String = FileIO.FileSystem.GetParentPath(CurD.Name)
 
-        ' HasLoaddwgs is already set, so a document without a drive path never retries the folder
+        ' HasLoaddwgs is already set, so a document without a path on disk never retries the folder
         ' listing.
-        If Not Curf.Contains(":") Then
+        If Not Curf.Contains(IO.Path.DirectorySeparatorChar) Then
             Exit Sub
         End If
 

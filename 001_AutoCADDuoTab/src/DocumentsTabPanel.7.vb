@@ -121,9 +121,9 @@ Partial Public Class DocumentsTabPanel
     Private Sub ChooseChain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChooseChain.Click
         Dim PathName As String = FileIO.FileSystem.GetParentPath(Pare.Tag.doc.Name)
         Dim ToolstripButtonWithCloseButton1 As ToolstripButtonWithCloseButton
-        ' Unsaved drawings have no drive path, so a name without ":" means the drawing is not on
+        ' Unsaved drawings have no folder, so a name without one means the drawing is not on
         ' disk and nothing is selected.
-        If PathName.Contains(":") Then
+        If PathName.Contains(IO.Path.DirectorySeparatorChar) Then
             For Each ToolstripButtonWithCloseButton1 In DocsPanels.Items
                 If FileIO.FileSystem.GetParentPath(ToolstripButtonWithCloseButton1.Tag.doc.name) = PathName Then
                     ToolstripButtonWithCloseButton1.Choosed = True
@@ -187,7 +187,7 @@ Partial Public Class DocumentsTabPanel
             ElseIf SaveRemarkName = True Then
                 Try
                     Dim Tem As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\Remark", RegistryKeyPermissionCheck.ReadWriteSubTree)
-                    If CStr(Pare.Tag.doc.name).Contains(":") Then
+                    If CStr(Pare.Tag.doc.name).Contains(IO.Path.DirectorySeparatorChar) Then
                         ' Only drawings saved on disk keep their remark across sessions.
                         Tem.SetValue(Pare.Tag.doc.name, Pare.Remarks)
                     End If
@@ -224,7 +224,7 @@ Partial Public Class DocumentsTabPanel
         For ArrNum = 0 To ChoosedTbns.Length - 1
             Tem = ChoosedTbns(ArrNum)
             ' Unsaved drawings are left out of the group but are still deselected.
-            If CStr(Tem.Tag.doc.name).Contains(":") Then
+            If CStr(Tem.Tag.doc.name).Contains(IO.Path.DirectorySeparatorChar) Then
                 Dim DocP As String = Tem.Tag.doc.name
                 DocFiles.Add(DocP)
             End If
@@ -324,7 +324,7 @@ Partial Public Class DocumentsTabPanel
         DocsPanels.Refresh()
         If DragTbn Is Nothing Then
             e.Effect = DragDropEffects.None
-        ElseIf Not CStr(DragTbn.Tag.doc.name).Contains(":") Then
+        ElseIf Not CStr(DragTbn.Tag.doc.name).Contains(IO.Path.DirectorySeparatorChar) Then
             e.Effect = DragDropEffects.None
         End If
 
@@ -333,7 +333,7 @@ Partial Public Class DocumentsTabPanel
         If DragTbn Is Nothing Then
             Exit Sub
         End If
-        If Not CStr(DragTbn.Tag.doc.name).Contains(":") Then
+        If Not CStr(DragTbn.Tag.doc.name).Contains(IO.Path.DirectorySeparatorChar) Then
             Exit Sub
         End If
         e.Effect = DragDropEffects.Copy

@@ -815,7 +815,6 @@ Partial Class DocumentsTabPanel
         '
         'DragTips
         '
-        Me.DragTips.BackColor = System.Drawing.Color.Transparent
         Me.DragTips.OwnerDraw = True
         '
         'SynTimer

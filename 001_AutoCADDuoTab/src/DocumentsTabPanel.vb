@@ -46,12 +46,105 @@ Partial Public Class DocumentsTabPanel
     Friend WithEvents PluginButton As System.Windows.Forms.ToolStripDropDownButton
     Private components As System.ComponentModel.IContainer
     Private ActiveTbn1 As ToolstripButtonWithCloseButton
-    Friend OneHide, HideMenu, IsShowFileIcon, ShowVer, ShowCloseButton, ShortLab, ShortLabLength, HideExtension, MidClose, UseGesture As Boolean
+    Friend OneHide, HideMenu, IsShowFileIcon, ShowVer, ShowCloseButton, ShortLab, ShortLabLength, HideExtension, MidClose As Boolean
     Friend Averagewidth, MaxLabLength As Integer
     Private MouseMiddlePoint, PO As Point
     Private MouseMiddleTbn As ToolstripButtonWithCloseButton
     Private DropFile As DataObject
     Private PreCheck, IsDropping, NeedInit As Boolean
+
+    ''' <summary>
+    ''' Reads back the settings Ining writes, with the values Ining writes on a first run, and the
+    ''' other flags the tabs read. With no settings yet the bar stays disabled until IniApp has
+    ''' called Ining.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+        ClosedFile = New List(Of String)
+        SynDocs = New SynDocs
+        CADsList = New List(Of CADs)
+        IniRmenuSize = {Rmenu.Width, Rmenu.Height}
+        Crashdeal.DropDown = CrashFiles
+        For Each S As ToolStrip In New ToolStrip() {DocsPanels, MenuBa, ExtraCMD}
+            S.Renderer = New CeMenuStripRenderer(False)
+        Next
+        For Each S As ToolStrip In New ToolStrip() {MainMenuS, Rmenu, pluginMenu, CrashFiles, RemoteDisk, SysDwg, DwtFiles, ExtraEdit}
+            S.Renderer = New CeMenuStripRenderer(True)
+        Next
+        Dim Regs As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll")
+        Regs.CreateSubKey("CrashDeal").Close()
+        Regs.CreateSubKey("WorkGroupStick").Close()
+        NeedInit = Regs.GetValue("SHOWTHUM") Is Nothing
+        IsShowThum = Regs.GetValue("SHOWTHUM", 1) = 1
+        IsShowFileIcon = Regs.GetValue("SHOWICON", 1) = 1
+        ShowVer = Regs.GetValue("SHOWVER", 1) = 1
+        UseHotKey = Regs.GetValue("USEHOTKEY", 1) = 1
+        Dim Theme As String() = CStr(Regs.GetValue("THEME", "0,0,0,50")).Split(",")
+        C_R = Theme(0) : C_G = Theme(1) : C_B = Theme(2) : C_W = Theme(3)
+        IsWhite = Regs.GetValue("WHITE", 0) = 1
+        ShortLab = Regs.GetValue("ShortLab", 0) = 1
+        OneHide = Regs.GetValue("ONEHIDE", 0) = 1
+        MidClose = Regs.GetValue("MidClose", 1) = 1
+        HideExtension = Regs.GetValue("HideExtension", 0) = 1
+        HideMenu = Regs.GetValue("HideMenu", 0) = 1
+        MenuBa.Visible = Not HideMenu
+        ExtraCMD.Visible = Not HideMenu
+        Dim Back As String() = CStr(Regs.GetValue("BACKCLR", "240,240,240")).Split(",")
+        BBclr = Color.FromArgb(Back(0), Back(1), Back(2))
+        ShowCloseButton = Regs.GetValue("ShowCloseButton", 1) = 1
+        ShortLabLength = Regs.GetValue("ShortLabLength", 0) = 1
+        MaxLabLength = Regs.GetValue("MaxLabLength", 120)
+        ShowMenuAni = Regs.GetValue("ShowMenuAni", 1) = 1
+        SaveBak = Regs.GetValue("SaveBak", 0) = 1
+        SaveRemarkName = Regs.GetValue("SaveRemarkName", 1) = 1
+        ShowDataChange = Regs.GetValue("ShowDataChange", 1) = 1
+        PathTips = Regs.GetValue("PathTips", PathTipsEnum.FullPath)
+        Pareto1 = Regs.GetValue("PareTo", 0)
+        shieldAlt = CBool(Regs.GetValue("ShiledMagicHooksAlt", False))
+        GestureClass.UseGesture = Regs.GetValue("UseGesture", 0) = 1
+        Regs.Close()
+        If NeedInit Then
+            DocsPanels.Enabled = False
+            MenuBa.Enabled = False
+            ExtraCMD.Enabled = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Runs once the bar is shown in the drawing area, when Com.TP is set.
+    ''' </summary>
+    Private Sub DocumentsTabPanel_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        For Each FileType As String In New String() {".dwg", ".dwt", ".dws", ".dxf", "nullfile"}
+            Com.GetFileIcon(FileType)
+        Next
+        ExDuotabTheme()
+        IniThemeICO(My.Computer.Registry.CurrentUser.OpenSubKey(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll").GetValue("THEMEICO", "预设"), HasRecPen)
+        LoadCrashfiles()
+        LoadExtraButton()
+        SetOpenInNewProcess()
+        SetDrawCode()
+        MagicHookSub.ReinitMHList()
+        If UseHotKey Then SetHook()
+        BuffTipsClass.IniBuffTips()
+        If UDP.EggOn() Then
+            ' The work group settings LocalWorkSet saved take effect at this start.
+            With My.Computer.Registry.CurrentUser.OpenSubKey(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll")
+                UDP.UsePort = .GetValue("Port", UDP.UsePort)
+                UDP.LastID = .GetValue("InterfaceID", "")
+                UDP.WorkName = .GetValue("WorkName", UDP.WorkName)
+                UDP.notShowMsgTip = CBool(.GetValue("notShowMsgTip", False))
+                .Close()
+            End With
+            LocalMsg.Visible = True
+            ToolStripSeparator6.Visible = True
+            UDP.StartUDPServer()
+        End If
+        CheckUp()
+        If NeedInit Then
+            Dim Ini As New IniApp
+            Ini.Show(Com.PureN)
+        End If
+    End Sub
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
@@ -176,15 +269,15 @@ Partial Public Class DocumentsTabPanel
         If ShowDataChange Then
             Dim stri As String
             stri = My.Computer.FileSystem.GetParentPath(s.Name)
-            If stri.Contains(":") Then
+            If stri.Contains(IO.Path.DirectorySeparatorChar) Then
                 ' Walk backwards to find the last tab whose drawing is in the same folder, and
-                ' insert after it so drawings from one folder stay together. Paths without a colon
-                ' have no drive, so they are never grouped and go to the end.
+                ' insert after it so drawings from one folder stay together. Names without a folder
+                ' are not on disk, so they are never grouped and go to the end.
                 For num As Integer = DocsPanels.Items.Count - 1 To 0 Step -1
                     Dim doc As Document = DirectCast(DocsPanels.Items(num).Tag.doc, Document)
                     Dim strr As String
                     strr = My.Computer.FileSystem.GetParentPath(doc.Name)
-                    If strr.Contains(":") AndAlso strr = stri Then
+                    If strr.Contains(IO.Path.DirectorySeparatorChar) AndAlso strr = stri Then
                         DocsPanels.Items.Insert(num + 1, CType(c, ToolStripItem))
                         ' Jump past the fallback Add below so the tab is not added twice.
                         GoTo sad
@@ -258,8 +351,8 @@ sad:
                     ' The tag is replaced to pick up the DWG version the save may have changed,
                     ' keeping the existing thumbnail.
                     b.Tag = New DocumentAndThum(b.Tag.Doc, b.Tag.thum, GetDwgVersion(b.Tag.doc))
-                    ' Backups are made only for drawings with a drive path.
-                    If d.Name.Contains(":") Then
+                    ' Backups are made only for drawings with a path on disk.
+                    If d.Name.Contains(IO.Path.DirectorySeparatorChar) Then
 
                         If SaveBak Then SaveABak(d.Name)
                     End If

@@ -81,7 +81,7 @@ Public Class DuoTab
         Com.ASHStyle = AutoSweeperClass.GetASStyle
         ' Files are swept next to the active drawing before the tabs appear; element 1 lists files
         ' that could not be handled and is shown first, element 0 lists handled files.
-        Dim msgg As String() = AutoSweeperClass.FindFileAndTryDel(System.IO.Directory.GetParent(Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Name).FullName, Com.ASFiles)
+        Dim msgg As String() = AutoSweeperClass.FindFileAndTryDel(Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Name, Com.ASFiles)
         If msgg(1) <> "" Then MsgBox(msgg(1) + "这些文件无法自动处理，请手动处理这些文件后点""确定""继续打开文件," & vbLf & "若无法处理，建议你从任务管理其强制关闭cad进程，避免中毒", MsgBoxStyle.Information, "AutoSweeper警告")
         If msgg(0) <> "" Then MsgBox(msgg(0) + "这些文件被自动处理", MsgBoxStyle.Information, "AutoSweeper确认")
         ' Registry key names ignore case, so "Duotab" here opens the same key as "DuoTab" above.

@@ -192,7 +192,7 @@ Public Class GestureClass
                 Return IntPtr.Zero
             End If
         End If
-        If Com.TP.UseGesture = False Then
+        If UseGesture = False Then
             Return CallWindowProc(OldWndProc(hWnd), hWnd, msg, wParam, lParam)
         End If
 

@@ -12,7 +12,14 @@ Namespace Autodesk.AutoCAD.Host
         Public Sub Main(ByVal args As String())
             System.Windows.Forms.Application.EnableVisualStyles()
             Start(args)
-            System.Windows.Forms.Application.Run(Session.Main)
+            ' An exception that leaves the message loop (a plug-in's timer) is reported and the host goes on.
+            Do
+                Try
+                    System.Windows.Forms.Application.Run(Session.Main)
+                Catch ex As Exception
+                    Session.ReportError(ex)
+                End Try
+            Loop Until Session.Main.IsDisposed
         End Sub
 
         ''' <summary>Opens the main window with its drawings and plug-in; the caller runs the message loop.</summary>

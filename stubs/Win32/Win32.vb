@@ -59,7 +59,7 @@ Namespace Stubs.Win32
         Private ReadOnly Procs As New Dictionary(Of IntPtr, IntPtr)
         ''' <summary>The value GetWindowLong gives for a window's own processing, one per window.</summary>
         Private ReadOnly DefaultTokens As New Dictionary(Of IntPtr, IntPtr)
-        Private ReadOnly Hooks As New List(Of KeyValuePair(Of Integer, HookProc))
+        Private ReadOnly Hooks As New List(Of KeyValuePair(Of Integer, IntPtr))
         Private NextHook As Integer = 1
         Private ReadOnly ClipListeners As New List(Of IntPtr)
         Private ReadOnly ClipViewers As New List(Of IntPtr)
@@ -94,6 +94,14 @@ Namespace Stubs.Win32
             Installed = shimPath
         End Sub
 
+        ''' <summary>
+        ''' Calls a function pointer. Mono hands back the caller's own delegate for a pointer made
+        ''' from one, so it is called by its own type.
+        ''' </summary>
+        Private Function CallPointer(ByVal f As IntPtr, ByVal type As Type, ByVal ParamArray args As Object()) As Object
+            Return Marshal.GetDelegateForFunctionPointer(f, type).DynamicInvoke(args)
+        End Function
+
         Private Function Win(ByVal h As IntPtr) As Control
             If h = IntPtr.Zero Then Return Nothing
             Dim c As Control = Control.FromHandle(h)
@@ -103,29 +111,37 @@ Namespace Stubs.Win32
 
         ' ---- windows ----
 
+        ''' <summary>Top-level forms given a parent with SetParent, and that parent.</summary>
+        Private ReadOnly VirtualParents As New Dictionary(Of IntPtr, IntPtr)
+
         Private Function GetParent(ByVal h As IntPtr) As IntPtr
             Dim c As Control = Win(h)
             If c Is Nothing Then Return IntPtr.Zero
+            If VirtualParents.ContainsKey(h) Then Return VirtualParents(h)
             If c.Parent IsNot Nothing Then Return c.Parent.Handle
             Dim f As Form = TryCast(c, Form)
             If f IsNot Nothing AndAlso f.Owner IsNot Nothing Then Return f.Owner.Handle
             Return IntPtr.Zero
         End Function
 
-        ''' <summary>A top-level form given a parent becomes its child window, as in Windows.</summary>
+        ''' <summary>
+        ''' A top-level form given a parent stays a window of its own, owned by the parent's form
+        ''' and placed in the parent's client coordinates (SetWindowPos), as a child window is:
+        ''' making it a toolkit child would create its window anew.
+        ''' </summary>
         Private Function SetParent(ByVal child As IntPtr, ByVal parent As IntPtr) As IntPtr
             Dim c As Control = Win(child), p As Control = Win(parent)
             If c Is Nothing Then Return IntPtr.Zero
             Dim old As IntPtr = GetParent(child)
             Dim f As Form = TryCast(c, Form)
-            If f IsNot Nothing AndAlso p IsNot Nothing Then
-                Dim pos As Point = p.PointToClient(f.Location)
-                f.Owner = Nothing
-                f.TopLevel = False
-                f.Location = pos
-                p.Controls.Add(f)
-                f.Show()
-                f.BringToFront()
+            If f IsNot Nothing AndAlso f.TopLevel Then
+                VirtualParents.Remove(child)
+                If p IsNot Nothing Then
+                    ' As in Windows, the window keeps its coordinates, now counted in the parent.
+                    VirtualParents(child) = parent
+                    f.Owner = p.FindForm()
+                    f.Location = p.PointToScreen(f.Location + New Size(p.Padding.Left, p.Padding.Top))
+                End If
             ElseIf p IsNot Nothing Then
                 p.Controls.Add(c)
             End If
@@ -172,7 +188,14 @@ Namespace Stubs.Win32
         Private Function SetWindowPos(ByVal h As IntPtr, ByVal after As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal flags As Integer) As Integer
             Dim c As Control = Win(h)
             If c Is Nothing Then Return 0
-            If (flags And SWP_NOMOVE) = 0 Then c.Location = New Point(x, y)
+            If (flags And SWP_NOMOVE) = 0 Then
+                If VirtualParents.ContainsKey(h) Then
+                    Dim p As Control = Win(VirtualParents(h))
+                    c.Location = p.PointToScreen(New Point(x, y) + New Size(p.Padding.Left, p.Padding.Top))
+                Else
+                    c.Location = New Point(x, y)
+                End If
+            End If
             If (flags And SWP_NOSIZE) = 0 Then c.Size = New Size(cx, cy)
             If (flags And SWP_SHOWWINDOW) <> 0 Then c.Visible = True
             If (flags And SWP_HIDEWINDOW) <> 0 Then c.Visible = False
@@ -231,7 +254,7 @@ Namespace Stubs.Win32
         Private Function EnumChildWindows(ByVal h As IntPtr, ByVal cb As IntPtr, ByVal lParam As Integer) As Integer
             Dim c As Control = Win(h)
             If c Is Nothing Then Return 0
-            Dim f As EnumProc = Marshal.GetDelegateForFunctionPointer(cb, GetType(EnumProc))
+
             Dim all As New List(Of Control)
             Dim walk As Action(Of Control) = Nothing
             walk = Sub(p As Control)
@@ -241,7 +264,7 @@ Namespace Stubs.Win32
                    End Sub
             walk(c)
             For Each ch As Control In all
-                If f(ch.Handle, lParam) = 0 Then Exit For
+                If Not CBool(CallPointer(cb, GetType(EnumProc), ch.Handle, lParam)) Then Exit For
             Next
             Return 1
         End Function
@@ -276,8 +299,7 @@ Namespace Stubs.Win32
                 If kv.Value = prev Then Return DefaultProcess(h, msg, wParam, lParam)
             Next
             If prev = IntPtr.Zero Then Return DefaultProcess(h, msg, wParam, lParam)
-            Dim p As WndProc = Marshal.GetDelegateForFunctionPointer(prev, GetType(WndProc))
-            Return p(h, msg, wParam, lParam)
+            Return CallPointer(prev, GetType(WndProc), h, msg, wParam, lParam)
         End Function
 
         Private Function DefaultProcess(ByVal h As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
@@ -301,8 +323,7 @@ Namespace Stubs.Win32
         ''' </summary>
         Public Function Dispatch(ByRef m As Message) As Boolean
             If Not Procs.ContainsKey(m.HWnd) Then Return False
-            Dim p As WndProc = Marshal.GetDelegateForFunctionPointer(Procs(m.HWnd), GetType(WndProc))
-            m.Result = p(m.HWnd, m.Msg, m.WParam, m.LParam)
+            m.Result = CallPointer(Procs(m.HWnd), GetType(WndProc), m.HWnd, m.Msg, m.WParam, m.LParam)
             Return True
         End Function
 
@@ -398,14 +419,14 @@ Namespace Stubs.Win32
             If id <> 2 Then Return 0
             Dim h As Integer = NextHook
             NextHook += 1
-            Hooks.Insert(0, New KeyValuePair(Of Integer, HookProc)(h, Marshal.GetDelegateForFunctionPointer(proc, GetType(HookProc))))
+            Hooks.Insert(0, New KeyValuePair(Of Integer, IntPtr)(h, proc))
             Return h
         End Function
 
         Private Function CallNextHookEx(ByVal hook As Integer, ByVal code As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
             Dim i As Integer = Hooks.FindIndex(Function(kv) kv.Key = hook)
             If i < 0 OrElse i + 1 >= Hooks.Count Then Return 0
-            Return Hooks(i + 1).Value(code, wParam, lParam)
+            Return CallPointer(Hooks(i + 1).Value, GetType(HookProc), code, wParam, lParam)
         End Function
 
         Private Function UnhookWindowsHookEx(ByVal hook As Integer) As Integer
@@ -423,7 +444,7 @@ Namespace Stubs.Win32
         ''' </summary>
         Public Function KeyboardEvent(ByVal vk As Integer, ByVal lParam As Integer) As Boolean
             If Hooks.Count = 0 Then Return False
-            Return Hooks(0).Value(0, vk, lParam) <> 0
+            Return CInt(CallPointer(Hooks(0).Value, GetType(HookProc), 0, vk, lParam)) <> 0
         End Function
 
         ' ---- clipboard ----

@@ -139,6 +139,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             Dim doc As New Document(full, False)
             Start(doc)
             doc.Database.ReadDwgFile(full)
+            doc.Modified = False
             Return Finish(doc)
         End Function
         ''' <summary>A new drawing from a template (a name alone is looked for in the host's Template folder).</summary>
@@ -148,6 +149,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             Dim doc As New Document(Session.NextDrawingName(), True)
             Start(doc)
             If IO.File.Exists(tpl) Then doc.Database.ReadDwgFile(tpl)
+            doc.Modified = False
             Return Finish(doc)
         End Function
         Private Sub Start(ByVal doc As Document)
@@ -166,7 +168,9 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             Docs.Remove(doc)
             Session.Main.RemoveWindow(doc)
             If doc Is _active Then _active = Nothing
-            RaiseEvent DocumentDestroyed(Me, New DocumentDestroyedEventArgs(doc.Name))
+            Dim name As String = doc.Name
+            doc.Closed = True
+            RaiseEvent DocumentDestroyed(Me, New DocumentDestroyedEventArgs(name))
             If _active Is Nothing AndAlso Docs.Count > 0 Then MdiActiveDocument = Docs(Math.Min(index, Docs.Count - 1))
         End Sub
     End Class
@@ -195,12 +199,13 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             _window = New Autodesk.AutoCAD.Windows.Window(View)
             AddHandler _db.ObjectModified, Sub(s, e) Modified = True
         End Sub
-        ''' <summary>The full path once saved, "DrawingN.dwg" before.</summary>
+        ''' <summary>The full path once saved, "DrawingN.dwg" before; "" once the drawing is closed.</summary>
         Public ReadOnly Property Name() As String
             Get
-                Return _name
+                Return If(Closed, "", _name)
             End Get
         End Property
+        Friend Closed As Boolean
         Public ReadOnly Property Database() As Database
             Get
                 Return _db

@@ -153,6 +153,13 @@ Namespace Autodesk.AutoCAD.Host
             End Get
         End Property
 
+        ''' <summary>True while a command runs.</summary>
+        Public ReadOnly Property IsRunning() As Boolean
+            Get
+                Return Busy
+            End Get
+        End Property
+
         Public ReadOnly Property IsWaiting() As Boolean
             Get
                 Return Waiting
@@ -242,7 +249,7 @@ Namespace Autodesk.AutoCAD.Host
         ''' <summary>An exception of the plug-in is written on the command line, as AutoCAD reports it.</summary>
         Public Sub ReportError(ByVal ex As Exception)
             If TypeOf ex Is TargetInvocationException AndAlso ex.InnerException IsNot Nothing Then ex = ex.InnerException
-            If Main IsNot Nothing Then Main.CommandLine.Write(vbLf & "异常: " & ex.GetType().FullName & ": " & ex.Message & vbLf & ex.StackTrace & vbLf)
+            If Main IsNot Nothing Then Main.CommandLine.Write(vbLf & "异常: " & ex.ToString() & vbLf)
             Console.Error.WriteLine(ex.ToString())
         End Sub
 

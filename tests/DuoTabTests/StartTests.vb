@@ -1,0 +1,54 @@
+Imports AutoCAD_DuoTab
+Imports Microsoft.Win32
+
+''' <summary>D1 load and D2 tabs that follow the drawings.</summary>
+<Collection("Host")>
+Public Class StartTests
+    Private Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
+
+    Private Shared Function Tabs() As String()
+        Return HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().Select(Function(t) t.Text).ToArray())
+    End Function
+
+    <Fact>
+    Public Sub LoadDocksTheBarWithOneTabPerDrawing()
+        HostFixture.Idle()
+        Dim pane As Boolean = HostFixture.Ui(Function() Enumerable.Range(0, AcadApp.StatusBar.Panes.Count).Any(Function(i) AcadApp.StatusBar.Panes(i).Text = "DuoTab"))
+        Assert.True(pane)
+        Dim barTop As Integer = HostFixture.Ui(Function() Com.PureN.Top)
+        Dim areaTop As Integer = HostFixture.Ui(Function() Session.Main.DrawingArea.PointToScreen(Point.Empty).Y)
+        Assert.Equal(areaTop, barTop)
+        Assert.Contains("first.dwg", Tabs())
+        Assert.Contains("second.dwg", Tabs())
+        ' Ining wrote the defaults that the next start reads back.
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
+            Assert.Equal(1, k.GetValue("SHOWTHUM"))
+            Assert.NotNull(k.GetValue("BACKCLR"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TabsFollowNewEditSaveAndClose()
+        HostFixture.Type("NEW")
+        Dim name As String = HostFixture.Ui(Function() Path.GetFileName(AcadApp.DocumentManager.MdiActiveDocument.Name))
+        Assert.Contains(name, Tabs())
+        HostFixture.Type("LINE 0,0 10,10 ")
+        Assert.Contains(name & "*", Tabs())
+        Dim saved As String = Path.Combine(HostFixture.Folder, "saved.dwg")
+        HostFixture.Ui(Sub() Session.SetSystemVariable("FILEDIA", 0))
+        HostFixture.Type("QSAVE")
+        HostFixture.Type(saved)
+        Assert.Contains("saved.dwg", Tabs())
+        Assert.StartsWith("AC1024", File.ReadAllText(saved))
+        HostFixture.Type("CLOSE")
+        Assert.DoesNotContain("saved.dwg", Tabs())
+        Assert.Equal(saved, HostFixture.Ui(Function() Com.TP.ClosedFile.Last()))
+        ' A drawing opened from disk is held in CrashDeal while it is open.
+        HostFixture.Type("OPEN")
+        HostFixture.Type(saved)
+        Assert.Contains("saved.dwg", Tabs())
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key & "\CrashDeal")
+            Assert.Contains(saved, k.GetValueNames())
+        End Using
+    End Sub
+End Class
