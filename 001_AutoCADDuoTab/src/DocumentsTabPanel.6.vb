@@ -479,7 +479,7 @@ Partial Public Class DocumentsTabPanel
             Dim edit As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
             ' Minutes are padded to two digits. Any failure, such as having no active document, is
             ' swallowed.
-            edit.WriteMessage(vbLf + Msg.SenderName + "(" + UDP.Ip.ToString + ")" + "[" & Now.Hour & ":" + Format(Now.Minute, "00") + "]:" + Msg.Msg + vbLf)
+            edit.WriteMessage(vbLf + Msg.SenderName + "(" + Msg.SenderIp.ToString + ")" + "[" & Now.Hour & ":" + Format(Now.Minute, "00") + "]:" + Msg.Msg + vbLf)
         Catch ex As Exception
 
         End Try

@@ -14,6 +14,10 @@ Imports System.Net.NetworkInformation
 ''' and no field text may contain '|'.
 ''' </summary>
 Public Class MessageClass
+    ''' <summary>
+    ''' The address a received message came from; it is not sent.
+    ''' </summary>
+    Friend SenderIp As IPAddress
     Private Msg1 As String
     Friend Property Msg() As String
         Get
@@ -221,6 +225,7 @@ Friend Module UDP
         Else
             msg.SenderName = "▼ " & msg.SenderName
         End If
+        msg.SenderIp = IPa
         TP.ShowLocalMsg(msg)
     End Sub
     Private Sub RespondArrival(ByVal msg As MessageClass, ByVal senderIp As IPAddress)

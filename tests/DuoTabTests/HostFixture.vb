@@ -21,6 +21,10 @@ Public Class HostFixture
         Dim first As String = Drawing("first.dwg", "AC1024", "Line|0|1|Continuous|0,0,0|50,50,0", "Circle|0|3|Continuous|20,10,0|8")
         Dim second As String = Drawing("second.dwg", "AC1018", "Line|0|2|Continuous|-20,0,0|20,0,0")
         Dim plugin As String = Path.Combine(Path.GetDirectoryName(GetType(DuoTab).Assembly.Location), "AutoCAD DuoTab.dll")
+        ' The shell stand-ins (stubs/bin) as the start command puts them on PATH, logging here.
+        Dim stubsBin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(plugin), "..", "..", "..", "..", "..", "stubs", "bin"))
+        Environment.SetEnvironmentVariable("PATH", stubsBin & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("SHELL_STUB_LOG", ShellLog)
         Dim started As New ManualResetEvent(False)
         UiThread = New Thread(Sub()
                                   Program.Start(New String() {plugin, first, second})
@@ -46,6 +50,35 @@ Public Class HostFixture
         Dim fileName As String = Path.Combine(Folder, name)
         File.WriteAllText(fileName, version & vbLf & String.Join(vbLf, entities) & vbLf)
         Return fileName
+    End Function
+
+    ''' <summary>What the shell stand-ins were asked to show or open.</summary>
+    Public Shared ReadOnly ShellLog As String = Path.Combine(Folder, "shell.log")
+
+    ''' <summary>Starts code on the host's thread without waiting: for code that shows a modal dialog.</summary>
+    Public Shared Sub UiAsync(ByVal a As Action)
+        Session.Main.BeginInvoke(a)
+    End Sub
+
+    ''' <summary>Waits for an open form that satisfies the condition and returns it.</summary>
+    Public Shared Function WaitForm(ByVal condition As Func(Of Form, Boolean), Optional ByVal timeout As Integer = 5000) As Form
+        Dim found As Form = Nothing
+        WaitUntil(Function()
+                      found = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso condition(f))
+                      Return found IsNot Nothing
+                  End Function, timeout)
+        Return found
+    End Function
+
+    ''' <summary>Waits for a message box (MsgBox), answers it and returns its text.</summary>
+    Public Shared Function AnswerMessageBox(Optional ByVal result As DialogResult = DialogResult.OK) As String
+        Dim box As Form = WaitForm(Function(f) f.GetType().Name = "MessageBoxForm")
+        Return Ui(Function()
+                      Dim text As String = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+                      box.DialogResult = result
+                      box.Close()
+                      Return text
+                  End Function)
     End Function
 
     ''' <summary>Runs code on the host's thread, after the messages waiting there.</summary>
