@@ -10,7 +10,8 @@ Imports AutoCAD_DuoTab
 Public Class HostFixture
     Implements IDisposable
 
-    Public Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "duotab-tests")
+    ''' <summary>The drawings and files the tests make, in the test host's own home.</summary>
+    Public Shared ReadOnly Folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "files")
     Private ReadOnly UiThread As Thread
 
     Public Sub New()
