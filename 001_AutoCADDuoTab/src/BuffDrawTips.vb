@@ -10,6 +10,15 @@ Public Class BuffDrawTips
         Me.UseFading = True
     End Sub
 
+    ''' <summary>
+    ''' Windows' RemoveAll also takes down a tip shown with Show; Mono's only forgets the texts, so
+    ''' the tip is hidden here first.
+    ''' </summary>
+    Public Shadows Sub RemoveAll()
+        Hide(Com.TP)
+        MyBase.RemoveAll()
+    End Sub
+
     Private Sub BuffDrawTips_Draw(sender As Object, e As System.Windows.Forms.DrawToolTipEventArgs) Handles Me.Draw
         ' ShowBitmap is built in the Popup handler, which runs before Draw.
         e.Graphics.DrawImage(ShowBitmap, 0, 0, ShowBitmap.Width, ShowBitmap.Height)

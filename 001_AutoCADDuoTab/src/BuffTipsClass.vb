@@ -157,7 +157,45 @@ Partial Public Class BuffTipsClass
 
     Public Shared Sens As Integer = 20
 
+    ''' <summary>
+    ''' Reads back what BuffTipsForm writes on closing. While the dialog is open its list is the one
+    ''' being edited, so nothing is read until it has closed.
+    ''' </summary>
     Public Shared Sub LoadBuffTips()
+        If BuffTipsF IsNot Nothing Then Exit Sub
+        Dim regKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\BuffTips")
+        ' Before the dialog has first been opened there is no key, and the defaults stay.
+        If regKey Is Nothing Then Exit Sub
+        Try
+            Show = regKey.GetValue("show", False)
+            Show3 = regKey.GetValue("show3", True)
+            Show3_2 = regKey.GetValue("show3_2", False)
+            TimeOut = regKey.GetValue("TimeOut", 500)
+            Sens = regKey.GetValue("sens", 20)
+        Catch ex As Exception
+        End Try
+        Timers.Interval = TimeOut
+        BuffTips.Clear()
+        For Each ty As String In regKey.GetSubKeyNames()
+            Try
+                ' A subkey whose name is no entity type of AutoCAD is skipped.
+                Dim new_twp As New TypeWithPropeties(Type.GetType(AssemblyQualifiedName.Replace("{0}", ty), True, True))
+                Dim reG As Microsoft.Win32.RegistryKey = regKey.OpenSubKey(ty)
+                new_twp.Title = reG.GetValue("", new_twp.Title)
+                For Each ts As String In reG.GetValueNames()
+                    Try
+                        ' "title|property"; the default value (the title) has no "|" and is skipped.
+                        Dim s() As String = reG.GetValue(ts).ToString().Split("|")
+                        new_twp.ShowProperties.Add(New ShowPros(s(0), s(1), ProType.NetType))
+                    Catch ex As Exception
+                    End Try
+                Next
+                reG.Close()
+                BuffTips.Add(new_twp)
+            Catch ex As Exception
+            End Try
+        Next
+        regKey.Close()
     End Sub
 
     Public Shared Timers As New Windows.Forms.Timer
