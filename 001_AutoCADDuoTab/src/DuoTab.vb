@@ -270,6 +270,8 @@ Public Class DuoTab
             Global.AutoCAD_DuoTab.UDP.UDPSet.CeButton3.Visible = False
             Global.AutoCAD_DuoTab.UDP.UDPSet.ShowDialog()
         Else
+            ' Messages go to the address in SendTo, the broadcast address unless it is set.
+            Dim SendTo As System.Net.IPAddress = System.Net.IPAddress.Parse(My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll").GetValue("SendTo", System.Net.IPAddress.Broadcast.ToString))
             Dim ed As Editor = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
             Dim pr2 As PromptResult
             Dim pso As New PromptStringOptions("发送内容 或 指令")
@@ -280,7 +282,7 @@ Public Class DuoTab
                 ' "@LIST" is sent with the Online flag as a broadcast request, and the replies
                 ' arrive separately.
                 If msg = "@LIST" Then
-                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(System.Net.IPAddress.Broadcast, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr2.StringResult, MessageClass.MsgFlags.Online, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).CovertToString) Then
+                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(SendTo, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr2.StringResult, MessageClass.MsgFlags.Online, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).CovertToString) Then
                         ed.WriteMessage("等待在线信息反馈√" & vbLf)
                     Else
                         ed.WriteMessage("指令没有发送成功×" & vbLf)
@@ -288,7 +290,7 @@ Public Class DuoTab
                 Else
                     ' "|" is replaced with a space, so ordinary messages never contain that
                     ' character.
-                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(System.Net.IPAddress.Broadcast, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr2.StringResult.Replace("|", " "), MessageClass.MsgFlags.Message, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).CovertToString) Then
+                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(SendTo, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr2.StringResult.Replace("|", " "), MessageClass.MsgFlags.Message, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).CovertToString) Then
                         ed.WriteMessage("√" & vbLf)
                     Else
                         ed.WriteMessage("×" & vbLf)

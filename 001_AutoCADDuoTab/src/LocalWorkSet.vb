@@ -70,9 +70,10 @@ Public Class LocalWorkSet
 					For Each a As Net.NetworkInformation.UnicastIPAddressInformation In addresses
 						If a.Address.AddressFamily = Net.Sockets.AddressFamily.InterNetwork Then
 							IP = a.Address
-							IPs.Add(IP)
 						End If
 					Next
+					' One address a card, so the list keeps the cards' order.
+					IPs.Add(IP)
 
 					Mac.Items.Add(Name + "（" + Description + "）")
 				Case Else
@@ -128,7 +129,8 @@ Public Class LocalWorkSet
 		' The Online broadcast goes out only the first time the user tab is opened in this dialog
 		' instance.
 		If ShowOne AndAlso CeTabControl1.SelectedIndex = 1 Then
-			UDP.Send(New Net.IPEndPoint(Net.IPAddress.Broadcast, UDP.UsePort),
+			' Sent to the address in SendTo, the broadcast address unless it is set.
+			UDP.Send(New Net.IPEndPoint(Net.IPAddress.Parse(My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey + "\Applications\" + "AutoCAD Duotab.dll").GetValue("SendTo", Net.IPAddress.Broadcast.ToString)), UDP.UsePort),
 					 New MessageClass("L", MessageClass.MsgFlags.Online, _
 									  UDP.WorkName, Nothing, "", "", "").CovertToString)
 			ShowOne = False
@@ -149,7 +151,9 @@ Public Class LocalWorkSet
 			Dim item As ListViewItem
 			Dim parts() As String = .Split("|")
 			item = CeListView1.Items.Add((CeListView1.Items.Count + 1))
-			subItems = New ListViewItem.ListViewSubItemCollection(item)
+			' The item's own collection: Mono's New ListViewSubItemCollection(item) starts an empty one
+			' of its own, where Windows' wraps the item's.
+			subItems = item.SubItems
 			items(0) = New ListViewItem.ListViewSubItem     '为相同集合中的不同项添加所有项所需 
 			items(1) = New ListViewItem.ListViewSubItem
 			items(0).Text = parts(0)                          '创建项数组 

@@ -135,7 +135,7 @@ Friend Module UDP
         ' the exception from Close is swallowed.
         Try
             Udpsever.Close()
-        Catch ex As Exception
+        Catch ex As System.Exception
 
         End Try
         Try
@@ -172,7 +172,7 @@ Friend Module UDP
                     MsgBox(er.Message, MsgBoxStyle.Exclamation, "工作组通信服务 " & er.ErrorCode)
             End Select
             Return False
-        Catch ex As Exception
+        Catch ex As System.Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "工作组通信服务")
             Return False
         End Try
@@ -200,7 +200,7 @@ Friend Module UDP
             ' as the reply address. If it throws, as when the socket is closed, the callback
             ' returns without re-arming, and that ends the receive loop.
             receiveBytes = c.EndReceive(ar, e)
-        Catch ex As Exception
+        Catch ex As System.Exception
             Return
         End Try
         ' Both ends must use the same code page, because Send encodes with gb2312 as well.
@@ -250,7 +250,7 @@ Friend Module UDP
             ' Fewer than seven fields or a non-numeric flag throws, and the empty fallback
             ' below is returned instead.
             Return New MessageClass(_msg(0), CType(_msg(1), MessageClass.MsgFlags), _msg(2), _msg(3), _msg(4), _msg(5), _msg(6))
-        Catch ex As Exception
+        Catch ex As System.Exception
             Return New MessageClass("", MessageClass.MsgFlags.Message, "", "", "", "", "")
         End Try
     End Function
@@ -301,7 +301,7 @@ Friend Module UDP
                 Udpsever.Send(sendBytes, sendBytes.Length, RemotePoint)
                 Return True
             End If
-        Catch ex As Exception
+        Catch ex As System.Exception
         End Try
         Return False
     End Function
