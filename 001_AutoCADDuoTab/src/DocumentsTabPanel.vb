@@ -140,6 +140,7 @@ Partial Public Class DocumentsTabPanel
             UDP.StartUDPServer()
         End If
         CheckUp()
+        PluginClass.LoadPluginMenu()
         If NeedInit Then
             Dim Ini As New IniApp
             Ini.Show(Com.PureN)

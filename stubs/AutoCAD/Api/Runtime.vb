@@ -1,5 +1,5 @@
 ' Stand-in for AutoCAD's .NET API, namespace Autodesk.AutoCAD.Runtime: the plug-in entry
-' interface, the command attribute and AutoCAD's exception type.
+' interface, the command attribute, AutoCAD's exception type and the loader NETLOAD uses.
 Namespace Autodesk.AutoCAD.Runtime
 
     Public Interface IExtensionApplication
@@ -27,6 +27,13 @@ Namespace Autodesk.AutoCAD.Runtime
         Public Sub New(ByVal globalName As String, ByVal flags As CommandFlags)
             Me.GlobalName = globalName
             Me.Flags = flags
+        End Sub
+    End Class
+
+    Public NotInheritable Class ExtensionLoader
+        ''' <summary>Loads a .NET assembly into AutoCAD as NETLOAD does.</summary>
+        Public Shared Sub Load(ByVal fileName As String)
+            Autodesk.AutoCAD.Host.Session.LoadPlugin(fileName)
         End Sub
     End Class
 
