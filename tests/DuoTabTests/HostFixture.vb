@@ -18,6 +18,8 @@ Public Class HostFixture
         Dim home As String = Environment.GetEnvironmentVariable("HOME")
         If home.StartsWith("/tmp/") AndAlso Directory.Exists(Path.Combine(home, ".mono")) Then Directory.Delete(Path.Combine(home, ".mono"), True)
         If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
+        ' The update check at the bar's start asks this machine (no server there), not the vendor's site.
+        Microsoft.Win32.Registry.CurrentUser.CreateSubKey(Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll").SetValue("UpdateUrl", "http://127.0.0.1:9/")
         Directory.CreateDirectory(Folder)
         Dim first As String = Drawing("first.dwg", "AC1024", "Line|0|1|Continuous|0,0,0|50,50,0", "Circle|0|3|Continuous|20,10,0|8")
         Dim second As String = Drawing("second.dwg", "AC1018", "Line|0|2|Continuous|-20,0,0|20,0,0")
