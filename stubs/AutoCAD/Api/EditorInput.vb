@@ -1,6 +1,7 @@
 ' Stand-in for AutoCAD's .NET API, namespace Autodesk.AutoCAD.EditorInput: the editor of a
-' drawing. Its prompts are answered on the host's command line (points as x,y; entities by
-' picking in the drawing or by handle), and PointMonitor fires as the cursor moves over a view.
+' drawing. Its prompts are answered on the host's command line (points as x,y; entities, and
+' selections one object at a time until Enter, by picking in the drawing or by handle), and
+' PointMonitor fires as the cursor moves over a view.
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Host
@@ -53,6 +54,10 @@ Namespace Autodesk.AutoCAD.EditorInput
         Public Sub AddAllowedClass(ByVal type As Type, ByVal exactMatch As Boolean)
             Allowed.Add(type)
         End Sub
+    End Class
+
+    Public Class PromptSelectionOptions
+        Public Property MessageForAdding As String = ""
     End Class
 
     Public Class PromptResult
@@ -202,6 +207,26 @@ Namespace Autodesk.AutoCAD.EditorInput
                     Return New PromptEntityResult(PromptStatus.OK, ent.ObjectId, pt)
                 End If
             Loop
+        End Function
+
+        ''' <summary>Objects picked one by one (a click on one, its handle or a point on it) until Enter.</summary>
+        Public Function GetSelection(ByVal options As PromptSelectionOptions) As PromptSelectionResult
+            Dim ids As New List(Of ObjectId)
+            Do
+                Dim s As String = Session.ReadInput(If(options.MessageForAdding = "", "选择对象:", options.MessageForAdding), InputKind.Entity)
+                If s Is Nothing Then Return New PromptSelectionResult(PromptStatus.Cancel, Nothing)
+                If s = "" Then Exit Do
+                Dim pt As Point3d
+                Dim ent As Entity = Session.FindEntity(_doc, s, pt)
+                If ent Is Nothing Then
+                    WriteMessage("未找到对象。" & vbLf)
+                ElseIf Not ids.Contains(ent.ObjectId) Then
+                    ids.Add(ent.ObjectId)
+                End If
+                WriteMessage("找到 " & ids.Count & " 个" & vbLf)
+            Loop
+            If ids.Count = 0 Then Return New PromptSelectionResult(PromptStatus.Error, Nothing)
+            Return New PromptSelectionResult(PromptStatus.OK, New SelectionSet(ids.ToArray()))
         End Function
 
         ''' <summary>Selects the entities lying wholly inside the window from p1 to p2.</summary>

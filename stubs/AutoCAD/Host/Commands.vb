@@ -1,7 +1,8 @@
 ' Stand-in host for AutoCAD (acad.exe): its built-in commands. QSAVE, SAVE, SAVEAS, CLOSE, NEW,
 ' QNEW, OPEN, LINE, ZOOM, COPYCLIP, PASTECLIP, SCRIPT, NETLOAD and QUIT work on the host's plain
 ' text drawings. Lisp is not interpreted: (load "<file>") is reported and (command "SCRIPT"
-' "<file>") runs the script.
+' "<file>") runs the script. -PLOT stands in for AutoCAD's plot with its plot device: each plot is
+' written as a record to the Plot folder of the user's home.
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
@@ -15,6 +16,7 @@ Namespace Autodesk.AutoCAD.Host
     Public Module Commands
         Private ReadOnly Table As New Dictionary(Of String, Action)(StringComparer.OrdinalIgnoreCase) From { _
             {"QSAVE", AddressOf QSave}, {"SAVE", AddressOf SaveAsCmd}, {"SAVEAS", AddressOf SaveAsCmd}, _
+            {"-PLOT", AddressOf PlotCmd}, _
             {"CLOSE", AddressOf CloseCmd}, {"NEW", AddressOf NewCmd}, {"QNEW", AddressOf NewCmd}, {"OPEN", AddressOf OpenCmd}, _
             {"LINE", AddressOf LineCmd}, {"ZOOM", AddressOf ZoomCmd}, {"COPYCLIP", AddressOf CopyClip}, {"PASTECLIP", AddressOf PasteClip}, _
             {"SCRIPT", AddressOf ScriptCmd}, {"NETLOAD", AddressOf NetLoad}, {"QUIT", AddressOf QuitCmd}, {"EXIT", AddressOf QuitCmd}}
@@ -155,6 +157,62 @@ Namespace Autodesk.AutoCAD.Host
                     End If
             End Select
             d.View.View.Invalidate()
+        End Sub
+
+        ''' <summary>The stand-in plot device and the paper sizes it has.</summary>
+        Public Const PlotDevice As String = "DWG To PDF.pc3"
+        Private ReadOnly PlotPapers As String() = {"ISO_A4_(210.00_x_297.00_MM)", "ISO_A3_(420.00_x_297.00_MM)", _
+            "ISO_A2_(594.00_x_420.00_MM)", "ISO_A1_(841.00_x_594.00_MM)", "ISO_A0_(841.00_x_1189.00_MM)"}
+        Private PlotCount As Integer
+
+        ''' <summary>An answer among the options (case ignored; any when none are given), Enter for the default.</summary>
+        Private Function AskOption(ByVal prompt As String, ByVal def As String, ByVal ParamArray options As String()) As String
+            Do
+                Dim s As String = Ask(prompt, InputKind.Word)
+                If s = "" Then s = def
+                If options.Length = 0 Then Return s
+                Dim i As Integer = Array.FindIndex(options, Function(o) String.Equals(o, s, StringComparison.OrdinalIgnoreCase))
+                If i >= 0 Then Return options(i)
+                Session.Main.CommandLine.Write("无效的选项: " & s & vbLf)
+            Loop
+        End Function
+
+        ''' <summary>
+        ''' -PLOT with the detailed configuration, asked in AutoCAD's order (model space, window area
+        ''' only). The device writes each plot as "&lt;sequence&gt;-&lt;drawing&gt;.plt" in ~/Plot: one
+        ''' "key: value" a line (drawing, layout, device, paper, ..., window corners, sequence).
+        ''' </summary>
+        Private Sub PlotCmd()
+            Dim d As Document = Doc
+            If AskOption("是否需要详细打印配置? [是(Y)/否(N)] <否>:", "N", "Y", "N") = "N" Then
+                Session.Main.CommandLine.Write("此打印设备只接受详细打印配置。" & vbLf)
+                Throw New CancelCommand
+            End If
+            Dim rec As New List(Of String) From {"drawing: " & d.Name}
+            rec.Add("layout: " & AskOption("输入布局名或 [?] <" & d.CurrentLayout & ">:", d.CurrentLayout, AcadDocument.LayoutNames))
+            rec.Add("device: " & AskOption("输入输出设备的名称或 [?] <" & PlotDevice & ">:", PlotDevice, PlotDevice))
+            rec.Add("paper: " & AskOption("输入图纸尺寸或 [?] <" & PlotPapers(0) & ">:", PlotPapers(0), PlotPapers))
+            rec.Add("units: " & AskOption("输入图纸单位 [英寸(I)/毫米(M)] <M>:", "M", "I", "M"))
+            rec.Add("orientation: " & AskOption("输入图形方向 [纵向(P)/横向(L)] <L>:", "L", "P", "L"))
+            rec.Add("upside down: " & AskOption("是否上下颠倒打印? [是(Y)/否(N)] <N>:", "N", "Y", "N"))
+            AskOption("输入打印区域 [窗口(W)] <W>:", "W", "W")
+            rec.Add("window: " & DrawingFile.P(AskPoint("输入窗口的左下角:")) & " " & DrawingFile.P(AskPoint("输入窗口的右上角:")))
+            rec.Add("scale: " & AskOption("输入打印比例 (打印的 毫米=图形单位) 或 [布满(F)] <F>:", "F"))
+            rec.Add("offset: " & AskOption("输入打印偏移 (x,y) 或 [居中打印(C)] <C>:", "C"))
+            rec.Add("plot styles: " & AskOption("是否按样式打印? [是(Y)/否(N)] <Y>:", "Y", "Y", "N"))
+            rec.Add("style table: " & AskOption("输入打印样式表名称或 [?] (输入 . 表示无) <.>:", "."))
+            rec.Add("lineweights: " & AskOption("是否打印线宽? [是(Y)/否(N)] <Y>:", "Y", "Y", "N"))
+            rec.Add("shade: " & AskOption("输入着色打印设置 [按显示(A)/线框(W)/消隐(H)/视觉样式(V)/渲染(R)] <A>:", "A", "A", "W", "H", "V", "R"))
+            AskOption("是否打印到文件 [是(Y)/否(N)] <N>:", "N", "Y", "N")
+            AskOption("是否保存对页面设置的修改 [是(Y)/否(N)]? <N>", "N", "Y", "N")
+            If AskOption("是否继续打印? [是(Y)/否(N)] <Y>:", "Y", "Y", "N") = "N" Then Throw New CancelCommand
+            PlotCount += 1
+            rec.Add("sequence: " & PlotCount)
+            Dim folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Plot")
+            IO.Directory.CreateDirectory(folder)
+            Dim file As String = IO.Path.Combine(folder, PlotCount.ToString("0000") & "-" & IO.Path.GetFileName(d.Name) & ".plt")
+            IO.File.WriteAllText(file, String.Join(vbLf, rec.ToArray()) & vbLf)
+            Session.Main.CommandLine.Write("打印已写入 " & file & vbLf)
         End Sub
 
         ''' <summary>Picks objects one by one (click or handle) until Enter.</summary>
