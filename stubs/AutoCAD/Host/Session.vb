@@ -201,6 +201,11 @@ Namespace Autodesk.AutoCAD.Host
             Busy = True
             Try
                 Do While Queue.Count > 0 AndAlso Not Quitting
+                    ' Text a command has read to its end is dropped, so the next text's drawing is the target.
+                    If Queue.First.Value.Value = "" Then
+                        Queue.RemoveFirst()
+                        Continue Do
+                    End If
                     Dim target As Document = Queue.First.Value.Key
                     Dim token As String = TakeQueued(InputKind.Word)
                     If token Is Nothing Then Exit Do
