@@ -82,7 +82,7 @@ Namespace Stubs.Win32
                 New FnI_IPII(AddressOf SetWindowsHookEx), New FnI_IIII(AddressOf CallNextHookEx), New FnI_I(AddressOf UnhookWindowsHookEx), _
                 New FnI_P(AddressOf AddClipboardFormatListener), New FnI_P(AddressOf RemoveClipboardFormatListener), _
                 New FnP_I(AddressOf SetClipboardViewer), New FnI_PP(AddressOf ChangeClipboardChain), _
-                New FnP_P(AddressOf GetDC), New FnI_I(AddressOf GetWindowDC), New FnI_PP(AddressOf ReleaseDC), New FnI_P(AddressOf DestroyIcon), _
+                New FnP_P(AddressOf GetDC), New FnP_I(AddressOf GetWindowDC), New FnI_PP(AddressOf ReleaseDC), New FnI_P(AddressOf DestroyIcon), _
                 New FnI_PI(AddressOf KillTimer), New FnI_P(AddressOf UpdateWindow), New FnI_PPI(AddressOf InvalidateRect), _
                 New FnI_III(AddressOf SetClassLong), New FnI_II(AddressOf GetClassLong), _
                 New FnP_PPI(AddressOf ExtractIcon), New FnP_PIIPI(AddressOf ExtractIconEx), New FnI(AddressOf GetCurrentThreadId), _
@@ -370,9 +370,10 @@ Namespace Stubs.Win32
             Return dc
         End Function
 
-        ''' <summary>A device context does not fit the Integer the code declares: answers 0.</summary>
-        Private Function GetWindowDC(ByVal h As Integer) As Integer
-            Return 0
+        ''' <summary>The window's DC; shim.c copies it below 2 GB to fit the Integer the code declares.</summary>
+        Private Function GetWindowDC(ByVal h As Integer) As IntPtr
+            If Win(New IntPtr(h)) Is Nothing Then Return IntPtr.Zero
+            Return GetDC(New IntPtr(h))
         End Function
 
         Private Function ReleaseDC(ByVal h As IntPtr, ByVal dc As IntPtr) As Integer

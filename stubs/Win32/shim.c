@@ -3,6 +3,8 @@
  * function pointers (Win32.vb does the work over Windows Forms). The plug-in's dllmap file
  * ("AutoCAD DuoTab.dll.config") maps the DLL names to this library. */
 #include <stdint.h>
+#include <string.h>
+#include <sys/mman.h>
 
 typedef struct { int left, top, right, bottom; } RECT;
 typedef struct { int x, y; } POINT;
@@ -39,8 +41,34 @@ int RemoveClipboardFormatListener(void *h) { return F(18, int, void *)(h); }
 void *SetClipboardViewer(int h) { return F(19, void *, int)(h); }
 int ChangeClipboardChain(void *remove, void *next) { return F(20, int, void *, void *)(remove, next); }
 void *GetDC(void *h) { return F(21, void *, void *)(h); }
-int GetWindowDC(int h) { return F(22, int, int)(h); }
-int ReleaseDC(void *h, void *dc) { return F(23, int, void *, void *)(h, dc); }
+/* An Integer device context: the window's DC (libgdiplus's graphics object, which
+ * Graphics.FromHdc reads) copied into a page mapped below 2 GB, so that it fits the Integer;
+ * ReleaseDC frees the copy and releases the DC. */
+static struct { void *low, *dc; } low_dcs[16];
+int GetWindowDC(int h) {
+    void *dc = F(22, void *, int)(h);
+    if (!dc) return 0;
+    for (int i = 0; i < 16; i++) {
+        if (low_dcs[i].low) continue;
+        void *p = mmap(0, 4096, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
+        if (p == MAP_FAILED) break;
+        memcpy(p, dc, 512);
+        low_dcs[i].low = p; low_dcs[i].dc = dc;
+        return (int)(intptr_t)p;
+    }
+    F(23, int, void *, void *)(0, dc);
+    return 0;
+}
+int ReleaseDC(void *h, void *dc) {
+    for (int i = 0; i < 16; i++) {
+        if (!low_dcs[i].low || (uint32_t)(uintptr_t)low_dcs[i].low != (uint32_t)(uintptr_t)dc) continue;
+        munmap(low_dcs[i].low, 4096);
+        low_dcs[i].low = 0;
+        dc = low_dcs[i].dc;
+        break;
+    }
+    return F(23, int, void *, void *)(h, dc);
+}
 int DestroyIcon(void *h) { return F(24, int, void *)(h); }
 int KillTimer(void *h, int id) { return F(25, int, void *, int)(h, id); }
 int UpdateWindow(void *h) { return F(26, int, void *)(h); }
