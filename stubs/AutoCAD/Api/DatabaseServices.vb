@@ -479,7 +479,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.CurrentLayout
             End Get
             Set(ByVal value As String)
-                Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.CurrentLayout = value
+                ' The layout is named in any case ("model"); the drawing shows the new one at once.
+                Dim i As Integer = Array.FindIndex(Autodesk.AutoCAD.Host.AcadDocument.LayoutNames, Function(n) String.Equals(n, value, StringComparison.OrdinalIgnoreCase))
+                If i < 0 Then Throw New Autodesk.AutoCAD.Runtime.Exception("eKeyNotFound")
+                Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument
+                doc.CurrentLayout = Autodesk.AutoCAD.Host.AcadDocument.LayoutNames(i)
+                doc.View.View.Invalidate()
             End Set
         End Property
     End Class

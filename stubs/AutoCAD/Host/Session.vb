@@ -226,6 +226,17 @@ Namespace Autodesk.AutoCAD.Host
             Dim globalName As String = name.TrimStart("_"c, "."c).ToUpperInvariant()
             Dim builtin As Action = Commands.Find(globalName)
             Dim plugin As Boolean = PluginCommands.ContainsKey(globalName)
+            If builtin Is Nothing AndAlso Not plugin AndAlso Sysvars.ContainsKey(globalName) Then
+                ' A system variable's name prompts for its new value; Enter keeps it.
+                Dim v As String = ReadInput("输入 " & globalName & " 的新值 <" & CStr(Sysvars(globalName)) & ">:", InputKind.Word)
+                Dim n As Short
+                If v <> "" AndAlso Short.TryParse(v, n) Then
+                    Sysvars(globalName) = n
+                ElseIf v <> "" Then
+                    Main.CommandLine.Write("需要整数。" & vbLf)
+                End If
+                Return
+            End If
             If builtin Is Nothing AndAlso Not plugin Then
                 Main.CommandLine.Write("未知命令""" & globalName & """。" & vbLf)
                 Return
