@@ -125,9 +125,9 @@ Public Class MagicHookWin
                 Next
                 Extdata = Extdata.Substring(0, Extdata.Length - 1)
                 item(1).Text = Extdata
-                ' Building a subitem collection on temp and calling AddRange attaches the kind and
-                ' args columns to that row.
-                Dim sitem As New ListViewItem.ListViewSubItemCollection(temp)
+                ' AddRange on the row's subitem collection attaches the kind and args columns to that
+                ' row.
+                Dim sitem As ListViewItem.ListViewSubItemCollection = temp.SubItems
                 sitem.AddRange(item)
 
             Next
@@ -247,7 +247,7 @@ Public Class MagicHookWin
                 theItem(1).Text = ""
             End If
             
-            Dim scollection As New ListViewItem.ListViewSubItemCollection(MG)
+            Dim scollection As ListViewItem.ListViewSubItemCollection = MG.SubItems
             scollection.AddRange(theItem)
 
         ElseIf Commit.Tag = "edit" Then
@@ -618,7 +618,7 @@ Public Class MagicHookWin
                     Next
                     Extdata = Extdata.Substring(0, Extdata.Length - 1)
                     item(1).Text = Extdata
-                    Dim sitem As New ListViewItem.ListViewSubItemCollection(temp)
+                    Dim sitem As ListViewItem.ListViewSubItemCollection = temp.SubItems
                     sitem.AddRange(item)
                     count += 1
 
