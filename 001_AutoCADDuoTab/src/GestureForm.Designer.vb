@@ -24,7 +24,7 @@ Partial Class GestureForm
     Private Sub InitializeComponent()
         Me.UseGestureBox = New AutoCAD_DuoTab.CeCheckBox()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.GesturePanel = New System.Windows.Forms.FlowLayoutPanel()
+        Me.GesturePanel = New System.Windows.Forms.Panel()
         Me.CeButton1 = New AutoCAD_DuoTab.CeButton()
         Me.SuspendLayout()
         '
@@ -92,6 +92,6 @@ Partial Class GestureForm
     End Sub
     Friend WithEvents UseGestureBox As AutoCAD_DuoTab.CeCheckBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents GesturePanel As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents GesturePanel As System.Windows.Forms.Panel
     Friend WithEvents CeButton1 As AutoCAD_DuoTab.CeButton
 End Class

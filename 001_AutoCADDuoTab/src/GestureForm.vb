@@ -23,13 +23,15 @@ Public Class GestureForm
             New Object() {My.Resources.Gesture_rightdown, "右下：下一个布局"}, _
             New Object() {My.Resources.Gesture_rightup, "右上：打开(OPEN)"}, _
             New Object() {My.Resources.Gesture_leftrightleft, "左右左 / 左下左：保存(QSAVE)"}}
-        For Each G As Object() In Gestures
+        ' Two gestures a row, each its picture and its action.
+        For i As Integer = 0 To Gestures.Length - 1
+            Dim G As Object() = Gestures(i)
             Dim Pic As New PictureBox
-            Pic.Size = New Size(48, 48)
+            Pic.Bounds = New Rectangle(4 + (i Mod 2) * 245, 4 + (i \ 2) * 52, 48, 48)
             Pic.Image = G(0)
             Dim Lab As New Label
             Lab.AutoSize = False
-            Lab.Size = New Size(180, 48)
+            Lab.Bounds = New Rectangle(56 + (i Mod 2) * 245, 4 + (i \ 2) * 52, 185, 48)
             Lab.TextAlign = ContentAlignment.MiddleLeft
             Lab.Text = G(1)
             GesturePanel.Controls.Add(Pic)
