@@ -18,6 +18,11 @@ Namespace Autodesk.AutoCAD.Host
                 If profile <> "" Then k.CreateSubKey(profile).Close()
                 If profile = "" Then profile = CStr(k.GetValue("", Profiles(0)))
                 k.SetValue("", profile)
+                ' CPROFILE is the name of the profile's key as the registry gives it back (Mono's
+                ' registry keeps key names in lower case).
+                For Each n As String In k.GetSubKeyNames()
+                    If String.Equals(n, profile, StringComparison.OrdinalIgnoreCase) Then profile = n
+                Next
             End Using
             Session.Profile = profile
             Try
