@@ -1,4 +1,5 @@
 Imports System.Threading
+Imports System.Runtime.InteropServices
 Imports AutoCAD_DuoTab
 
 ''' <summary>
@@ -114,6 +115,59 @@ Public Class HostFixture
     Public Shared Sub Idle()
         WaitUntil(Function() Not Session.HasQueued AndAlso (Not Session.IsRunning OrElse Session.IsWaiting))
         Ui(Sub() System.Windows.Forms.Application.DoEvents())
+    End Sub
+
+    ' ---- keys and mouse as the X server delivers them to the host (libX11's XSendEvent) ----
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal name As IntPtr) As IntPtr
+    Private Declare Function XDefaultRootWindow Lib "libX11.so.6" (ByVal d As IntPtr) As IntPtr
+    Private Declare Ansi Function XStringToKeysym Lib "libX11.so.6" (ByVal name As String) As IntPtr
+    Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal d As IntPtr, ByVal keysym As IntPtr) As Byte
+    Private Declare Function XSendEvent Lib "libX11.so.6" (ByVal d As IntPtr, ByVal w As IntPtr, ByVal propagate As Integer, ByVal mask As IntPtr, ByVal ev As IntPtr) As Integer
+    Private Declare Function XFlush Lib "libX11.so.6" (ByVal d As IntPtr) As Integer
+    Private Shared XDisplay As IntPtr
+
+    ''' <summary>Sends an X event (type, state, key code or button) at a point of a host window and waits until it is handled.</summary>
+    Private Shared Sub SendX(ByVal c As Control, ByVal type As Integer, ByVal at As Point, ByVal state As Integer, ByVal detail As Integer)
+        Dim h As IntPtr = Ui(Function() c.Handle)
+        Dim screen As Point = Ui(Function() c.PointToScreen(at))
+        Dim ev As IntPtr = Marshal.AllocHGlobal(192)
+        For i As Integer = 0 To 188 Step 4
+            Marshal.WriteInt32(ev, i, 0)
+        Next
+        Marshal.WriteInt32(ev, 0, type) : Marshal.WriteInt32(ev, 16, 1) : Marshal.WriteIntPtr(ev, 24, XDisplay)
+        Marshal.WriteIntPtr(ev, 32, h) : Marshal.WriteIntPtr(ev, 40, XDefaultRootWindow(XDisplay))
+        Marshal.WriteInt32(ev, 64, at.X) : Marshal.WriteInt32(ev, 68, at.Y) : Marshal.WriteInt32(ev, 72, screen.X) : Marshal.WriteInt32(ev, 76, screen.Y)
+        Marshal.WriteInt32(ev, 80, state) : Marshal.WriteInt32(ev, 84, detail) : Marshal.WriteInt32(ev, 88, 1)
+        XSendEvent(XDisplay, h, 0, IntPtr.Zero, ev)
+        XFlush(XDisplay)
+        Marshal.FreeHGlobal(ev)
+        Thread.Sleep(30)
+        Idle()
+    End Sub
+
+    ''' <summary>Presses keys (X key names, e.g. "Control_L", "q") together in a host window, then lets them go.</summary>
+    Public Shared Sub PressKeys(ByVal c As Control, ByVal ParamArray names As String())
+        If XDisplay = IntPtr.Zero Then XDisplay = XOpenDisplay(IntPtr.Zero)
+        Dim masks As New Dictionary(Of String, Integer) From {{"Shift_L", 1}, {"Control_L", 4}, {"Alt_L", 8}}
+        Dim state As Integer = 0
+        For Each n As String In names
+            SendX(c, 2, Point.Empty, state, XKeysymToKeycode(XDisplay, XStringToKeysym(n)))
+            If masks.ContainsKey(n) Then state = state Or masks(n)
+        Next
+        For i As Integer = names.Length - 1 To 0 Step -1
+            SendX(c, 3, Point.Empty, state, XKeysymToKeycode(XDisplay, XStringToKeysym(names(i))))
+            If masks.ContainsKey(names(i)) Then state = state And Not masks(names(i))
+        Next
+    End Sub
+
+    ''' <summary>Drags with the right button through points of a host window (its client coordinates).</summary>
+    Public Shared Sub RightDrag(ByVal c As Control, ByVal ParamArray points As Point())
+        If XDisplay = IntPtr.Zero Then XDisplay = XOpenDisplay(IntPtr.Zero)
+        SendX(c, 4, points(0), 0, 3)
+        For i As Integer = 1 To points.Length - 1
+            SendX(c, 6, points(i), &H400, 0)
+        Next
+        SendX(c, 5, points(points.Length - 1), &H400, 3)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
