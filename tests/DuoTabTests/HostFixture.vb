@@ -124,6 +124,7 @@ Public Class HostFixture
     Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal d As IntPtr, ByVal keysym As IntPtr) As Byte
     Private Declare Function XSendEvent Lib "libX11.so.6" (ByVal d As IntPtr, ByVal w As IntPtr, ByVal propagate As Integer, ByVal mask As IntPtr, ByVal ev As IntPtr) As Integer
     Private Declare Function XFlush Lib "libX11.so.6" (ByVal d As IntPtr) As Integer
+    Private Declare Function XWarpPointer Lib "libX11.so.6" (ByVal d As IntPtr, ByVal src As IntPtr, ByVal dest As IntPtr, ByVal sx As Integer, ByVal sy As Integer, ByVal sw As Integer, ByVal sh As Integer, ByVal x As Integer, ByVal y As Integer) As Integer
     Private Shared XDisplay As IntPtr
 
     ''' <summary>Sends an X event (type, state, key code or button) at a point of a host window and waits until it is handled.</summary>
@@ -136,6 +137,8 @@ Public Class HostFixture
         Next
         Marshal.WriteInt32(ev, 0, type) : Marshal.WriteInt32(ev, 16, 1) : Marshal.WriteIntPtr(ev, 24, XDisplay)
         Marshal.WriteIntPtr(ev, 32, h) : Marshal.WriteIntPtr(ev, 40, XDefaultRootWindow(XDisplay))
+        ' The time tells presses apart: two presses at one time are a double click.
+        Marshal.WriteInt64(ev, 56, Environment.TickCount And &H7FFFFFFF)
         Marshal.WriteInt32(ev, 64, at.X) : Marshal.WriteInt32(ev, 68, at.Y) : Marshal.WriteInt32(ev, 72, screen.X) : Marshal.WriteInt32(ev, 76, screen.Y)
         Marshal.WriteInt32(ev, 80, state) : Marshal.WriteInt32(ev, 84, detail) : Marshal.WriteInt32(ev, 88, 1)
         XSendEvent(XDisplay, h, 0, IntPtr.Zero, ev)
@@ -160,12 +163,19 @@ Public Class HostFixture
         Next
     End Sub
 
-    ''' <summary>Drags with the right button through points of a host window (its client coordinates).</summary>
+    ''' <summary>
+    ''' Drags with the right button through points of a host window (its client coordinates): the
+    ''' pointer itself moves, so Control.MousePosition follows.
+    ''' </summary>
     Public Shared Sub RightDrag(ByVal c As Control, ByVal ParamArray points As Point())
         If XDisplay = IntPtr.Zero Then XDisplay = XOpenDisplay(IntPtr.Zero)
-        SendX(c, 4, points(0), 0, 3)
-        For i As Integer = 1 To points.Length - 1
-            SendX(c, 6, points(i), &H400, 0)
+        For i As Integer = 0 To points.Length - 1
+            Dim screen As Point = Ui(Function() c.PointToScreen(points(i)))
+            XWarpPointer(XDisplay, IntPtr.Zero, XDefaultRootWindow(XDisplay), 0, 0, 0, 0, screen.X, screen.Y)
+            XFlush(XDisplay)
+            Thread.Sleep(30)
+            Idle()
+            If i = 0 Then SendX(c, 4, points(0), 0, 3)
         Next
         SendX(c, 5, points(points.Length - 1), &H400, 3)
     End Sub
