@@ -1,0 +1,127 @@
+Imports AutoCAD_DuoTab
+Imports Microsoft.Win32
+
+''' <summary>D21 settings dialog, D28 AutoSweeper and D29 uninstall at quit.</summary>
+<Collection("Host")>
+Public Class SettingsTests
+    Private Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
+
+    ''' <summary>Opens the settings dialog, changes it and presses 确定.</summary>
+    Private Shared Sub Settings(ByVal change As Action(Of AboutTab))
+        HostFixture.UiAsync(Sub() Call New AboutTab().ShowDialog())
+        Dim f As AboutTab = HostFixture.WaitForm(Function(x) TypeOf x Is AboutTab)
+        HostFixture.Ui(Sub()
+                           change(f)
+                           f.OKButton.PerformClick()
+                       End Sub)
+        HostFixture.Idle()
+    End Sub
+
+    Private Shared Function Value(ByVal name As String) As Object
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
+            Return k.GetValue(name)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub SettingsAreSavedAndShowOnTheBar()
+        Dim tabs As Func(Of String()) = Function() HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().Select(Function(t) t.Text).ToArray())
+        Settings(Sub(f)
+                     f.HideExtBox.Checked = True
+                     f.WhiteBox.Checked = True
+                     f.BottomRadio.Checked = True
+                     f.ThemeList.SelectedItem = "DuoTab 经典"
+                 End Sub)
+        Try
+            Assert.Contains("first", tabs())
+            Assert.True(HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().All(Function(t) t.ForeColor = Color.White)))
+            Assert.Equal({1, 1, 1, "DuoTab 经典"}, New Object() {Value("HideExtension"), Value("WHITE"), Value("BASESTLoc"), Value("THEMEICO")})
+            ' The location is read at the next start: the bar stays on top.
+            Assert.Equal(0, HostFixture.Ui(Function() CInt(Com.IsBaseLoc)))
+            ' The dialog shows the saved settings again.
+            HostFixture.UiAsync(Sub() Call New AboutTab().ShowDialog())
+            Dim f2 As AboutTab = HostFixture.WaitForm(Function(x) TypeOf x Is AboutTab)
+            Assert.True(HostFixture.Ui(Function() f2.HideExtBox.Checked AndAlso f2.BottomRadio.Checked AndAlso CStr(f2.ThemeList.SelectedItem) = "DuoTab 经典"))
+            HostFixture.Ui(Sub() f2.CancelButton1.PerformClick())
+        Finally
+            Settings(Sub(f)
+                         f.HideExtBox.Checked = False
+                         f.WhiteBox.Checked = False
+                         f.TopRadio.Checked = True
+                         f.ThemeList.SelectedItem = "预设"
+                     End Sub)
+        End Try
+        Assert.Contains("first.dwg", tabs())
+    End Sub
+
+    <Fact>
+    Public Sub AutoSweeperHandlesTheFilesNextToADrawingBeingOpened()
+        Dim folder As String = Path.Combine(HostFixture.Folder, "sweep")
+        Directory.CreateDirectory(folder)
+        Dim drawing As String = Path.Combine(folder, "plan.dwg")
+        File.WriteAllText(drawing, "AC1024" & vbLf)
+        File.WriteAllText(Path.Combine(folder, "plan.bak"), "")
+        File.WriteAllText(Path.Combine(folder, "other.bak"), "")
+        File.WriteAllText(Path.Combine(folder, "x.tmp"), "")
+        Settings(Sub(f)
+                     f.ASBox.Text = "@me.bak;*.tmp"
+                     f.ASRenameRadio.Checked = True
+                 End Sub)
+        Try
+            Assert.Equal({"@me.bak;*.tmp", 2}, New Object() {Value("AutoSweeper"), Value("AutoSweeperHandle")})
+            HostFixture.Type("FILEDIA 0")
+            HostFixture.UiAsync(Sub() AcadApp.DocumentManager.Open(drawing, False))
+            Dim msg As String = HostFixture.AnswerMessageBox()
+            Assert.Contains("plan.bak", msg)
+            Assert.Contains("x.tmp", msg)
+            HostFixture.WaitUntil(Function() AcadApp.DocumentManager.MdiActiveDocument.Name = drawing)
+            ' Renamed with the time and "!" appended; a .bak of another drawing stays.
+            Assert.False(File.Exists(Path.Combine(folder, "plan.bak")))
+            Assert.Single(Directory.GetFiles(folder, "plan.bak.*.!"))
+            Assert.True(File.Exists(Path.Combine(folder, "other.bak")))
+            HostFixture.UiAsync(Sub() AcadApp.DocumentManager.MdiActiveDocument.CloseAndDiscard())
+            HostFixture.Idle()
+            ' Deleting: the renamed files do not match the patterns again.
+            Settings(Sub(f) f.ASClearRadio.Checked = True)
+            File.WriteAllText(Path.Combine(folder, "y.tmp"), "")
+            HostFixture.UiAsync(Sub() AcadApp.DocumentManager.Open(drawing, False))
+            Assert.Equal("y.tmp  这些文件被自动处理", HostFixture.AnswerMessageBox())
+            HostFixture.WaitUntil(Function() AcadApp.DocumentManager.MdiActiveDocument.Name = drawing)
+            Assert.False(File.Exists(Path.Combine(folder, "y.tmp")))
+            HostFixture.UiAsync(Sub() AcadApp.DocumentManager.MdiActiveDocument.CloseAndDiscard())
+            HostFixture.Idle()
+        Finally
+            Settings(Sub(f) f.ASBox.Text = "")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UninstallKeepingTheSettingsBlanksOnlyTheLoaderAtQuit()
+        Dim loader As Object = Value("LOADER")
+        HostFixture.UiAsync(Sub() Call New AboutTab().ShowDialog())
+        Dim f As AboutTab = HostFixture.WaitForm(Function(x) TypeOf x Is AboutTab)
+        HostFixture.Ui(Sub()
+                           f.AboutTabControl.SelectedIndex = 1
+                           f.HoldInisBox.Checked = True
+                       End Sub)
+        HostFixture.UiAsync(Sub() f.UninstallButton.PerformClick())
+        HostFixture.AnswerMessageBox(DialogResult.Yes)
+        HostFixture.WaitUntil(Function() Com.Unistalled)
+        HostFixture.AnswerMessageBox()
+        HostFixture.Ui(Sub() f.CancelButton1.PerformClick())
+        Try
+            Assert.True(Com.Unistalled AndAlso Com.HoldInis)
+            ' As the host raises QuitWillStart on QUIT.
+            HostFixture.Ui(Sub() Call New DuoTab().AppQuit(Nothing, EventArgs.Empty))
+            Assert.Equal("", Value("LOADER"))
+            Assert.Equal(1, Value("SHOWTHUM"))
+        Finally
+            Com.Unistalled = False
+            Com.HoldInis = False
+            Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
+                k.SetValue("LOADER", loader)
+            End Using
+            HostFixture.Ui(Sub() If Com.UseHotKey Then Com.SetHook())
+        End Try
+    End Sub
+End Class
