@@ -366,6 +366,9 @@ Namespace Stubs.Win32
         Private Function GetDC(ByVal h As IntPtr) As IntPtr
             Dim g As Graphics = Graphics.FromHwnd(h)
             Dim dc As IntPtr = g.GetHdc()
+            ' A DC never released (held for the program's life) ends with the program, as in
+            ' Windows: its finalizer would fail on the DC still out.
+            GC.SuppressFinalize(g)
             DCs(dc) = g
             Return dc
         End Function

@@ -170,7 +170,12 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             If doc Is _active Then _active = Nothing
             Dim name As String = doc.Name
             doc.Closed = True
-            RaiseEvent DocumentDestroyed(Me, New DocumentDestroyedEventArgs(name))
+            ' A handler that throws is reported and the drawing is gone all the same, as in AutoCAD.
+            Try
+                RaiseEvent DocumentDestroyed(Me, New DocumentDestroyedEventArgs(name))
+            Catch ex As Exception
+                Session.ReportError(ex)
+            End Try
             If _active Is Nothing AndAlso Docs.Count > 0 Then MdiActiveDocument = Docs(Math.Min(index, Docs.Count - 1))
         End Sub
     End Class
