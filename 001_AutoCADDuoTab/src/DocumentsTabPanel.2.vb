@@ -99,7 +99,7 @@ Partial Public Class DocumentsTabPanel
                         Dim sc As New Specialized.StringCollection
                         sc.Add(sender.tag.doc.name)
 
-                        DropFile.SetFileDropList(sc)
+                        DropFile.SetData(DataFormats.FileDrop, New String() {sc(0)})
                         DragTbn = CType(sender, ToolstripButtonWithCloseButton)
                         Me.DoDragDrop(DropFile, DragDropEffects.Copy)
                     End If

@@ -229,6 +229,7 @@ Partial Public Class DocumentsTabPanel
         DocsPanels.Refresh()
         If DragTbn Is Nothing Then
             e.Effect = DragDropEffects.None
+            Return
         End If
 
         If TypeOf sender Is ToolstripButtonWithCloseButton Then
@@ -282,7 +283,7 @@ Partial Public Class DocumentsTabPanel
             Dim ToIndex As Integer = DocsPanels.Items.IndexOf(sender)
             If dropFiles.Length = 1 And dropFiles(0) = DragTbn.Tag.doc.name Then
 
-                If ToIndex <> FromIndex OrElse ToIndex <> FromIndex + 1 Then
+                If ToIndex <> FromIndex AndAlso ToIndex <> FromIndex + 1 Then
                     Dim oneTbn As ToolstripButtonWithCloseButton
                     oneTbn = New ToolstripButtonWithCloseButton()
                     oneTbn = New ToolstripButtonWithCloseButton()
@@ -380,6 +381,7 @@ Partial Public Class DocumentsTabPanel
             AddHandler oneTbn.DragLeave, AddressOf Tbn_DragLeave
             AddHandler oneTbn.DragDrop, AddressOf Tbn_DragDrop
             AddHandler oneTbn.MouseMove, AddressOf Tbn_MouseMove
+            AddHandler oneTbn.TextChanged, AddressOf Tbn_TextChanged
             oneTbn.ForeColor = DragTbn.ForeColor
             oneTbn.Text = DragTbn.Text
             oneTbn.HText = DragTbn.HText
@@ -418,6 +420,7 @@ Partial Public Class DocumentsTabPanel
         DocsPanels.Refresh()
         If DragTbn Is Nothing Then
             e.Effect = DragDropEffects.None
+            Return
         End If
 
         If TypeOf sender Is ToolstripButtonWithCloseButton Then
@@ -541,12 +544,6 @@ Partial Public Class DocumentsTabPanel
         Dim n As Short = crashs.GetValueNames.Length
         If n = 0 Then
             Crashdeal.Enabled = False
-        ElseIf n = 1 Then
-            Dim nam As String() = crashs.GetValueNames
-            If Not nam(0).Contains(IO.Path.DirectorySeparatorChar) Then
-                Crashdeal.Enabled = False
-
-            End If
         Else
             Dim One As ToolStripItem
             Dim names As String() = crashs.GetValueNames

@@ -22,7 +22,7 @@ Partial Public Class DocumentsTabPanel
 
     Private HBitmap As Bitmap
 
-    Private dwgsNum As Integer
+    Private dwgsNum As Integer = -1
     Private HasLoaddwgs As Boolean
 
     Private DeltX As Integer
@@ -56,7 +56,7 @@ Partial Public Class DocumentsTabPanel
         If IsShowThum AndAlso Not CType(sender, ToolstripButtonWithCloseButton).ActiveDoc Then HBitmap = sender.Tag.thum
         ' The thumbnail tip sits 186 pixels above or 48 below the cursor, by the same rule as the
         ' path tip.
-        If IsShowThum AndAlso Not CType(sender, ToolstripButtonWithCloseButton).ActiveDoc Then ImgToolTips1.Show(" ", DocsPanels, Mp.X - DocsPanels.Left - Panel2.Left - Panel1.Left, IIf(Com.IsBase AndAlso Com.IsBaseLoc <> 0, Mp.Y - 186, Mp.Y + 48))
+        If IsShowThum AndAlso Not CType(sender, ToolstripButtonWithCloseButton).ActiveDoc AndAlso HBitmap IsNot Nothing Then ImgToolTips1.Show(" ", DocsPanels, Mp.X - DocsPanels.Left - Panel2.Left - Panel1.Left, IIf(Com.IsBase AndAlso Com.IsBaseLoc <> 0, Mp.Y - 186, Mp.Y + 48))
     End Sub
 
     Private Sub Tbn_MouseEnter(ByVal sender As Object, ByVal e As EventArgs)

@@ -69,6 +69,11 @@ Public Class FileBang
         End Get
         Set(ByVal Value As Integer)
             Index1 = Value
+            ' The row slides to its slot (rows 25 pixels apart) in five steps of Timer2.
+            Tolocation = New Point(0, Value * (Me.Height + 1))
+            DeltaY = (Tolocation.Y - Me.Top) / 5
+            YY = 0
+            Timer2.Start()
         End Set
     End Property
 

@@ -219,16 +219,15 @@ Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
 
             If LoadSaved = True Then
                 If Com.TP.HideExtension Then
-                    ' Cuts S to HText's length minus four; with S = HText = "plan.dwg" this gives
-                    ' "plan".
-                    Text = S.Substring(0, HText.Length - 4)
+                    ' Cuts the extension off S; with S = "plan.dwg" this gives "plan".
+                    Text = S.Substring(0, S.Length - 4)
                 Else
                     Text = S
                 End If
 
             Else
                 If Com.TP.HideExtension Then
-                    Text = S.Substring(0, HText.Length - 4) & "*"
+                    Text = S.Substring(0, S.Length - 4) & "*"
                 Else
                     Text = S & "*"
                 End If

@@ -62,7 +62,7 @@ Namespace Autodesk.AutoCAD.Host
 
         ''' <summary>A file name: a dialog when FILEDIA is 1 and nothing is queued, else the command line.</summary>
         Private Function AskFile(ByVal prompt As String, ByVal save As Boolean, ByVal suggested As String) As String
-            If CShort(Session.GetSystemVariable("FILEDIA")) = 1 AndAlso Not Session.HasQueued Then
+            If CShort(Session.GetSystemVariable("FILEDIA")) = 1 AndAlso Not Session.HasQueuedInput Then
                 Dim dlg As FileDialog = If(save, DirectCast(New SaveFileDialog(), FileDialog), New OpenFileDialog())
                 dlg.Filter = "图形 (*.dwg)|*.dwg|所有文件 (*.*)|*.*"
                 dlg.FileName = suggested

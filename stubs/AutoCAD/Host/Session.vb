@@ -85,13 +85,25 @@ Namespace Autodesk.AutoCAD.Host
             End If
         End Sub
 
-        ''' <summary>Reads the next token of queued text; Nothing when the queue is empty.</summary>
-        Private Function TakeQueued(ByVal kind As InputKind) As String
-            While Queue.Count > 0 AndAlso Queue.First.Value.Value = ""
-                Queue.RemoveFirst()
-            End While
-            If Queue.Count = 0 Then Return Nothing
-            Dim item As KeyValuePair(Of Document, String) = Queue.First.Value
+        ''' <summary>
+        ''' Reads the next token of queued text, with the drawing it was queued for: for a prompt only
+        ''' text of the active drawing, as each drawing has a queue of its own in AutoCAD. Nothing
+        ''' when there is none.
+        ''' </summary>
+        Private Function TakeQueued(ByVal kind As InputKind, Optional ByVal prompt As Boolean = False, Optional ByRef target As Document = Nothing) As String
+            Dim node As LinkedListNode(Of KeyValuePair(Of Document, String)) = Queue.First
+            Do While node IsNot Nothing
+                Dim nxt As LinkedListNode(Of KeyValuePair(Of Document, String)) = node.Next
+                If node.Value.Value = "" Then
+                    Queue.Remove(node)
+                ElseIf Not prompt OrElse ForActive(node.Value.Key) Then
+                    Exit Do
+                End If
+                node = nxt
+            Loop
+            If node Is Nothing Then Return Nothing
+            Dim item As KeyValuePair(Of Document, String) = node.Value
+            target = item.Key
             Dim s As String = item.Value
             Dim i As Integer = 0
             If s.StartsWith("(") AndAlso kind <> InputKind.Line Then
@@ -107,7 +119,7 @@ Namespace Autodesk.AutoCAD.Host
                     i += 1
                     If depth = 0 Then Exit Do
                 Loop
-                Queue.First.Value = New KeyValuePair(Of Document, String)(item.Key, s.Substring(i).TrimStart(" "c))
+                node.Value = New KeyValuePair(Of Document, String)(item.Key, s.Substring(i).TrimStart(" "c))
                 Return s.Substring(0, i)
             End If
             Do While i < s.Length
@@ -115,7 +127,7 @@ Namespace Autodesk.AutoCAD.Host
                 If c = vbLf OrElse c = vbCr OrElse (c = " "c AndAlso kind <> InputKind.Line) Then Exit Do
                 i += 1
             Loop
-            Queue.First.Value = New KeyValuePair(Of Document, String)(item.Key, If(i < s.Length, s.Substring(i + 1), ""))
+            node.Value = New KeyValuePair(Of Document, String)(item.Key, If(i < s.Length, s.Substring(i + 1), ""))
             Return s.Substring(0, i)
         End Function
 
@@ -124,14 +136,14 @@ Namespace Autodesk.AutoCAD.Host
         ''' line or picks in a drawing. Nothing when cancelled with Esc.
         ''' </summary>
         Public Function ReadInput(ByVal prompt As String, ByVal kind As InputKind) As String
-            Dim q As String = TakeQueued(kind)
+            Dim q As String = TakeQueued(kind, True)
             If q IsNot Nothing Then Return q
             Main.CommandLine.Prompt(prompt)
             WaitingKind = kind
             Waiting = True
             Do While Waiting AndAlso Not Quitting
                 If Queue.Count > 0 Then
-                    q = TakeQueued(kind)
+                    q = TakeQueued(kind, True)
                     If q IsNot Nothing Then
                         Waiting = False
                         Main.CommandLine.Prompt("")
@@ -146,12 +158,24 @@ Namespace Autodesk.AutoCAD.Host
             Return Answer
         End Function
 
-        ''' <summary>True when text is queued for the next prompt.</summary>
+        ''' <summary>True when text is queued.</summary>
         Public ReadOnly Property HasQueued() As Boolean
             Get
                 Return Queue.Any(Function(q) q.Value <> "")
             End Get
         End Property
+
+        ''' <summary>True when text is queued for the active drawing's prompts.</summary>
+        Public ReadOnly Property HasQueuedInput() As Boolean
+            Get
+                Return Queue.Any(Function(q) q.Value <> "" AndAlso ForActive(q.Key))
+            End Get
+        End Property
+
+        ''' <summary>Queued for the active drawing (or for none, or for one closed since).</summary>
+        Private Function ForActive(ByVal doc As Document) As Boolean
+            Return doc Is Nothing OrElse doc Is Application.DocumentManager.MdiActiveDocument OrElse Not Application.DocumentManager.Docs.Contains(doc)
+        End Function
 
         ''' <summary>True while a command runs.</summary>
         Public ReadOnly Property IsRunning() As Boolean
@@ -201,8 +225,8 @@ Namespace Autodesk.AutoCAD.Host
             Busy = True
             Try
                 Do While Queue.Count > 0 AndAlso Not Quitting
-                    Dim target As Document = Queue.First.Value.Key
-                    Dim token As String = TakeQueued(InputKind.Word)
+                    Dim target As Document = Nothing
+                    Dim token As String = TakeQueued(InputKind.Word, False, target)
                     If token Is Nothing Then Exit Do
                     If token.Trim() = "" Then Continue Do
                     If target IsNot Nothing AndAlso Application.DocumentManager.Docs.Contains(target) Then
@@ -272,6 +296,7 @@ Namespace Autodesk.AutoCAD.Host
                     End Try
                 End If
             Next
+            ToolStripRouting.Install()
         End Sub
 
         ''' <summary>QuitWillStart, then each drawing closed (asking when unsaved); the window closes when all are.</summary>
