@@ -87,6 +87,9 @@ Public Class FavGroup
     Private Sub FavGroup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim FvReg As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
         Dim KeyNames1() As String = FvReg.GetValueNames
+        ' The rows follow the value names (Stick000, Stick001...), which Mono's registry gives in no
+        ' order.
+        Array.Sort(KeyNames1)
         ' Nineteen rows of 25 pixels fill the 475-pixel view. With 24 entries, Panel2 becomes 600
         ' high.
         If KeyNames1.Length > 19 Then

@@ -10,6 +10,19 @@ Namespace Autodesk.AutoCAD.Host
     Public Module Program
         <STAThread()> _
         Public Sub Main(ByVal args As String())
+            ' Started as "<folder>\acad.exe", the way a plug-in starts AutoCAD from AcadLocation, Mono
+            ' finds the file but looks for the host's assemblies beside the folder: start again by
+            ' the path Mono loads from.
+            Dim self As String = Reflection.Assembly.GetEntryAssembly().Location
+            If self.Contains("\") Then
+                Diagnostics.Process.Start("mono", String.Join(" ", New String() {self.Replace("\", "/")}.Concat(args).Select(Function(a) ChrW(34) & a & ChrW(34))))
+                Return
+            End If
+            Run(args)
+        End Sub
+
+        <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> _
+        Private Sub Run(ByVal args As String())
             System.Windows.Forms.Application.EnableVisualStyles()
             Start(args)
             ' An exception that leaves the message loop (a plug-in's timer) is reported and the host goes on.

@@ -50,6 +50,16 @@ Namespace Stubs.Win32
         Private Function dlsym(ByVal handle As IntPtr, ByVal name As String) As IntPtr
         End Function
 
+        <DllImport("libc.so.6")> _
+        Private Function mmap(ByVal addr As IntPtr, ByVal length As IntPtr, ByVal prot As Integer, ByVal flags As Integer, ByVal fd As Integer, ByVal offset As IntPtr) As IntPtr
+        End Function
+        <DllImport("libc.so.6")> _
+        Private Function munmap(ByVal addr As IntPtr, ByVal length As IntPtr) As Integer
+        End Function
+        <DllImport("libc.so.6")> _
+        Private Function malloc_usable_size(ByVal p As IntPtr) As IntPtr
+        End Function
+
         Public Const GWL_WNDPROC As Integer = -4
         Public Const WM_CLIPBOARDUPDATE As Integer = &H31D
         Public Const WM_DRAWCLIPBOARD As Integer = &H308
@@ -64,6 +74,7 @@ Namespace Stubs.Win32
         Private ReadOnly ClipListeners As New List(Of IntPtr)
         Private ReadOnly ClipViewers As New List(Of IntPtr)
         Private ReadOnly DCs As New Dictionary(Of IntPtr, Graphics)
+        Private ReadOnly LowDCs As New Dictionary(Of Integer, IntPtr)
         Private ReadOnly Icons As New Dictionary(Of IntPtr, Bitmap)
         Private Installed As String
 
@@ -370,12 +381,36 @@ Namespace Stubs.Win32
             Return dc
         End Function
 
-        ''' <summary>A device context does not fit the Integer the code declares: answers 0.</summary>
+        ''' <summary>
+        ''' A device context the code keeps in an Integer (CeTextbox, ASTextbox). A device context is
+        ''' here the address of a GDI+ graphics object, beyond 32 bits: the window's graphics object
+        ''' is copied into the low 2 GB, where an Integer holds its address, and GDI+ draws on the
+        ''' window through the copy.
+        ''' </summary>
         Private Function GetWindowDC(ByVal h As Integer) As Integer
-            Return 0
+            Dim dc As IntPtr = GetDC(New IntPtr(h))
+            Dim n As Integer = CInt(malloc_usable_size(dc))
+            ' PROT_READ | PROT_WRITE; MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT.
+            Dim low As IntPtr = mmap(IntPtr.Zero, New IntPtr(n), 3, &H62, -1, IntPtr.Zero)
+            If low = New IntPtr(-1) Then
+                ReleaseDC(IntPtr.Zero, dc)
+                Return 0
+            End If
+            Dim bytes(n - 1) As Byte
+            Marshal.Copy(dc, bytes, 0, n)
+            Marshal.Copy(bytes, 0, low, n)
+            LowDCs(low.ToInt32()) = dc
+            Return low.ToInt32()
         End Function
 
+        ''' <summary>Releases a device context, also one an Integer holds (its upper half is then not the caller's).</summary>
         Private Function ReleaseDC(ByVal h As IntPtr, ByVal dc As IntPtr) As Integer
+            Dim low As Integer = CInt(dc.ToInt64() And &HFFFFFFFFL)
+            If Not DCs.ContainsKey(dc) AndAlso LowDCs.ContainsKey(low) Then
+                dc = LowDCs(low)
+                LowDCs.Remove(low)
+                munmap(New IntPtr(low), New IntPtr(CInt(malloc_usable_size(dc))))
+            End If
             If Not DCs.ContainsKey(dc) Then Return 0
             DCs(dc).ReleaseHdc(dc)
             DCs(dc).Dispose()
