@@ -50,8 +50,13 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Public Shared Function ShowModalDialog(ByVal form As Form) As DialogResult
             Return form.ShowDialog(Session.Main)
         End Function
+        ''' <summary>Quits once the commands already queued have run, as AutoCAD quits from its command loop.</summary>
         Public Shared Sub Quit()
-            Session.Quit()
+            If Session.HasQueued Then
+                Session.Enqueue(Nothing, "_QUIT ")
+            Else
+                Session.Quit()
+            End If
         End Sub
         Friend Shared Sub RaiseQuitWillStart()
             RaiseEvent QuitWillStart(Nothing, EventArgs.Empty)
