@@ -226,6 +226,7 @@ Partial Public Class DocumentsTabPanel
             ' save through Sats.
             AddHandler d.Database.ObjectModified, AddressOf Nots
             AddHandler d.CommandEnded, AddressOf Sats
+            AddHandler d.CommandWillStart, AddressOf StartCommand
             AddHandler d.Editor.PointMonitor, AddressOf BuffTipsClass.ed_PointMonitor
             GestureClass.AddGesture(d.Window.Handle)
         Next
@@ -297,6 +298,7 @@ sad:
         c.Checked = True
         AddHandler s.Database.ObjectModified, AddressOf Nots
         AddHandler s.CommandEnded, AddressOf Sats
+        AddHandler s.CommandWillStart, AddressOf StartCommand
         AddHandler s.Editor.PointMonitor, AddressOf BuffTipsClass.ed_PointMonitor
         ' The key is opened for writing. The value name is the drawing's full path and the data is
         ' "Opened", so one entry is kept per file. OpenSubKey returns Nothing if CrashDeal is

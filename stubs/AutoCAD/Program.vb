@@ -18,11 +18,16 @@ Namespace Autodesk.AutoCAD.Host
                 Diagnostics.Process.Start("mono", String.Join(" ", New String() {self.Replace("\", "/")}.Concat(args).Select(Function(a) ChrW(34) & a & ChrW(34))))
                 Return
             End If
-            Run(args)
+            ' AutoCAD's acad.exe is native, so a plug-in finds no entry assembly there (its
+            ' My.Application.Info is its own): the host runs in a domain of its own without one.
+            Dim domain As AppDomain = AppDomain.CreateDomain("acad", Nothing, AppDomain.CurrentDomain.SetupInformation)
+            domain.SetData("args", args)
+            domain.DoCallBack(AddressOf Run)
         End Sub
 
         <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> _
-        Private Sub Run(ByVal args As String())
+        Private Sub Run()
+            Dim args As String() = DirectCast(AppDomain.CurrentDomain.GetData("args"), String())
             System.Windows.Forms.Application.EnableVisualStyles()
             Start(args)
             ' An exception that leaves the message loop (a plug-in's timer) is reported and the host goes on.
