@@ -55,7 +55,6 @@ Public Class KeyboardTests
             HostFixture.PressKeys(Input, "Control_L", "q")
             Assert.Equal(drawing & "*", ActiveTab())
             ' The blocked key reaches neither the command line nor the drawing.
-            HostFixture.Ui(Sub() Input.Focus())
             HostFixture.PressKeys(Input, "Shift_L", "k")
             HostFixture.PressKeys(Input, "x")
             Assert.Equal("x", HostFixture.Ui(Function() Input.Text))

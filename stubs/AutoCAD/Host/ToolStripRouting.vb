@@ -3,10 +3,11 @@
 ' only elsewhere), an item taken off the strip gets no more mouse events, and a drag goes to the
 ' item under the pointer when that item allows drops (the item gets DragEnter, DragOver, DragLeave
 ' and DragDrop, the strip none of them); a key pressed while a drop-down menu is open reaches that
-' menu's KeyDown. Mono's ToolStrip raises the mouse events on the strip as well, a MouseLeave on an
-' item it has removed, the drag events on the strip only, and drops the keys a menu does not take as
-' mnemonics; Install gives the strips and menus of a loaded plug-in's windows the behaviour they
-' have on Windows.
+' menu's KeyDown, and a menu once closed holds no keys. Mono's ToolStrip raises the mouse events on
+' the strip as well, a MouseLeave on an item it has removed, the drag events on the strip only,
+' drops the keys a menu does not take as mnemonics and leaves the keyboard with a context menu
+' closed by Close; Install gives the strips and menus of a loaded plug-in's windows the behaviour
+' they have on Windows.
 Imports System.ComponentModel
 Imports System.Reflection
 
@@ -122,12 +123,18 @@ Namespace Autodesk.AutoCAD.Host
     Friend Class MenuKeys
         Implements IMessageFilter
         Private Shared ReadOnly Capture As FieldInfo = GetType(System.Windows.Forms.Application).GetField("keyboard_capture", BindingFlags.NonPublic Or BindingFlags.Static)
+        Private Shared ReadOnly KeyboardActive As PropertyInfo = GetType(ToolStrip).GetProperty("KeyboardActive", BindingFlags.NonPublic Or BindingFlags.Instance)
         Private Shared ReadOnly OnKeyDown As MethodInfo = GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance)
 
         Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
             If m.Msg <> &H100 Then Return False
             Dim menu As ToolStripDropDown = TryCast(Capture.GetValue(Nothing), ToolStripDropDown)
-            If menu Is Nothing OrElse Not menu.Visible Then Return False
+            If menu Is Nothing Then Return False
+            If Not menu.Visible Then
+                ' A menu closed with Close keeps Mono's keyboard capture; on Windows it holds no keys.
+                KeyboardActive.SetValue(menu, False, Nothing)
+                Return False
+            End If
             Dim e As New KeyEventArgs(CType(m.WParam.ToInt32() And &HFFFF, Keys) Or Control.ModifierKeys)
             OnKeyDown.Invoke(menu, New Object() {e})
             Return e.Handled OrElse Not menu.Visible
