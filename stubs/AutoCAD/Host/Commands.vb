@@ -40,7 +40,7 @@ Namespace Autodesk.AutoCAD.Host
 
         Private ReadOnly Property Doc() As Document
             Get
-                Dim d As Document = Application.DocumentManager.MdiActiveDocument
+                Dim d As Document = If(Session.CommandDocument, Application.DocumentManager.MdiActiveDocument)
                 If d Is Nothing Then Throw New CancelCommand
                 Return d
             End Get

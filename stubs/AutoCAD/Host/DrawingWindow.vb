@@ -71,6 +71,7 @@ Namespace Autodesk.AutoCAD.Host
             Me.Owner = owner
             BackColor = Color.FromArgb(33, 40, 48)
             DoubleBuffered = True
+            ResizeRedraw = True
         End Sub
 
         Public ReadOnly Property ClassName() As String Implements Stubs.Win32.IHostWindow.ClassName

@@ -205,19 +205,23 @@ Namespace Autodesk.AutoCAD.Host
                     Dim token As String = TakeQueued(InputKind.Word)
                     If token Is Nothing Then Exit Do
                     If token.Trim() = "" Then Continue Do
-                    If target IsNot Nothing AndAlso Application.DocumentManager.Docs.Contains(target) Then
-                        Application.DocumentManager.MdiActiveDocument = target
-                    End If
+                    ' Text sent to another drawing (SendStringToExecute without activating it)
+                    ' runs in that drawing; the active drawing stays active.
+                    CommandDocument = If(target IsNot Nothing AndAlso Application.DocumentManager.Docs.Contains(target), target, Nothing)
                     RunCommand(token.Trim())
+                    CommandDocument = Nothing
                 Loop
             Finally
                 Busy = False
             End Try
         End Sub
 
-        ''' <summary>Runs one command (a name, "_name", "-name" or a Lisp expression) in the active drawing.</summary>
+        ''' <summary>The drawing the queued command runs in; Nothing for the active drawing.</summary>
+        Friend CommandDocument As Document
+
+        ''' <summary>Runs one command (a name, "_name", "-name" or a Lisp expression) in its drawing.</summary>
         Public Sub RunCommand(ByVal name As String)
-            Dim doc As Document = Application.DocumentManager.MdiActiveDocument
+            Dim doc As Document = If(CommandDocument, Application.DocumentManager.MdiActiveDocument)
             Main.CommandLine.Write("命令: " & name & vbLf)
             If name.StartsWith("(") Then
                 Lisp.Evaluate(name)
