@@ -65,7 +65,7 @@ Public Class ClipLabel
     End Sub
 
     Private Sub ClipLabel_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        Me.Dispose(True)
+        If Not Me.IsDisposed Then Me.Dispose(True)
     End Sub
 
     Private Sub ClipLabel_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseDown
@@ -179,7 +179,7 @@ Public Class ClipLabel
         ' still running.
         Try
             g.DrawImage(MySnapShot, 5, 5, Me.Height - 10, Me.Height - 10)
-        Catch ex As Exception
+        Catch ex As System.Exception
         End Try
         g.DrawLine(New System.Drawing.Pen(New SolidBrush(Color.FromArgb(139, 139, 139))), 0, Me.Height - 1, Me.Width - 2, Me.Height - 1)
         '绘制清除

@@ -3,7 +3,8 @@
 ' Windows Forms (Control.FromHandle). Window procedures set with SetWindowLong(GWL_WNDPROC) on a
 ' host window receive that window's messages (the host's windows call Dispatch), the thread
 ' keyboard hook is called by the host for each key (KeyboardEvent), and clipboard listeners get
-' WM_CLIPBOARDUPDATE when the host changes the clipboard (ClipboardChanged).
+' WM_CLIPBOARDUPDATE (viewers WM_DRAWCLIPBOARD) for each change of the X clipboard, whoever made
+' it (WatchClipboard), and pictures travel on it (ClipboardPictures).
 Imports System.Runtime.InteropServices
 
 Namespace Stubs.Win32
@@ -92,6 +93,7 @@ Namespace Stubs.Win32
                 reg(i, Marshal.GetFunctionPointerForDelegate(fns(i)))
             Next
             Installed = shimPath
+            WatchClipboard()
         End Sub
 
         ''' <summary>
@@ -468,8 +470,73 @@ Namespace Stubs.Win32
             Return If(ClipViewers.Remove(remove), 1, 0)
         End Function
 
+        <DllImport("libX11.so.6")> _
+        Private Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
+        End Function
+        <DllImport("libX11.so.6")> _
+        Private Function XInternAtom(ByVal dpy As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As IntPtr
+        End Function
+        <DllImport("libX11.so.6")> _
+        Private Function XDefaultRootWindow(ByVal dpy As IntPtr) As IntPtr
+        End Function
+        <DllImport("libX11.so.6")> _
+        Private Function XPending(ByVal dpy As IntPtr) As Integer
+        End Function
+        <DllImport("libX11.so.6")> _
+        Private Function XNextEvent(ByVal dpy As IntPtr, ByVal ev As Byte()) As Integer
+        End Function
+        <DllImport("libXfixes.so.3")> _
+        Private Function XFixesQueryExtension(ByVal dpy As IntPtr, ByRef eventBase As Integer, ByRef errorBase As Integer) As Boolean
+        End Function
+        <DllImport("libXfixes.so.3")> _
+        Private Sub XFixesSelectSelectionInput(ByVal dpy As IntPtr, ByVal window As IntPtr, ByVal selection As IntPtr, ByVal mask As IntPtr)
+        End Sub
+
+        Private ClipDisplay As IntPtr
+        Private ClipSettling As Boolean
+
+        ''' <summary>
+        ''' Watches the X clipboard's owner (XFixes, on a connection of its own), so that each change,
+        ''' by the host, the plug-in or another program, reaches the listeners, as Windows tells them.
+        ''' </summary>
+        Private Sub WatchClipboard()
+            If ClipDisplay <> IntPtr.Zero Then Return
+            ClipDisplay = XOpenDisplay(IntPtr.Zero)
+            Dim eventBase, errorBase As Integer
+            If ClipDisplay = IntPtr.Zero OrElse Not XFixesQueryExtension(ClipDisplay, eventBase, errorBase) Then Return
+            XFixesSelectSelectionInput(ClipDisplay, XDefaultRootWindow(ClipDisplay), XInternAtom(ClipDisplay, "CLIPBOARD", False), New IntPtr(1))
+            ClipboardPictures()
+            Dim t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, AddressOf ClipboardTick
+            t.Start()
+        End Sub
+
+        ''' <summary>Mono sets the owner once per format of a change: it is told once the owner has settled.</summary>
+        Private Sub ClipboardTick(ByVal sender As Object, ByVal e As EventArgs)
+            Dim ev(191) As Byte, seen As Boolean = False
+            Do While XPending(ClipDisplay) > 0
+                XNextEvent(ClipDisplay, ev)
+                seen = True
+            Loop
+            If seen Then
+                ClipSettling = True
+            ElseIf ClipSettling Then
+                ClipSettling = False
+                ClipboardChanged()
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Mono's X11 clipboard carries no pictures (its BITMAP conversion is not written): the Bitmap
+        ''' format is given an atom of its own name, so a picture travels serialized as other formats do.
+        ''' </summary>
+        Private Sub ClipboardPictures()
+            Dim f As DataFormats.Format = DataFormats.GetFormat(DataFormats.Bitmap)
+            GetType(DataFormats.Format).GetField("id", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, XInternAtom(ClipDisplay, DataFormats.Bitmap, False).ToInt32())
+        End Sub
+
         ''' <summary>Tells the clipboard listeners and viewers that the clipboard changed.</summary>
-        Public Sub ClipboardChanged()
+        Private Sub ClipboardChanged()
             For Each h As IntPtr In ClipListeners.ToArray()
                 SendMessage(h, WM_CLIPBOARDUPDATE, IntPtr.Zero, IntPtr.Zero)
             Next

@@ -209,6 +209,8 @@ Namespace Autodesk.AutoCAD.Windows
         End Property
         Public Sub Add(ByVal name As String, ByVal control As Control)
             Dim page As New TabPage(name)
+            ' The control keeps its own size until the palette is shown and laid out, as in AutoCAD.
+            page.Size = control.Size
             control.Dock = DockStyle.Fill
             page.Controls.Add(control)
             _tabs.TabPages.Add(page)

@@ -184,7 +184,6 @@ Namespace Autodesk.AutoCAD.Host
             data.SetData(ClipFormat, text.ToString())
             data.SetData(DataFormats.Bitmap, Picking.Picture(sel, 160, 120))
             Clipboard.SetDataObject(data, True)
-            Stubs.Win32.ClipboardChanged()
         End Sub
 
         ''' <summary>Inserts the clipboard's objects with their lower left corner at a picked point.</summary>
