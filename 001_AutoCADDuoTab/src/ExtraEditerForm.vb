@@ -235,6 +235,7 @@ Public Class ExtraEditerForm
                 End Try
             End If
         ElseIf CMD_kind.SelectedIndex = 0 Then
+            AddCB.Show(FindFile, 0, FindFile.Height)
         End If
     End Sub
 
