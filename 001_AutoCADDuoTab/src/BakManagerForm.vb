@@ -50,7 +50,7 @@ Public Class BakManagerForm
                 subItems(1).Text = BtoGB(finfo.Length)
                 ' This collection wraps item, so AddRange appends the modified-time and size
                 ' columns to item itself.
-                Dim subItemCollection As New System.Windows.Forms.ListViewItem.ListViewSubItemCollection(item)
+                Dim subItemCollection As System.Windows.Forms.ListViewItem.ListViewSubItemCollection = item.SubItems
                 subItemCollection.AddRange(subItems)
             Next
         End If

@@ -77,7 +77,7 @@ Public Class BatchWindow
                     ' indexes.
                     Dim item As ListViewItem = FileList.Items.Add("*就绪：文件可以处理")
                     Dim lis As System.Windows.Forms.ListViewItem.ListViewSubItemCollection = _
-                          New ListViewItem.ListViewSubItemCollection(item)
+                          item.SubItems
 
                     lsg(0) = New ListViewItem.ListViewSubItem
                     lsg(1) = New ListViewItem.ListViewSubItem

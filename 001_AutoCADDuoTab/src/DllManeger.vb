@@ -39,7 +39,7 @@ Public Class DllManeger
                     arrItem(0).Text = KK.GetValue("LOADER")
                     arrItem(2).Text = KK.GetValue("LOADCTRLS")
                     arrItem(1).Text = KK.GetValue("DESCRIPTION")
-                    Dim subitemrows As System.Windows.Forms.ListViewItem.ListViewSubItemCollection = New System.Windows.Forms.ListViewItem.ListViewSubItemCollection(TmpItem)
+                    Dim subitemrows As System.Windows.Forms.ListViewItem.ListViewSubItemCollection = TmpItem.SubItems
                     subitemrows.AddRange(arrItem)
                 End If
                 KK.Close()
@@ -62,6 +62,7 @@ Public Class DllManeger
         ' offset: Panel1 at (12, 29) plus its padding of 2 gives (14, 31). These numbers must
         ' follow any change to the panel's location or padding.
         Dim tmpItem As ListViewItem = Dlllist.GetItemAt(loc.X - 14, loc.Y - 31)
+        If tmpItem Is Nothing Then Exit Sub
         Dim tmpSubItem As ListViewItem.ListViewSubItem = tmpItem.GetSubItemAt(loc.X - 14, loc.Y - 31)
         ' Tag Nothing is the name column, so a double-click on the name or the location both
         ' reveal the file.
@@ -180,7 +181,7 @@ Public Class DllManeger
                 ' Shows the same 14 that was written to LOADCTRLS.
                 arrItem(2).Text = 14
                 arrItem(1).Text = "未指定"
-                Dim subitemrows As System.Windows.Forms.ListViewItem.ListViewSubItemCollection = New System.Windows.Forms.ListViewItem.ListViewSubItemCollection(TmpItem)
+                Dim subitemrows As System.Windows.Forms.ListViewItem.ListViewSubItemCollection = TmpItem.SubItems
                 subitemrows.AddRange(arrItem)
 skip:
             Next
