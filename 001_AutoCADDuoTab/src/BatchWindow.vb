@@ -156,6 +156,7 @@ NextFile:
         ' Clearing this makes LispRunList refuse a file row dragged onto it.
         LispRunList.Tag = Nothing
         FileList.DoDragDrop(e.Item, DragDropEffects.Move)
+        FileList.Tag = Nothing
     End Sub
 
     Private Sub FileList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles FileList.KeyDown
@@ -581,7 +582,7 @@ NextFile:
         PresetList.Enabled = Enable
         SavePreset.Enabled = Enable
         SaveasPreset.Enabled = Enable
-        DeletPreset.Enabled = Enable
+        DeletPreset.Enabled = Enable AndAlso PresetList.SelectedIndex <> 0
         LispRunList.Enabled = Enable
         LispList.Enabled = Enable
         CeButton1.Enabled = Enable

@@ -126,7 +126,6 @@ Public Class JSControls
                 .ForeColor = Color.Black
                 .AcceptsTab = True
                 .BackColor = Color.FromKnownColor(KnownColor.Control)
-                AddHandler .TextChanged, AddressOf ColorTextBox_TextChanged
             End With
 
             Dim MYsr As StreamReader = My.Computer.FileSystem.OpenTextFileReader(OFD.FileName, System.Text.Encoding.Default)
@@ -138,13 +137,14 @@ Public Class JSControls
             ScrE.Tag = Root
 
             ScrE.RefreshColor()
+            AddHandler ScrE.TextChanged, AddressOf ColorTextBox_TextChanged
         End If
     End Sub
 
 
     Private Sub ScrTV_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles ScrTV.AfterLabelEdit
         Dim passName As String
-        passName = e.Node.Text
+        passName = e.Node.Text.Replace("*", "")
         ' e.Label is Nothing when the edit ends without a change, and VB compares Nothing equal to
         ' "", so that case also cancels and the old name is kept.
         Select Case e.Label

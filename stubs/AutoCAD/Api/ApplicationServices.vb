@@ -199,10 +199,11 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             _window = New Autodesk.AutoCAD.Windows.Window(View)
             AddHandler _db.ObjectModified, Sub(s, e) Modified = True
         End Sub
-        ''' <summary>The full path once saved, "DrawingN.dwg" before; "" once the drawing is closed.</summary>
+        ''' <summary>The full path once saved, "DrawingN.dwg" before; a closed drawing's wrapper throws, as in AutoCAD.</summary>
         Public ReadOnly Property Name() As String
             Get
-                Return If(Closed, "", _name)
+                If Closed Then Throw New Autodesk.AutoCAD.Runtime.Exception("eWasErased")
+                Return _name
             End Get
         End Property
         Friend Closed As Boolean
