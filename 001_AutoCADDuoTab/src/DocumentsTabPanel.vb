@@ -114,7 +114,7 @@ Partial Public Class DocumentsTabPanel
     ''' Runs once the bar is shown in the drawing area, when Com.TP is set.
     ''' </summary>
     Private Sub DocumentsTabPanel_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        For Each FileType As String In New String() {".dwg", ".dwt", ".dws", ".dxf", "nullfile"}
+        For Each FileType As String In New String() {".dwg", ".dwt", ".dws", ".dxf", ".lsp", ".fas", ".vlx", "nullfile"}
             Com.GetFileIcon(FileType)
         Next
         ExDuotabTheme()

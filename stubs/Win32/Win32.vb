@@ -372,9 +372,31 @@ Namespace Stubs.Win32
             Return dc
         End Function
 
-        ''' <summary>A device context does not fit the Integer the code declares: answers 0.</summary>
+        <DllImport("libc")> _
+        Private Function mmap(ByVal addr As IntPtr, ByVal length As UIntPtr, ByVal prot As Integer, ByVal flags As Integer, ByVal fd As Integer, ByVal offset As IntPtr) As IntPtr
+        End Function
+        Private WindowDC As Integer
+        Private WindowDCBitmap As Bitmap
+        Private WindowDCSource As Graphics
+
+        ''' <summary>
+        ''' A device context (a pointer) does not fit the Integer the code declares: a copy of one on
+        ''' a bitmap is kept in the low 2 GB (mmap MAP_32BIT), so the frame drawn on it (CeTextbox,
+        ''' ASTextbox) goes nowhere and the window goes on working.
+        ''' </summary>
         Private Function GetWindowDC(ByVal h As Integer) As Integer
-            Return 0
+            If WindowDC = 0 Then
+                WindowDCBitmap = New Bitmap(1, 1)
+                WindowDCSource = Graphics.FromImage(WindowDCBitmap)
+                Dim dc As IntPtr = WindowDCSource.GetHdc()
+                Dim low As IntPtr = mmap(IntPtr.Zero, New UIntPtr(4096UI), 3, &H2 Or &H20 Or &H40, -1, IntPtr.Zero)
+                Dim copy(1023) As Byte
+                Marshal.Copy(dc, copy, 0, copy.Length)
+                Marshal.Copy(copy, 0, low, copy.Length)
+                WindowDCSource.ReleaseHdc(dc)
+                WindowDC = low.ToInt32()
+            End If
+            Return WindowDC
         End Function
 
         Private Function ReleaseDC(ByVal h As IntPtr, ByVal dc As IntPtr) As Integer
