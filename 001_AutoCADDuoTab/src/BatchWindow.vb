@@ -213,7 +213,7 @@ NextFile:
             AddLisp(AFilef)
             AddLisp(AFilev)
         End If
-        AppPath = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab BatchLisp\Preset"
+        AppPath = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab BatchLisp\preset"
         If Not IO.Directory.Exists(AppPath) Then
             IO.Directory.CreateDirectory(AppPath)
         End If
@@ -485,8 +485,8 @@ NextFile:
 
         Try
             IO.File.Delete(AppPath & PName & ".pset")
-            PresetList.Items.Remove(PName)
             PresetList.SelectedIndex = 0
+            PresetList.Items.Remove(PName)
             LispRunList.Items.Clear()
         Catch ex As Exception
             MsgBox("删除失败，请尝试手动删除！", MsgBoxStyle.Exclamation, "删除失败")

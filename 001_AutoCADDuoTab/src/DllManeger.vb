@@ -95,6 +95,7 @@ Public Class DllManeger
         End If
     End Sub
     Private Sub txt_lostF(ByVal sender As Object, ByVal e As System.EventArgs)
+        If sender.Disposing Then Exit Sub
         Dim iTm As System.Windows.Forms.ListViewItem = sender.tag
         iTm.SubItems(2).Text = sender.text
         KK = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath & "\" & iTm.Text, True)
