@@ -77,7 +77,7 @@ Public Class BatchWindow
                     ' indexes.
                     Dim item As ListViewItem = FileList.Items.Add("*就绪：文件可以处理")
                     Dim lis As System.Windows.Forms.ListViewItem.ListViewSubItemCollection = _
-                          New ListViewItem.ListViewSubItemCollection(item)
+                          item.SubItems
 
                     lsg(0) = New ListViewItem.ListViewSubItem
                     lsg(1) = New ListViewItem.ListViewSubItem
@@ -156,6 +156,7 @@ NextFile:
         ' Clearing this makes LispRunList refuse a file row dragged onto it.
         LispRunList.Tag = Nothing
         FileList.DoDragDrop(e.Item, DragDropEffects.Move)
+        FileList.Tag = Nothing
     End Sub
 
     Private Sub FileList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles FileList.KeyDown
@@ -212,7 +213,7 @@ NextFile:
             AddLisp(AFilef)
             AddLisp(AFilev)
         End If
-        AppPath = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab BatchLisp\Preset"
+        AppPath = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab BatchLisp\preset"
         If Not IO.Directory.Exists(AppPath) Then
             IO.Directory.CreateDirectory(AppPath)
         End If
@@ -484,8 +485,8 @@ NextFile:
 
         Try
             IO.File.Delete(AppPath & PName & ".pset")
-            PresetList.Items.Remove(PName)
             PresetList.SelectedIndex = 0
+            PresetList.Items.Remove(PName)
             LispRunList.Items.Clear()
         Catch ex As Exception
             MsgBox("删除失败，请尝试手动删除！", MsgBoxStyle.Exclamation, "删除失败")
@@ -581,7 +582,7 @@ NextFile:
         PresetList.Enabled = Enable
         SavePreset.Enabled = Enable
         SaveasPreset.Enabled = Enable
-        DeletPreset.Enabled = Enable
+        DeletPreset.Enabled = Enable AndAlso PresetList.SelectedIndex <> 0
         LispRunList.Enabled = Enable
         LispList.Enabled = Enable
         CeButton1.Enabled = Enable

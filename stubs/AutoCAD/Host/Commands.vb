@@ -42,7 +42,7 @@ Namespace Autodesk.AutoCAD.Host
 
         Private ReadOnly Property Doc() As Document
             Get
-                Dim d As Document = Application.DocumentManager.MdiActiveDocument
+                Dim d As Document = If(Session.CommandDocument, Application.DocumentManager.MdiActiveDocument)
                 If d Is Nothing Then Throw New CancelCommand
                 Return d
             End Get
@@ -242,7 +242,6 @@ Namespace Autodesk.AutoCAD.Host
             data.SetData(ClipFormat, text.ToString())
             data.SetData(DataFormats.Bitmap, Picking.Picture(sel, 160, 120))
             Clipboard.SetDataObject(data, True)
-            Stubs.Win32.ClipboardChanged()
         End Sub
 
         ''' <summary>Inserts the clipboard's objects with their lower left corner at a picked point.</summary>
