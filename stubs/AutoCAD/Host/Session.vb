@@ -172,9 +172,9 @@ Namespace Autodesk.AutoCAD.Host
             End Get
         End Property
 
-        ''' <summary>Queued for the active drawing (or for none, or for one closed since).</summary>
+        ''' <summary>Queued for the drawing the command runs in (or for none, or for one closed since).</summary>
         Private Function ForActive(ByVal doc As Document) As Boolean
-            Return doc Is Nothing OrElse doc Is Application.DocumentManager.MdiActiveDocument OrElse Not Application.DocumentManager.Docs.Contains(doc)
+            Return doc Is Nothing OrElse doc Is If(CommandDocument, Application.DocumentManager.MdiActiveDocument) OrElse Not Application.DocumentManager.Docs.Contains(doc)
         End Function
 
         ''' <summary>True while a command runs.</summary>
