@@ -87,9 +87,8 @@ Public Class ClipBoardContent
         '读取注册表的设定
 
         DbMode = RegKey.GetValue("DBMODE", 1)
-        ' Registry value names are case-insensitive, so this reads the value that MoreClip_Click
-        ' writes as "AllClip".
-        AllClip = RegKey.GetValue("Allclip", 0)
+        ' This reads the value that MoreClip_Click writes as "AllClip".
+        AllClip = RegKey.GetValue("AllClip", 0)
         SelSty = RegKey.GetValue("SelSty", 0)
         ClipBoardHeight = RegKey.GetValue("ClipBoardHeight", ClipBoardHeight)
         ClipApi.ClipHeight = RegKey.GetValue("ClipHeight", 100)
