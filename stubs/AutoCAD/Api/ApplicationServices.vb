@@ -199,7 +199,6 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Private _command As String = ""
         Public Event CommandWillStart As CommandEventHandler
         Public Event CommandEnded As CommandEventHandler
-        Public Event CommandCancelled As CommandEventHandler
 
         Friend Sub New(ByVal name As String, ByVal isNew As Boolean)
             _name = name
@@ -270,11 +269,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         End Sub
         Friend Sub EndCommand(ByVal name As String, ByVal cancelled As Boolean)
             _command = ""
-            If cancelled Then
-                RaiseEvent CommandCancelled(Me, New CommandEventArgs(name))
-            Else
-                RaiseEvent CommandEnded(Me, New CommandEventArgs(name))
-            End If
+            If Not cancelled Then RaiseEvent CommandEnded(Me, New CommandEventArgs(name))
         End Sub
     End Class
 

@@ -10,11 +10,6 @@ Namespace Autodesk.AutoCAD.Colors
         Public Shared Function FromColorIndex(ByVal method As ColorMethod, ByVal index As Short) As Color
             Return New Color(index)
         End Function
-        Public ReadOnly Property IsByLayer() As Boolean
-            Get
-                Return ColorIndex = 256
-            End Get
-        End Property
         Public ReadOnly Property ColorNameForDisplay() As String
             Get
                 Select Case ColorIndex

@@ -121,11 +121,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Sub New(ByVal ob As DBObject)
             _ob = ob
         End Sub
-        Public ReadOnly Property ObjectName() As String
-            Get
-                Return "AcDb" & _ob.GetType().Name
-            End Get
-        End Property
         Public Sub GetBoundingBox(ByRef MinPoint As Object, ByRef MaxPoint As Object)
             Dim e As Extents3d = DirectCast(_ob, Entity).GeometricExtents
             MinPoint = New Double() {e.MinPoint.X, e.MinPoint.Y, e.MinPoint.Z}
@@ -248,21 +243,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 _radius = value : Changed()
             End Set
         End Property
-        Public ReadOnly Property Diameter() As Double
-            Get
-                Return 2 * _radius
-            End Get
-        End Property
-        Public ReadOnly Property Circumference() As Double
-            Get
-                Return 2 * Math.PI * _radius
-            End Get
-        End Property
-        Public ReadOnly Property Area() As Double
-            Get
-                Return Math.PI * _radius * _radius
-            End Get
-        End Property
         Public Overrides ReadOnly Property GeometricExtents() As Extents3d
             Get
                 Return New Extents3d(New Point3d(_center.X - _radius, _center.Y - _radius, _center.Z), _
@@ -336,11 +316,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Set(ByVal value As Point3d)
                 _position = value : Changed()
             End Set
-        End Property
-        Public ReadOnly Property Rotation() As Double
-            Get
-                Return 0
-            End Get
         End Property
         Public ReadOnly Property AttributeCollection() As AttributeCollection
             Get

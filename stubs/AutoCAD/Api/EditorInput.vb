@@ -80,10 +80,9 @@ Namespace Autodesk.AutoCAD.EditorInput
     Public Class PromptEntityResult
         Inherits PromptResult
         Public ReadOnly ObjectId As ObjectId
-        Public ReadOnly PickedPoint As Point3d
-        Friend Sub New(ByVal status As PromptStatus, ByVal id As ObjectId, ByVal pt As Point3d)
+        Friend Sub New(ByVal status As PromptStatus, ByVal id As ObjectId)
             MyBase.New(status, "")
-            ObjectId = id : PickedPoint = pt
+            ObjectId = id
         End Sub
     End Class
 
@@ -113,18 +112,12 @@ Namespace Autodesk.AutoCAD.EditorInput
 
     Public Class InputPointContext
         Private ReadOnly _picked As FullSubentityPath()
-        Private ReadOnly _point As Point3d
-        Friend Sub New(ByVal picked As FullSubentityPath(), ByVal point As Point3d)
-            _picked = picked : _point = point
+        Friend Sub New(ByVal picked As FullSubentityPath())
+            _picked = picked
         End Sub
         Public Function GetPickedEntities() As FullSubentityPath()
             Return _picked
         End Function
-        Public ReadOnly Property RawPoint() As Point3d
-            Get
-                Return _point
-            End Get
-        End Property
     End Class
 
     Public Class PointMonitorEventArgs
@@ -156,12 +149,12 @@ Namespace Autodesk.AutoCAD.EditorInput
             If parameter IsNot Nothing AndAlso parameter.Length > 0 Then message = String.Format(message, parameter)
             Session.Main.CommandLine.Write(message)
         End Sub
-        Friend Sub RaisePointMonitor(ByVal picked As ObjectId(), ByVal pt As Point3d)
+        Friend Sub RaisePointMonitor(ByVal picked As ObjectId())
             Dim paths As New List(Of FullSubentityPath)
             For Each id As ObjectId In picked
                 paths.Add(New FullSubentityPath(New ObjectId() {id}))
             Next
-            RaiseEvent PointMonitor(Me, New PointMonitorEventArgs(New InputPointContext(paths.ToArray(), pt)))
+            RaiseEvent PointMonitor(Me, New PointMonitorEventArgs(New InputPointContext(paths.ToArray())))
         End Sub
 
         Public Function GetString(ByVal message As String) As PromptResult
@@ -196,7 +189,7 @@ Namespace Autodesk.AutoCAD.EditorInput
         Public Function GetEntity(ByVal options As PromptEntityOptions) As PromptEntityResult
             Do
                 Dim s As String = Session.ReadInput(options.Message, InputKind.Entity)
-                If s Is Nothing Then Return New PromptEntityResult(PromptStatus.Cancel, Nothing, Point3d.Origin)
+                If s Is Nothing Then Return New PromptEntityResult(PromptStatus.Cancel, Nothing)
                 Dim pt As Point3d
                 Dim ent As Entity = Session.FindEntity(_doc, s, pt)
                 If ent Is Nothing Then
@@ -204,7 +197,7 @@ Namespace Autodesk.AutoCAD.EditorInput
                 ElseIf options.Allowed.Count > 0 AndAlso Not options.Allowed.Exists(Function(t) t.IsInstanceOfType(ent)) Then
                     WriteMessage(options.RejectMessage & vbLf)
                 Else
-                    Return New PromptEntityResult(PromptStatus.OK, ent.ObjectId, pt)
+                    Return New PromptEntityResult(PromptStatus.OK, ent.ObjectId)
                 End If
             Loop
         End Function

@@ -154,7 +154,7 @@ Namespace Autodesk.AutoCAD.Host
             For Each ent As Entity In Picking.EntitiesAt(Doc, w, Picking.Aperture / Scale)
                 ids.Add(ent.ObjectId)
             Next
-            Doc.Editor.RaisePointMonitor(ids.ToArray(), w)
+            Doc.Editor.RaisePointMonitor(ids.ToArray())
         End Sub
 
         Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
