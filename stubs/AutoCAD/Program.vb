@@ -30,7 +30,11 @@ Namespace Autodesk.AutoCAD.Host
             Dim args As String() = DirectCast(AppDomain.CurrentDomain.GetData("args"), String())
             System.Windows.Forms.Application.EnableVisualStyles()
             Start(args)
-            ' An exception that leaves the message loop (a plug-in's timer) is reported and the host goes on.
+            RunLoop()
+        End Sub
+
+        ''' <summary>The message loop: an exception that leaves it (a plug-in's timer) is reported and the host goes on.</summary>
+        Public Sub RunLoop()
             Do
                 Try
                     System.Windows.Forms.Application.Run(Session.Main)

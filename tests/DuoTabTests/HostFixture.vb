@@ -33,13 +33,7 @@ Public Class HostFixture
         UiThread = New Thread(Sub()
                                   Program.Start(New String() {plugin, first, second})
                                   started.Set()
-                                  Do
-                                      Try
-                                          System.Windows.Forms.Application.Run(Session.Main)
-                                      Catch ex As Exception
-                                          Session.ReportError(ex)
-                                      End Try
-                                  Loop Until Session.Main.IsDisposed
+                                  Program.RunLoop()
                               End Sub)
         UiThread.SetApartmentState(ApartmentState.STA)
         UiThread.IsBackground = True

@@ -47,9 +47,6 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Public Shared Sub ShowModelessDialog(ByVal form As Form)
             form.Show(Session.Main)
         End Sub
-        Public Shared Function ShowModalDialog(ByVal form As Form) As DialogResult
-            Return form.ShowDialog(Session.Main)
-        End Function
         ''' <summary>Quits once the commands already queued have run, as AutoCAD quits from its command loop.</summary>
         Public Shared Sub Quit()
             If Session.HasQueued Then

@@ -34,11 +34,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return Db Is Nothing
             End Get
         End Property
-        Public ReadOnly Property Database() As Database
-            Get
-                Return Db
-            End Get
-        End Property
         Public Shared Operator =(ByVal a As ObjectId, ByVal b As ObjectId) As Boolean
             Return a.Db Is b.Db AndAlso a.Handle.Value = b.Handle.Value
         End Operator

@@ -140,11 +140,6 @@ Namespace Autodesk.AutoCAD.EditorInput
         Friend Sub New(ByVal doc As Autodesk.AutoCAD.ApplicationServices.Document)
             _doc = doc
         End Sub
-        Public ReadOnly Property Document() As Autodesk.AutoCAD.ApplicationServices.Document
-            Get
-                Return _doc
-            End Get
-        End Property
         Public Sub WriteMessage(ByVal message As String, ByVal ParamArray parameter As Object())
             If parameter IsNot Nothing AndAlso parameter.Length > 0 Then message = String.Format(message, parameter)
             Session.Main.CommandLine.Write(message)

@@ -49,11 +49,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Sub New(ByVal x As Double, ByVal y As Double, ByVal z As Double)
             Me.X = x : Me.Y = y : Me.Z = z
         End Sub
-        Public ReadOnly Property Length() As Double
-            Get
-                Return Math.Sqrt(X * X + Y * Y + Z * Z)
-            End Get
-        End Property
         Public Overrides Function ToString() As String
             Return "(" & X & "," & Y & "," & Z & ")"
         End Function
