@@ -375,8 +375,9 @@ Partial Public Class DocumentsTabPanel
 
     Private Sub DocsPanels_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DocsPanels.DoubleClick
         SysDwg.Items.Clear()
-        ' Mono gives no drop list at all when the clipboard holds no files.
-        If Not Clipboard.ContainsFileDropList Then Return
+        ' Mono gives no drop list at all when the clipboard holds no files, nor for a list
+        ' that another program copied.
+        If Not Clipboard.ContainsFileDropList OrElse Clipboard.GetFileDropList Is Nothing Then Return
         ' An empty drop list gives cbstr(-1), an empty array, so no menu is shown.
         Dim cbstr(Clipboard.GetFileDropList.Count - 1) As String
         Clipboard.GetFileDropList.CopyTo(cbstr, 0)

@@ -16,6 +16,8 @@ Public Class GestureTests
 
     ''' <summary>A right-drag from the middle of the view: strokes of 12 steps of 10 pixels each way.</summary>
     Private Shared Sub Gesture(ByVal ParamArray strokes As Size())
+        ' At a user's pace: a press soon after the last one at the same point is a double click.
+        Threading.Thread.Sleep(SystemInformation.DoubleClickTime)
         Dim p As New Point(300, 250)
         Dim points As New List(Of Point) From {p}
         For Each s As Size In strokes
