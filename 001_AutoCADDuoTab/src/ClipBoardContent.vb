@@ -115,8 +115,8 @@ Public Class ClipBoardContent
                     If (Not ClipBoardPanel.Visible) AndAlso OneEyeMode = 1 Then Exit Sub
                     '刷新剪贴板
                     Dim ClipBoardData As IDataObject = Clipboard.GetDataObject
-                    ' An emptied clipboard adds no entry.
-                    If ClipBoardData.GetFormats.Length = 0 Then Exit Sub
+                    ' An emptied clipboard adds no entry (Mono gives no data object for it).
+                    If ClipBoardData Is Nothing OrElse ClipBoardData.GetFormats.Length = 0 Then Exit Sub
 
                     ' A False flag swallows exactly one clipboard update and then re-arms capture,
                     ' so code that clears it suppresses only the next notification.
@@ -191,7 +191,7 @@ Public Class ClipBoardContent
                     If (Not ClipBoardPanel.Visible) AndAlso OneEyeMode = 1 Then Exit Sub
                     '刷新剪贴板
                     Dim ClipBoardData As IDataObject = Clipboard.GetDataObject
-                    If ClipBoardData.GetFormats.Length = 0 Then Exit Sub
+                    If ClipBoardData Is Nothing OrElse ClipBoardData.GetFormats.Length = 0 Then Exit Sub
 
                     If GetClipBoard = False Then
                         GetClipBoard = True

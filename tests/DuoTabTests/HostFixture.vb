@@ -164,16 +164,28 @@ Public Class HostFixture
     ''' pointer itself moves, so Control.MousePosition follows.
     ''' </summary>
     Public Shared Sub RightDrag(ByVal c As Control, ByVal ParamArray points As Point())
-        If XDisplay = IntPtr.Zero Then XDisplay = XOpenDisplay(IntPtr.Zero)
         For i As Integer = 0 To points.Length - 1
-            Dim screen As Point = Ui(Function() c.PointToScreen(points(i)))
-            XWarpPointer(XDisplay, IntPtr.Zero, XDefaultRootWindow(XDisplay), 0, 0, 0, 0, screen.X, screen.Y)
-            XFlush(XDisplay)
-            Thread.Sleep(30)
-            Idle()
+            MoveTo(c, points(i))
             If i = 0 Then SendX(c, 4, points(0), 0, 3)
         Next
         SendX(c, 5, points(points.Length - 1), &H400, 3)
+    End Sub
+
+    ''' <summary>Moves the pointer itself to a point of a host window (its client coordinates).</summary>
+    Public Shared Sub MoveTo(ByVal c As Control, ByVal at As Point)
+        If XDisplay = IntPtr.Zero Then XDisplay = XOpenDisplay(IntPtr.Zero)
+        Dim screen As Point = Ui(Function() c.PointToScreen(at))
+        XWarpPointer(XDisplay, IntPtr.Zero, XDefaultRootWindow(XDisplay), 0, 0, 0, 0, screen.X, screen.Y)
+        XFlush(XDisplay)
+        Thread.Sleep(30)
+        Idle()
+    End Sub
+
+    ''' <summary>Clicks a button (1 left, 2 middle, 3 right) at a point of a host window, the pointer moved there first.</summary>
+    Public Shared Sub Click(ByVal c As Control, ByVal at As Point, Optional ByVal button As Integer = 1)
+        MoveTo(c, at)
+        SendX(c, 4, at, 0, button)
+        SendX(c, 5, at, &H80 << button, button)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

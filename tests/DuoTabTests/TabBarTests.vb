@@ -42,14 +42,6 @@ Public Class TabBarTests
         m.Invoke(target, New Object() {e})
     End Sub
 
-    Private Shared Sub Click(ByVal t As ToolstripButtonWithCloseButton, ByVal button As MouseButtons, ByVal x As Integer)
-        HostFixture.Ui(Sub()
-                           Raise(t, "OnMouseDown", New MouseEventArgs(button, 1, x, 5, 0))
-                           Raise(t, "OnMouseUp", New MouseEventArgs(button, 1, x, 5, 0))
-                       End Sub)
-        HostFixture.Idle()
-    End Sub
-
     Private Shared Sub SetField(ByVal name As String, ByVal value As Object)
         GetType(DocumentsTabPanel).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(TP, value)
     End Sub
@@ -107,30 +99,50 @@ Public Class TabBarTests
         Return HostFixture.Ui(Function() Session.Main.CommandLine.History.Text.Split(New String() {"异常"}, StringSplitOptions.None).Length)
     End Function
 
+    ''' <summary>The pointer rests on a tab (its centre) until the strip's hover time has passed.</summary>
+    Private Shared Sub Hover(ByVal t As ToolstripButtonWithCloseButton)
+        HostFixture.MoveTo(TP.DocsPanels, Point.Empty)
+        HostFixture.MoveTo(TP.DocsPanels, Center(t))
+        Threading.Thread.Sleep(800)
+        HostFixture.Idle()
+    End Sub
+
     <Fact>
     Public Sub TabClickActivatesCloseCornerAndMiddleClickClose()
         Open("mouse-a.dwg")
         Open("mouse-b.dwg")
-        Dim a As ToolstripButtonWithCloseButton = Tab("mouse-a.dwg"), b As ToolstripButtonWithCloseButton = Tab("mouse-b.dwg")
+        Dim strip As ToolStrip = TP.DocsPanels
+        Dim count As Integer = HostFixture.Ui(Function() strip.Items.Count)
         Dim errorsBefore As Integer = Errors()
-        ' A tab whose thumbnail was never taken: hovering it shows its path alone.
-        HostFixture.Ui(Sub()
-                           a.Tag = New DocumentsTabPanel.DocumentAndThum(a.Tag.doc, Nothing, a.Tag.ver)
-                           Raise(a, "OnMouseHover", EventArgs.Empty)
-                       End Sub)
-        HostFixture.Idle()
-        Assert.Equal(errorsBefore, Errors())
-        Click(a, MouseButtons.Left, 5)
-        Assert.True(HostFixture.Ui(Function() a.ActiveDoc AndAlso CStr(AcadApp.DocumentManager.MdiActiveDocument.Name).EndsWith("mouse-a.dwg")))
+        ' A click in the middle of the second, then of the third tab activates it and closes nothing.
+        For i As Integer = 1 To 2
+            Dim t As ToolstripButtonWithCloseButton = HostFixture.Ui(Function() strip.Items(i))
+            HostFixture.Click(strip, Center(t))
+            Assert.Equal(count, HostFixture.Ui(Function() strip.Items.Count))
+            Assert.True(HostFixture.Ui(Function() t.ActiveDoc AndAlso AcadApp.DocumentManager.MdiActiveDocument Is t.Tag.doc))
+        Next
+        ' Resting on the tab left shows its thumbnail, taken when it was left; on a tab without
+        ' one, its path alone.
+        Dim second As ToolstripButtonWithCloseButton = HostFixture.Ui(Function() strip.Items(1))
+        Hover(second)
+        Dim shown As Func(Of Object) = Function() HostFixture.Ui(Function() GetType(DocumentsTabPanel).GetField("HBitmap", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(TP))
+        Assert.True(shown() IsNot Nothing AndAlso shown() Is HostFixture.Ui(Function() second.Tag.thum))
+        HostFixture.Ui(Sub() second.Tag = New DocumentsTabPanel.DocumentAndThum(second.Tag.doc, Nothing, second.Tag.ver))
+        Hover(second)
+        Assert.Null(shown())
+        Dim a As ToolstripButtonWithCloseButton = Tab("mouse-a.dwg"), b As ToolstripButtonWithCloseButton = Tab("mouse-b.dwg")
         ' A locked tab ignores the middle button.
         HostFixture.Ui(Sub() b.CloseLock = True)
-        Click(b, MouseButtons.Middle, 5)
+        HostFixture.Click(strip, Center(b), 2)
         Assert.NotNull(Tab("mouse-b.dwg"))
         HostFixture.Ui(Sub() b.CloseLock = False)
-        Click(b, MouseButtons.Middle, 5)
+        HostFixture.Click(strip, Center(b), 2)
         Assert.Null(Tab("mouse-b.dwg"))
-        Click(a, MouseButtons.Left, HostFixture.Ui(Function() a.Width - 5))
+        ' The close corner closes the tab; the pointer rests where it was, and the tab gone gets no hover.
+        HostFixture.Click(strip, HostFixture.Ui(Function() New Point(a.Bounds.Right - 5, a.Bounds.Top + 5)))
         Assert.Null(Tab("mouse-a.dwg"))
+        Threading.Thread.Sleep(800)
+        HostFixture.Idle()
         Assert.Equal(errorsBefore, Errors())
     End Sub
 
@@ -216,7 +228,7 @@ Public Class TabBarTests
         Dim t As ToolstripButtonWithCloseButton = Tab("rm.dwg")
         Dim menu As Action = Sub()
                                  HostFixture.Ui(Sub() TP.Rmenu.Close())
-                                 Click(t, MouseButtons.Right, 5)
+                                 HostFixture.Click(TP.DocsPanels, Center(t), 3)
                              End Sub
         menu()
         Assert.True(HostFixture.Ui(Function() TP.Rmenu.Visible))
