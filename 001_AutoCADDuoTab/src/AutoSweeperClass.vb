@@ -52,7 +52,7 @@ Friend Class AutoSweeperClass
                             FileIO.FileSystem.RenameFile(file, FileIO.FileSystem.GetName(file) & "." & Now().ToString.Replace("/", "").Replace(":", "") & ".!")
                     End Select
                     SuccessString = SuccessString & FileIO.FileSystem.GetName(file) & "  "
-                Catch ex As Exception
+                Catch ex As System.Exception
                     ErrorString = ErrorString & FileIO.FileSystem.GetName(file) & "  "
                 End Try
             Next

@@ -20,7 +20,7 @@ Partial Public Class DocumentsTabPanel
             crashs.DeleteValue(s1)
         Catch ex As Exception
         End Try
-        crashs.Close()
+        If crashs IsNot Nothing Then crashs.Close()
         Dim SdiMode As Integer = CInt(Application.GetSystemVariable("SDI"))
         If SdiMode = 0 Then
             ' Only the first tab whose document has an empty name, or throws when its Name is

@@ -91,6 +91,7 @@ Partial Public Class DocumentsTabPanel
         ExtraCMD.Visible = Not HideMenu
         Dim Back As String() = CStr(Regs.GetValue("BACKCLR", "240,240,240")).Split(",")
         BBclr = Color.FromArgb(Back(0), Back(1), Back(2))
+        TableLayoutPanel1.BackColor = BBclr : DocsPanels.BackColor = BBclr : MenuBa.BackColor = BBclr : ExtraCMD.BackColor = BBclr
         ShowCloseButton = Regs.GetValue("ShowCloseButton", 1) = 1
         ShortLabLength = Regs.GetValue("ShortLabLength", 0) = 1
         MaxLabLength = Regs.GetValue("MaxLabLength", 120)

@@ -1,7 +1,7 @@
 /* Stand-in for the Windows DLLs user32, shell32 and kernel32 under Mono: each entry point the
  * plug-in declares calls the managed function that the host registered at start in a table of
  * function pointers (Win32.vb does the work over Windows Forms). The plug-in's dllmap file
- * ("AutoCAD DuoTab.dll.config") maps the DLL names to this library. */
+ * ("AutoCAD DuoTab for 2006.dll.config") maps the DLL names to this library. */
 #include <stdint.h>
 
 typedef struct { int left, top, right, bottom; } RECT;

@@ -4,7 +4,7 @@ Imports AutoCAD_DuoTab
 
 ''' <summary>
 ''' Starts the AutoCAD stand-in host once for all the plug-in's tests, as its user starts it: the
-''' host opens the first drawing, loads "AutoCAD DuoTab.dll" (DuoTab.Initialize) and opens the
+''' host opens the first drawing, loads "AutoCAD DuoTab for 2006.dll" (DuoTab.Initialize) and opens the
 ''' others, on a thread of its own that runs the message loop. The registry is the test host's own
 ''' (HOME in test.runsettings), emptied first, so the plug-in starts as on its first run.
 ''' </summary>
@@ -24,7 +24,7 @@ Public Class HostFixture
         Directory.CreateDirectory(Folder)
         Dim first As String = Drawing("first.dwg", "AC1024", "Line|0|1|Continuous|0,0,0|50,50,0", "Circle|0|3|Continuous|20,10,0|8")
         Dim second As String = Drawing("second.dwg", "AC1018", "Line|0|2|Continuous|-20,0,0|20,0,0")
-        Dim plugin As String = Path.Combine(Path.GetDirectoryName(GetType(DuoTab).Assembly.Location), "AutoCAD DuoTab.dll")
+        Dim plugin As String = Path.Combine(Path.GetDirectoryName(GetType(DuoTab).Assembly.Location), "AutoCAD DuoTab for 2006.dll")
         ' The shell stand-ins (stubs/bin) as the start command puts them on PATH, logging here.
         Dim stubsBin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(plugin), "..", "..", "..", "..", "..", "stubs", "bin"))
         Environment.SetEnvironmentVariable("PATH", stubsBin & ":" & Environment.GetEnvironmentVariable("PATH"))

@@ -26,7 +26,9 @@ Public Class SettingsTests
     <Fact>
     Public Sub SettingsAreSavedAndShowOnTheBar()
         Dim tabs As Func(Of String()) = Function() HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().Select(Function(t) t.Text).ToArray())
+        Dim back As Color = Com.BBclr
         Settings(Sub(f)
+                     f.BackClrPanel.BackColor = Color.FromArgb(128, 255, 255)
                      f.HideExtBox.Checked = True
                      f.WhiteBox.Checked = True
                      f.BottomRadio.Checked = True
@@ -38,6 +40,13 @@ Public Class SettingsTests
             Assert.Equal({1, 1, 1, "DuoTab 经典"}, New Object() {Value("HideExtension"), Value("WHITE"), Value("BASESTLoc"), Value("THEMEICO")})
             ' The location is read at the next start: the bar stays on top.
             Assert.Equal(0, HostFixture.Ui(Function() CInt(Com.IsBaseLoc)))
+            ' The bar a start makes has the colour.
+            Dim colours As Color() = HostFixture.Ui(Function()
+                                                        Using bar As New DocumentsTabPanel()
+                                                            Return New Color() {bar.TableLayoutPanel1.BackColor, bar.DocsPanels.BackColor, bar.MenuBa.BackColor, bar.ExtraCMD.BackColor}
+                                                        End Using
+                                                    End Function)
+            Assert.All(colours, Sub(c) Assert.Equal(Color.FromArgb(128, 255, 255), c))
             ' The dialog shows the saved settings again.
             HostFixture.UiAsync(Sub() Call New AboutTab().ShowDialog())
             Dim f2 As AboutTab = HostFixture.WaitForm(Function(x) TypeOf x Is AboutTab)
@@ -45,6 +54,7 @@ Public Class SettingsTests
             HostFixture.Ui(Sub() f2.CancelButton1.PerformClick())
         Finally
             Settings(Sub(f)
+                         f.BackClrPanel.BackColor = back
                          f.HideExtBox.Checked = False
                          f.WhiteBox.Checked = False
                          f.TopRadio.Checked = True
@@ -63,6 +73,9 @@ Public Class SettingsTests
         File.WriteAllText(Path.Combine(folder, "plan.bak"), "")
         File.WriteAllText(Path.Combine(folder, "other.bak"), "")
         File.WriteAllText(Path.Combine(folder, "x.tmp"), "")
+        ' A name too long to take the time appended can't be renamed.
+        Dim stuck As String = New String("s"c, 240) & ".tmp"
+        File.WriteAllText(Path.Combine(folder, stuck), "")
         Settings(Sub(f)
                      f.ASBox.Text = "@me.bak;*.tmp"
                      f.ASRenameRadio.Checked = True
@@ -71,6 +84,7 @@ Public Class SettingsTests
             Assert.Equal({"@me.bak;*.tmp", 2}, New Object() {Value("AutoSweeper"), Value("AutoSweeperHandle")})
             HostFixture.Type("FILEDIA 0")
             HostFixture.UiAsync(Sub() AcadApp.DocumentManager.Open(drawing, False))
+            Assert.StartsWith(stuck & "  这些文件无法自动处理", HostFixture.AnswerMessageBox())
             Dim msg As String = HostFixture.AnswerMessageBox()
             Assert.Contains("plan.bak", msg)
             Assert.Contains("x.tmp", msg)
@@ -79,6 +93,7 @@ Public Class SettingsTests
             Assert.False(File.Exists(Path.Combine(folder, "plan.bak")))
             Assert.Single(Directory.GetFiles(folder, "plan.bak.*.!"))
             Assert.True(File.Exists(Path.Combine(folder, "other.bak")))
+            File.Delete(Path.Combine(folder, stuck))
             HostFixture.UiAsync(Sub() AcadApp.DocumentManager.MdiActiveDocument.CloseAndDiscard())
             HostFixture.Idle()
             ' Deleting: the renamed files do not match the patterns again.
@@ -95,32 +110,56 @@ Public Class SettingsTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub UninstallKeepingTheSettingsBlanksOnlyTheLoaderAtQuit()
-        Dim loader As Object = Value("LOADER")
+    ''' <summary>Copies a registry key with its values and subkeys.</summary>
+    Private Shared Sub CopyKey(ByVal from As String, ByVal [to] As String)
+        Using f As RegistryKey = Registry.CurrentUser.OpenSubKey(from), t As RegistryKey = Registry.CurrentUser.CreateSubKey([to])
+            For Each n As String In f.GetValueNames()
+                t.SetValue(n, f.GetValue(n), f.GetValueKind(n))
+            Next
+            For Each n As String In f.GetSubKeyNames()
+                CopyKey(from & "\" & n, [to] & "\" & n)
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>Uninstalls in the settings dialog, then quits as the host does on QUIT: QuitWillStart, then a drawing closed.</summary>
+    Private Shared Sub UninstallAndQuit(ByVal hold As Boolean)
+        HostFixture.Type("NEW")
         HostFixture.UiAsync(Sub() Call New AboutTab().ShowDialog())
         Dim f As AboutTab = HostFixture.WaitForm(Function(x) TypeOf x Is AboutTab)
         HostFixture.Ui(Sub()
                            f.AboutTabControl.SelectedIndex = 1
-                           f.HoldInisBox.Checked = True
+                           f.HoldInisBox.Checked = hold
                        End Sub)
         HostFixture.UiAsync(Sub() f.UninstallButton.PerformClick())
         HostFixture.AnswerMessageBox(DialogResult.Yes)
         HostFixture.WaitUntil(Function() Com.Unistalled)
         HostFixture.AnswerMessageBox()
         HostFixture.Ui(Sub() f.CancelButton1.PerformClick())
+        Assert.True(Com.Unistalled AndAlso Com.HoldInis = hold)
+        HostFixture.Ui(Sub() Call New DuoTab().AppQuit(Nothing, EventArgs.Empty))
+        HostFixture.Type("CLOSE")
+    End Sub
+
+    <Fact>
+    Public Sub UninstallBlanksTheLoaderOrDeletesTheKeyAtQuit()
+        Dim copy As String = Registration.ProductRootKey & "\DuoTabTests copy"
+        CopyKey(Key, copy)
+        Dim history As Integer = HostFixture.Ui(Function() Session.Main.CommandLine.History.Text.Length)
         Try
-            Assert.True(Com.Unistalled AndAlso Com.HoldInis)
-            ' As the host raises QuitWillStart on QUIT.
-            HostFixture.Ui(Sub() Call New DuoTab().AppQuit(Nothing, EventArgs.Empty))
+            UninstallAndQuit(True)
             Assert.Equal("", Value("LOADER"))
             Assert.Equal(1, Value("SHOWTHUM"))
+            ' Without 保留设置 the key goes, and the drawings close without an exception.
+            UninstallAndQuit(False)
+            Assert.Null(Registry.CurrentUser.OpenSubKey(Key))
+            Assert.DoesNotContain("异常", HostFixture.Ui(Function() Session.Main.CommandLine.History.Text.Substring(history)))
         Finally
             Com.Unistalled = False
             Com.HoldInis = False
-            Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
-                k.SetValue("LOADER", loader)
-            End Using
+            Registry.CurrentUser.DeleteSubKeyTree(Key, False)
+            CopyKey(copy, Key)
+            Registry.CurrentUser.DeleteSubKeyTree(copy)
             HostFixture.Ui(Sub() If Com.UseHotKey Then Com.SetHook())
         End Try
     End Sub

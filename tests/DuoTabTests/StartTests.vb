@@ -25,6 +25,8 @@ Public Class StartTests
             Assert.Equal(1, k.GetValue("SHOWTHUM"))
             Assert.NotNull(k.GetValue("BACKCLR"))
         End Using
+        ' A later start without the DLL, as AutoCAD starts once it is installed, loads the file LOADER names.
+        Assert.Contains(GetType(DuoTab).Assembly.Location, Registration.StartupApplications())
     End Sub
 
     <Fact>

@@ -42,7 +42,8 @@ Namespace Autodesk.AutoCAD.Host
                 If k Is Nothing Then Return list
                 For Each name As String In k.GetSubKeyNames()
                     Using a As RegistryKey = k.OpenSubKey(name)
-                        Dim loader As String = CStr(a.GetValue("LOADER", ""))
+                        ' LOADER is a Windows path: its "\" are this system's separators.
+                        Dim loader As String = CStr(a.GetValue("LOADER", "")).Replace("\"c, IO.Path.DirectorySeparatorChar)
                         If (CInt(a.GetValue("LOADCTRLS", 0)) And 2) <> 0 AndAlso CInt(a.GetValue("MANAGED", 0)) = 1 AndAlso IO.File.Exists(loader) Then list.Add(loader)
                     End Using
                 Next
