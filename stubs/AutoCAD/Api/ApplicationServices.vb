@@ -140,7 +140,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             If Not IO.File.Exists(full) Then Throw New Autodesk.AutoCAD.Runtime.Exception("eFileNotFound " & full)
             Dim doc As New Document(full, False)
             Start(doc)
-            doc.Database.ReadDwgFile(full)
+            DrawingFile.Read(doc.Database, full)
             doc.Modified = False
             Return Finish(doc)
         End Function
@@ -150,7 +150,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             If tpl <> "" AndAlso Not IO.File.Exists(tpl) Then tpl = IO.Path.Combine(Session.TemplateFolder, IO.Path.GetFileName(tpl))
             Dim doc As New Document(Session.NextDrawingName(), True)
             Start(doc)
-            If IO.File.Exists(tpl) Then doc.Database.ReadDwgFile(tpl)
+            If IO.File.Exists(tpl) Then DrawingFile.Read(doc.Database, tpl)
             doc.Modified = False
             Return Finish(doc)
         End Function
@@ -254,7 +254,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         End Sub
         Friend Sub SaveTo(ByVal fileName As String)
             fileName = IO.Path.GetFullPath(fileName)
-            _db.SaveAs(fileName)
+            DrawingFile.Write(_db, fileName)
             _name = fileName
             IsNamed = True
             Modified = False

@@ -4,12 +4,9 @@ Namespace Autodesk.AutoCAD.Colors
 
     Public NotInheritable Class Color
         Public ReadOnly ColorIndex As Short
-        Private Sub New(ByVal index As Short)
+        Friend Sub New(ByVal index As Short)
             ColorIndex = index
         End Sub
-        Public Shared Function FromColorIndex(ByVal method As ColorMethod, ByVal index As Short) As Color
-            Return New Color(index)
-        End Function
         Public ReadOnly Property ColorNameForDisplay() As String
             Get
                 Select Case ColorIndex
@@ -30,11 +27,5 @@ Namespace Autodesk.AutoCAD.Colors
             Return ColorNameForDisplay
         End Function
     End Class
-
-    Public Enum ColorMethod
-        ByLayer = &HC0
-        ByBlock = &HC1
-        ByAci = &HC3
-    End Enum
 
 End Namespace

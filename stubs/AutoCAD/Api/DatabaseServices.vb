@@ -8,8 +8,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Enum OpenMode
         ForRead = 0
-        ForWrite = 1
-        ForNotify = 2
     End Enum
 
     Public Structure Handle
@@ -29,11 +27,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Me.Db = db
             Me.Handle = New Handle(handle)
         End Sub
-        Public ReadOnly Property IsNull() As Boolean
-            Get
-                Return Db Is Nothing
-            End Get
-        End Property
         Public Shared Operator =(ByVal a As ObjectId, ByVal b As ObjectId) As Boolean
             Return a.Db Is b.Db AndAlso a.Handle.Value = b.Handle.Value
         End Operator
@@ -88,7 +81,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Structure
 
     Public Class DBObject
-        Implements IDisposable
         Friend _id As ObjectId
         Public ReadOnly Property ObjectId() As ObjectId
             Get
@@ -106,8 +98,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return New AcadEntity(Me)
             End Get
         End Property
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     ''' <summary>The ActiveX object of an entity, reached late-bound through DBObject.AcadObject.</summary>
@@ -133,7 +123,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return _layer
             End Get
             Set(ByVal value As String)
-                _layer = value : Changed()
+                _layer = value
             End Set
         End Property
         Public Property ColorIndex() As Integer
@@ -141,12 +131,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return _color
             End Get
             Set(ByVal value As Integer)
-                _color = value : Changed()
+                _color = value
             End Set
         End Property
         Public ReadOnly Property Color() As Autodesk.AutoCAD.Colors.Color
             Get
-                Return Autodesk.AutoCAD.Colors.Color.FromColorIndex(Autodesk.AutoCAD.Colors.ColorMethod.ByAci, CShort(_color))
+                Return New Autodesk.AutoCAD.Colors.Color(CShort(_color))
             End Get
         End Property
         Public Property Linetype() As String
@@ -154,7 +144,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return _linetype
             End Get
             Set(ByVal value As String)
-                _linetype = value : Changed()
+                _linetype = value
             End Set
         End Property
         Public MustOverride ReadOnly Property GeometricExtents() As Extents3d
@@ -162,9 +152,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend MustOverride Sub Move(ByVal v As Vector3d)
         ''' <summary>Geometry and attributes as written in the drawing file after the common fields.</summary>
         Friend MustOverride Function Geometry() As String
-        Friend Sub Changed()
-            If Not _id.IsNull Then _id.Db.RaiseModified(Me)
-        End Sub
     End Class
 
     Public Class Line
@@ -173,21 +160,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub New(ByVal startPoint As Point3d, ByVal endPoint As Point3d)
             _start = startPoint : _end = endPoint
         End Sub
-        Public Property StartPoint() As Point3d
+        Public ReadOnly Property StartPoint() As Point3d
             Get
                 Return _start
             End Get
-            Set(ByVal value As Point3d)
-                _start = value : Changed()
-            End Set
         End Property
-        Public Property EndPoint() As Point3d
+        Public ReadOnly Property EndPoint() As Point3d
             Get
                 Return _end
             End Get
-            Set(ByVal value As Point3d)
-                _end = value : Changed()
-            End Set
         End Property
         Public ReadOnly Property Length() As Double
             Get
@@ -218,25 +199,19 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Class Circle
         Inherits Entity
         Private _center As Point3d
-        Private _radius As Double
+        Private ReadOnly _radius As Double
         Public Sub New(ByVal center As Point3d, ByVal radius As Double)
             _center = center : _radius = radius
         End Sub
-        Public Property Center() As Point3d
+        Public ReadOnly Property Center() As Point3d
             Get
                 Return _center
             End Get
-            Set(ByVal value As Point3d)
-                _center = value : Changed()
-            End Set
         End Property
-        Public Property Radius() As Double
+        Public ReadOnly Property Radius() As Double
             Get
                 Return _radius
             End Get
-            Set(ByVal value As Double)
-                _radius = value : Changed()
-            End Set
         End Property
         Public Overrides ReadOnly Property GeometricExtents() As Extents3d
             Get
@@ -255,7 +230,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Class AttributeReference
         Inherits DBObject
         Private ReadOnly _tag As String
-        Private _text As String
+        Private ReadOnly _text As String
         Public Sub New(ByVal tag As String, ByVal text As String)
             _tag = tag : _text = text
         End Sub
@@ -264,13 +239,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return _tag
             End Get
         End Property
-        Public Property TextString() As String
+        Public ReadOnly Property TextString() As String
             Get
                 Return _text
             End Get
-            Set(ByVal value As String)
-                _text = value
-            End Set
         End Property
     End Class
 
@@ -304,22 +276,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return _name
             End Get
         End Property
-        Public Property Position() As Point3d
+        Public ReadOnly Property Position() As Point3d
             Get
                 Return _position
             End Get
-            Set(ByVal value As Point3d)
-                _position = value : Changed()
-            End Set
         End Property
         Public ReadOnly Property AttributeCollection() As AttributeCollection
             Get
                 Return _attCol
-            End Get
-        End Property
-        Friend ReadOnly Property Size() As Double
-            Get
-                Return _size
             End Get
         End Property
         Public Overrides ReadOnly Property GeometricExtents() As Extents3d
@@ -341,15 +305,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Class ObjectEventArgs
         Inherits EventArgs
-        Private ReadOnly _ob As DBObject
-        Public Sub New(ByVal ob As DBObject)
-            _ob = ob
-        End Sub
-        Public ReadOnly Property DBObject() As DBObject
-            Get
-                Return _ob
-            End Get
-        End Property
     End Class
     Public Delegate Sub ObjectEventHandler(ByVal sender As Object, ByVal e As ObjectEventArgs)
 
@@ -363,7 +318,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
     End Class
 
-    ''' <summary>A drawing's objects, the drawing file they come from and go to, and its version code.</summary>
+    ''' <summary>A drawing's objects and its version code (DrawingFile reads and writes them).</summary>
     Public Class Database
         Friend ReadOnly Objects As New Dictionary(Of Long, DBObject)
         Friend ReadOnly Entities As New List(Of Entity)
@@ -376,9 +331,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return _tm
             End Get
         End Property
-        Friend Sub RaiseModified(ByVal ob As DBObject)
-            RaiseEvent ObjectModified(Me, New ObjectEventArgs(ob))
-        End Sub
         Private Function Register(ByVal ob As DBObject) As ObjectId
             ob._id = New ObjectId(Me, _nextHandle)
             Objects(_nextHandle) = ob
@@ -395,7 +347,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Next
             End If
             Entities.Add(ent)
-            RaiseModified(ent)
+            RaiseEvent ObjectModified(Me, New ObjectEventArgs)
             Return ent.ObjectId
         End Function
         Friend Function GetObject(ByVal id As ObjectId) As DBObject
@@ -404,12 +356,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End If
             Return Objects(id.Handle.Value)
         End Function
-        Public Sub ReadDwgFile(ByVal fileName As String)
-            DrawingFile.Read(Me, fileName)
-        End Sub
-        Public Sub SaveAs(ByVal fileName As String)
-            DrawingFile.Write(Me, fileName)
-        End Sub
     End Class
 
     Public Class TransactionManager
@@ -424,8 +370,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return id.Db.GetObject(id)
         End Function
         Public Sub Commit()
-        End Sub
-        Public Sub Abort()
         End Sub
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub

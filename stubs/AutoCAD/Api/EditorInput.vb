@@ -13,7 +13,6 @@ Namespace Autodesk.AutoCAD.EditorInput
         [Error] = -5001
         Cancel = -5002
         OK = 5100
-        Keyword = -5005
     End Enum
 
     Public Class PromptOptions
@@ -91,11 +90,6 @@ Namespace Autodesk.AutoCAD.EditorInput
         Friend Sub New(ByVal ids As ObjectId())
             _ids = ids
         End Sub
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return _ids.Length
-            End Get
-        End Property
         Public Function GetObjectIds() As ObjectId()
             Return _ids
         End Function
@@ -152,18 +146,12 @@ Namespace Autodesk.AutoCAD.EditorInput
             RaiseEvent PointMonitor(Me, New PointMonitorEventArgs(New InputPointContext(paths.ToArray())))
         End Sub
 
-        Public Function GetString(ByVal message As String) As PromptResult
-            Return GetString(New PromptStringOptions(message))
-        End Function
         Public Function GetString(ByVal options As PromptStringOptions) As PromptResult
             Dim s As String = Session.ReadInput(options.Message, If(options.AllowSpaces, InputKind.Line, InputKind.Word))
             If s Is Nothing Then Return New PromptResult(PromptStatus.Cancel, "")
             Return New PromptResult(PromptStatus.OK, s)
         End Function
 
-        Public Function GetPoint(ByVal message As String) As PromptPointResult
-            Return GetPoint(New PromptPointOptions(message))
-        End Function
         Public Function GetPoint(ByVal options As PromptPointOptions) As PromptPointResult
             Do
                 Dim s As String = Session.ReadInput(options.Message, InputKind.Point)

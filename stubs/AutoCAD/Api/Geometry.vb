@@ -23,12 +23,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Shared Operator +(ByVal a As Point3d, ByVal v As Vector3d) As Point3d
             Return New Point3d(a.X + v.X, a.Y + v.Y, a.Z + v.Z)
         End Operator
-        Public Shared Operator =(ByVal a As Point3d, ByVal b As Point3d) As Boolean
-            Return a.X = b.X AndAlso a.Y = b.Y AndAlso a.Z = b.Z
-        End Operator
-        Public Shared Operator <>(ByVal a As Point3d, ByVal b As Point3d) As Boolean
-            Return Not a = b
-        End Operator
         Public Overrides Function ToString() As String
             Return "(" & X & "," & Y & "," & Z & ")"
         End Function
@@ -39,9 +33,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Sub New(ByVal x As Double, ByVal y As Double)
             Me.X = x : Me.Y = y
         End Sub
-        Public Overrides Function ToString() As String
-            Return "(" & X & "," & Y & ")"
-        End Function
     End Structure
 
     Public Structure Vector3d
@@ -49,9 +40,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Sub New(ByVal x As Double, ByVal y As Double, ByVal z As Double)
             Me.X = x : Me.Y = y : Me.Z = z
         End Sub
-        Public Overrides Function ToString() As String
-            Return "(" & X & "," & Y & "," & Z & ")"
-        End Function
     End Structure
 
 End Namespace

@@ -9,24 +9,18 @@ Namespace Autodesk.AutoCAD.Runtime
 
     <Flags()> _
     Public Enum CommandFlags
-        Modal = 0
-        Transparent = 1
-        UsePickSet = 2
         Redraw = 4
-        Session = &H200000
     End Enum
 
     <AttributeUsage(AttributeTargets.Method, AllowMultiple:=True)> _
     Public Class CommandMethodAttribute
         Inherits Attribute
         Public ReadOnly GlobalName As String
-        Public ReadOnly Flags As CommandFlags
         Public Sub New(ByVal globalName As String)
             Me.GlobalName = globalName
         End Sub
         Public Sub New(ByVal globalName As String, ByVal flags As CommandFlags)
             Me.GlobalName = globalName
-            Me.Flags = flags
         End Sub
     End Class
 

@@ -39,30 +39,17 @@ Namespace Autodesk.AutoCAD.Windows
         End Property
         ''' <summary>Closes the drawing as the CLOSE command does (asks when unsaved).</summary>
         Public Sub Close()
-            Dim w As DrawingWindow = TryCast(_control, DrawingWindow)
-            If w IsNot Nothing Then
-                Commands.CloseDocument(w.Document)
-            Else
-                DirectCast(_control, Form).Close()
-            End If
+            Commands.CloseDocument(DirectCast(_control, DrawingWindow).Document)
         End Sub
     End Class
 
     Public Enum PaneStyles
         Normal = 1
-        NoBorders = 2
-        PopOut = 4
-        Command = 8
         Stretch = 16
     End Enum
 
     Public Class StatusBarMouseDownEventArgs
         Inherits EventArgs
-        Public ReadOnly Button As MouseButtons
-        Public ReadOnly X, Y As Integer
-        Public Sub New(ByVal button As MouseButtons, ByVal x As Integer, ByVal y As Integer)
-            Me.Button = button : Me.X = x : Me.Y = y
-        End Sub
     End Class
     Public Delegate Sub StatusBarMouseDownEventHandler(ByVal sender As Object, ByVal e As StatusBarMouseDownEventArgs)
 
@@ -73,7 +60,7 @@ Namespace Autodesk.AutoCAD.Windows
         Public Event MouseDown As StatusBarMouseDownEventHandler
         Public Sub New()
             Label.ImageScaling = ToolStripItemImageScaling.None
-            AddHandler Label.MouseDown, Sub(s, e) RaiseEvent MouseDown(Me, New StatusBarMouseDownEventArgs(e.Button, e.X, e.Y))
+            AddHandler Label.MouseDown, Sub(s, e) RaiseEvent MouseDown(Me, New StatusBarMouseDownEventArgs)
         End Sub
         Public Property Text() As String
             Get
@@ -106,7 +93,7 @@ Namespace Autodesk.AutoCAD.Windows
             End Get
             Set(ByVal value As PaneStyles)
                 _style = value
-                Label.BorderSides = If((value And PaneStyles.NoBorders) <> 0, ToolStripStatusLabelBorderSides.None, ToolStripStatusLabelBorderSides.All)
+                Label.BorderSides = ToolStripStatusLabelBorderSides.All
             End Set
         End Property
     End Class
@@ -133,10 +120,6 @@ Namespace Autodesk.AutoCAD.Windows
         Public Sub Insert(ByVal index As Integer, ByVal pane As Pane)
             _panes.Insert(index, pane)
             _strip.Items.Insert(index, pane.Label)
-        End Sub
-        Public Sub Remove(ByVal pane As Pane)
-            _panes.Remove(pane)
-            _strip.Items.Remove(pane.Label)
         End Sub
     End Class
 
@@ -185,14 +168,6 @@ Namespace Autodesk.AutoCAD.Windows
             End Get
             Set(ByVal value As Size)
                 _form.MinimumSize = value
-            End Set
-        End Property
-        Public Property Size() As Size
-            Get
-                Return _form.Size
-            End Get
-            Set(ByVal value As Size)
-                _form.Size = value
             End Set
         End Property
         Public Property Visible() As Boolean
