@@ -16,11 +16,6 @@ Namespace Autodesk.AutoCAD.Host
                 Return If(_doc.IsNamed, _doc.Name, "")
             End Get
         End Property
-        Public ReadOnly Property Name() As String
-            Get
-                Return IO.Path.GetFileName(_doc.Name)
-            End Get
-        End Property
         Public ReadOnly Property Saved() As Boolean
             Get
                 Return Not _doc.Modified

@@ -15,7 +15,7 @@ Namespace Autodesk.AutoCAD.Host
 
     Public Module Commands
         Private ReadOnly Table As New Dictionary(Of String, Action)(StringComparer.OrdinalIgnoreCase) From { _
-            {"QSAVE", AddressOf QSave}, {"SAVE", AddressOf SaveAsCmd}, {"SAVEAS", AddressOf SaveAsCmd}, _
+            {"QSAVE", Sub() QSave(Doc)}, {"SAVE", Sub() SaveAsCmd(Doc)}, {"SAVEAS", Sub() SaveAsCmd(Doc)}, _
             {"-PLOT", AddressOf PlotCmd}, _
             {"CLOSE", AddressOf CloseCmd}, {"NEW", AddressOf NewCmd}, {"QNEW", AddressOf NewCmd}, {"OPEN", AddressOf OpenCmd}, _
             {"LINE", AddressOf LineCmd}, {"ZOOM", AddressOf ZoomCmd}, {"COPYCLIP", AddressOf CopyClip}, {"PASTECLIP", AddressOf PasteClip}, _
@@ -77,17 +77,15 @@ Namespace Autodesk.AutoCAD.Host
             Return s
         End Function
 
-        Private Sub QSave()
-            Dim d As Document = Doc
+        Private Sub QSave(ByVal d As Document)
             If d.IsNamed Then
                 d.SaveTo(d.Name)
             Else
-                SaveAsCmd()
+                SaveAsCmd(d)
             End If
         End Sub
 
-        Private Sub SaveAsCmd()
-            Dim d As Document = Doc
+        Private Sub SaveAsCmd(ByVal d As Document)
             d.SaveTo(AskFile("输入文件名 <" & IO.Path.GetFileName(d.Name) & ">:", True, d.Name))
         End Sub
 
@@ -100,7 +98,7 @@ Namespace Autodesk.AutoCAD.Host
                     Case DialogResult.Yes
                         Application.DocumentManager.MdiActiveDocument = d
                         Try
-                            QSave()
+                            QSave(d)
                         Catch ex As CancelCommand
                             Return False
                         End Try
@@ -216,13 +214,13 @@ Namespace Autodesk.AutoCAD.Host
         End Sub
 
         ''' <summary>Picks objects one by one (click or handle) until Enter.</summary>
-        Private Function SelectObjects() As List(Of Entity)
+        Private Function SelectObjects(ByVal d As Document) As List(Of Entity)
             Dim list As New List(Of Entity)
             Do
                 Dim s As String = Ask("选择对象:", InputKind.Entity)
                 If s = "" Then Exit Do
                 Dim pt As Point3d
-                Dim e As Entity = Session.FindEntity(Doc, s, pt)
+                Dim e As Entity = Session.FindEntity(d, s, pt)
                 If e IsNot Nothing AndAlso Not list.Contains(e) Then list.Add(e)
                 Session.Main.CommandLine.Write("找到 " & list.Count & " 个" & vbLf)
             Loop
@@ -231,8 +229,7 @@ Namespace Autodesk.AutoCAD.Host
 
         ''' <summary>Puts the objects on the clipboard as "AutoCAD.r18" (their drawing lines) with a picture of them.</summary>
         Private Sub CopyClip()
-            Dim d As Document = Doc
-            Dim sel As List(Of Entity) = SelectObjects()
+            Dim sel As List(Of Entity) = SelectObjects(Doc)
             If sel.Count = 0 Then Return
             Dim text As New Text.StringBuilder
             For Each e As Entity In sel

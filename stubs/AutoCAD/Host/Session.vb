@@ -326,12 +326,6 @@ Namespace Autodesk.AutoCAD.Host
             Main.Close()
             Return True
         End Function
-
-        Public ReadOnly Property IsQuitting() As Boolean
-            Get
-                Return Quitting
-            End Get
-        End Property
     End Module
 
 End Namespace
