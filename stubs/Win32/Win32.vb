@@ -32,14 +32,11 @@ Namespace Stubs.Win32
         Private Delegate Function FnP_PI(ByVal a As IntPtr, ByVal b As Integer) As IntPtr
         Private Delegate Function FnP_I(ByVal a As Integer) As IntPtr
         Private Delegate Function FnI_I(ByVal a As Integer) As Integer
-        Private Delegate Function FnI_II(ByVal a As Integer, ByVal b As Integer) As Integer
-        Private Delegate Function FnI_III(ByVal a As Integer, ByVal b As Integer, ByVal c As Integer) As Integer
         Private Delegate Function FnI_IIII(ByVal a As Integer, ByVal b As Integer, ByVal c As Integer, ByVal d As Integer) As Integer
         Private Delegate Function FnI_IPII(ByVal a As Integer, ByVal b As IntPtr, ByVal c As Integer, ByVal d As Integer) As Integer
         Private Delegate Function FnI_PIIIIII(ByVal a As IntPtr, ByVal b As Integer, ByVal c As Integer, ByVal d As Integer, ByVal e As Integer, ByVal f As Integer, ByVal g As Integer) As Integer
         Private Delegate Function FnP_PIPP(ByVal a As IntPtr, ByVal b As Integer, ByVal c As IntPtr, ByVal d As IntPtr) As IntPtr
         Private Delegate Function FnP_PPIPP(ByVal a As IntPtr, ByVal b As IntPtr, ByVal c As Integer, ByVal d As IntPtr, ByVal e As IntPtr) As IntPtr
-        Private Delegate Function FnP_PPI(ByVal a As IntPtr, ByVal b As IntPtr, ByVal c As Integer) As IntPtr
         Private Delegate Function FnP_PIIPI(ByVal a As IntPtr, ByVal b As Integer, ByVal c As Integer, ByVal d As IntPtr, ByVal e As Integer) As IntPtr
         Private Delegate Function FnI() As Integer
         Private Delegate Sub RegisterFn(ByVal index As Integer, ByVal f As IntPtr)
@@ -88,16 +85,14 @@ Namespace Stubs.Win32
             Dim fns As [Delegate]() = { _
                 New FnP_P(AddressOf GetParent), New FnP_PP(AddressOf SetParent), _
                 New FnI_PP(AddressOf GetWindowRect), New FnI_PP(AddressOf GetClientRect), New FnI_PP(AddressOf ClientToScreen), _
-                New FnI_PIIIIII(AddressOf SetWindowPos), New FnI_P(AddressOf SetForegroundWindow), New FnI_P(AddressOf IsWindow), _
+                New FnI_PIIIIII(AddressOf SetWindowPos), New FnI_P(AddressOf SetForegroundWindow), _
                 New FnI_PPI(AddressOf GetClassName), New FnI_PPI(AddressOf EnumChildWindows), New FnP_PIPP(AddressOf SendMessage), _
                 New FnP_PI(AddressOf GetWindowLong), New FnI_PIP(AddressOf SetWindowLong), New FnP_PPIPP(AddressOf CallWindowProc), _
                 New FnI_IPII(AddressOf SetWindowsHookEx), New FnI_IIII(AddressOf CallNextHookEx), New FnI_I(AddressOf UnhookWindowsHookEx), _
                 New FnI_P(AddressOf AddClipboardFormatListener), New FnI_P(AddressOf RemoveClipboardFormatListener), _
                 New FnP_I(AddressOf SetClipboardViewer), New FnI_PP(AddressOf ChangeClipboardChain), _
                 New FnP_P(AddressOf GetDC), New FnI_I(AddressOf GetWindowDC), New FnI_PP(AddressOf ReleaseDC), New FnI_P(AddressOf DestroyIcon), _
-                New FnI_PI(AddressOf KillTimer), New FnI_P(AddressOf UpdateWindow), New FnI_PPI(AddressOf InvalidateRect), _
-                New FnI_III(AddressOf SetClassLong), New FnI_II(AddressOf GetClassLong), _
-                New FnP_PPI(AddressOf ExtractIcon), New FnP_PIIPI(AddressOf ExtractIconEx), New FnI(AddressOf GetCurrentThreadId), _
+                New FnI_PI(AddressOf KillTimer), New FnP_PIIPI(AddressOf ExtractIconEx), New FnI(AddressOf GetCurrentThreadId), _
                 New FnI_P(AddressOf ShellExecuteEx)}
             For i As Integer = 0 To fns.Length - 1
                 Keep.Add(fns(i))
@@ -153,12 +148,17 @@ Namespace Stubs.Win32
                     ' As in Windows, the window keeps its coordinates, now counted in the parent.
                     VirtualParents(child) = parent
                     f.Owner = p.FindForm()
-                    f.Location = p.PointToScreen(f.Location + New Size(p.Padding.Left, p.Padding.Top))
+                    f.Location = ClientPointToScreen(p, f.Location)
                 End If
             ElseIf p IsNot Nothing Then
                 p.Controls.Add(c)
             End If
             Return old
+        End Function
+
+        ''' <summary>A point of a window's client area on the screen: a host window's client area lies within its Padding (NonClient).</summary>
+        Private Function ClientPointToScreen(ByVal c As Control, ByVal pt As Point) As Point
+            Return c.PointToScreen(pt + New Size(c.Padding.Left, c.Padding.Top))
         End Function
 
         Private Function ScreenRect(ByVal c As Control) As Rectangle
@@ -190,7 +190,7 @@ Namespace Stubs.Win32
         Private Function ClientToScreen(ByVal h As IntPtr, ByVal pt As IntPtr) As Integer
             Dim c As Control = Win(h)
             If c Is Nothing Then Return 0
-            Dim p As Point = c.PointToScreen(New Point(Marshal.ReadInt32(pt, 0), Marshal.ReadInt32(pt, 4)) + New Size(c.Padding.Left, c.Padding.Top))
+            Dim p As Point = ClientPointToScreen(c, New Point(Marshal.ReadInt32(pt, 0), Marshal.ReadInt32(pt, 4)))
             Marshal.WriteInt32(pt, 0, p.X) : Marshal.WriteInt32(pt, 4, p.Y)
             Return 1
         End Function
@@ -204,7 +204,7 @@ Namespace Stubs.Win32
             If (flags And SWP_NOMOVE) = 0 Then
                 If VirtualParents.ContainsKey(h) Then
                     Dim p As Control = Win(VirtualParents(h))
-                    c.Location = p.PointToScreen(New Point(x, y) + New Size(p.Padding.Left, p.Padding.Top))
+                    c.Location = ClientPointToScreen(p, New Point(x, y))
                 Else
                     c.Location = New Point(x, y)
                 End If
@@ -227,8 +227,7 @@ Namespace Stubs.Win32
             Dim p As IntPtr = Marshal.AllocHGlobal(3 * 16 + IntPtr.Size)
             Try
                 For i As Integer = 0 To 2
-                    Marshal.WriteInt32(p, i * 16, bounds.Left) : Marshal.WriteInt32(p, i * 16 + 4, bounds.Top)
-                    Marshal.WriteInt32(p, i * 16 + 8, bounds.Right) : Marshal.WriteInt32(p, i * 16 + 12, bounds.Bottom)
+                    WriteRect(IntPtr.Add(p, i * 16), bounds)
                 Next
                 Marshal.WriteIntPtr(p, 48, IntPtr.Zero)
                 Dim m As Message = Message.Create(h, &H83, New IntPtr(1), p)
@@ -245,10 +244,6 @@ Namespace Stubs.Win32
             Dim f As Form = c.FindForm()
             If f IsNot Nothing Then f.Activate()
             Return 1
-        End Function
-
-        Private Function IsWindow(ByVal h As IntPtr) As Integer
-            Return If(Win(h) Is Nothing, 0, 1)
         End Function
 
         Private Function GetClassName(ByVal h As IntPtr, ByVal buf As IntPtr, ByVal max As Integer) As Integer
@@ -308,10 +303,7 @@ Namespace Stubs.Win32
 
         ''' <summary>Calls a procedure that GetWindowLong gave: a set one, or the window's own processing.</summary>
         Private Function CallWindowProc(ByVal prev As IntPtr, ByVal h As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
-            For Each kv As KeyValuePair(Of IntPtr, IntPtr) In DefaultTokens
-                If kv.Value = prev Then Return DefaultProcess(h, msg, wParam, lParam)
-            Next
-            If prev = IntPtr.Zero Then Return DefaultProcess(h, msg, wParam, lParam)
+            If prev = IntPtr.Zero OrElse DefaultTokens.ContainsValue(prev) Then Return DefaultProcess(h, msg, wParam, lParam)
             Return CallPointer(prev, GetType(WndProc), h, msg, wParam, lParam)
         End Function
 
@@ -347,30 +339,8 @@ Namespace Stubs.Win32
             Return DefaultProcess(h, msg, wParam, lParam)
         End Function
 
-        Private Function UpdateWindow(ByVal h As IntPtr) As Integer
-            Dim c As Control = Win(h)
-            If c Is Nothing Then Return 0
-            c.Update()
-            Return 1
-        End Function
-
-        Private Function InvalidateRect(ByVal h As IntPtr, ByVal rect As IntPtr, ByVal bErase As Integer) As Integer
-            Dim c As Control = Win(h)
-            If c Is Nothing Then Return 0
-            c.Invalidate(Rectangle.FromLTRB(Marshal.ReadInt32(rect, 0), Marshal.ReadInt32(rect, 4), Marshal.ReadInt32(rect, 8), Marshal.ReadInt32(rect, 12)))
-            Return 1
-        End Function
-
         ''' <summary>No Win32 timer is ever set here, so there is none to kill.</summary>
         Private Function KillTimer(ByVal h As IntPtr, ByVal id As Integer) As Integer
-            Return 0
-        End Function
-
-        ''' <summary>A window handle does not fit the Integer the code declares: answers 0.</summary>
-        Private Function SetClassLong(ByVal h As Integer, ByVal index As Integer, ByVal value As Integer) As Integer
-            Return 0
-        End Function
-        Private Function GetClassLong(ByVal h As Integer, ByVal index As Integer) As Integer
             Return 0
         End Function
 
@@ -437,10 +407,6 @@ Namespace Stubs.Win32
             Catch ex As Exception
                 Return IntPtr.Zero
             End Try
-        End Function
-
-        Private Function ExtractIcon(ByVal inst As IntPtr, ByVal file As IntPtr, ByVal index As Integer) As IntPtr
-            Return LoadIcon(Marshal.PtrToStringAnsi(file))
         End Function
 
         Private Function ExtractIconEx(ByVal file As IntPtr, ByVal index As Integer, ByVal large As Integer, ByVal small As IntPtr, ByVal n As Integer) As IntPtr
