@@ -509,7 +509,8 @@ Partial Public Class Form1
     ''清单清空
 
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
-        ' Clearing the count together with the list keeps Button10 from reading past the list.
+        ' The count is cleared together with the list, so Button11 counts again from 0. Button10
+        ' sets the count to the number of ListView3 entries itself before it reads them.
         TextBox6.Text = 0
         ListView3.Items.Clear()
     End Sub
