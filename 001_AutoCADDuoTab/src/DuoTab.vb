@@ -271,7 +271,7 @@ Public Class DuoTab
             Global.AutoCAD_DuoTab.UDP.UDPSet.ShowDialog()
         Else
             ' Messages go to the address in SendTo, the broadcast address unless it is set.
-            Dim SendTo As System.Net.IPAddress = System.Net.IPAddress.Parse(My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll").GetValue("SendTo", System.Net.IPAddress.Broadcast.ToString))
+            Dim SendTo As System.Net.IPAddress = Global.AutoCAD_DuoTab.UDP.SendToAddress()
             Dim ed As Editor = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
             Dim pr2 As PromptResult
             Dim pso As New PromptStringOptions("发送内容 或 指令")

@@ -130,7 +130,7 @@ Public Class LocalWorkSet
 		' instance.
 		If ShowOne AndAlso CeTabControl1.SelectedIndex = 1 Then
 			' Sent to the address in SendTo, the broadcast address unless it is set.
-			UDP.Send(New Net.IPEndPoint(Net.IPAddress.Parse(My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey + "\Applications\" + "AutoCAD Duotab.dll").GetValue("SendTo", Net.IPAddress.Broadcast.ToString)), UDP.UsePort),
+			UDP.Send(New Net.IPEndPoint(UDP.SendToAddress(), UDP.UsePort),
 					 New MessageClass("L", MessageClass.MsgFlags.Online, _
 									  UDP.WorkName, Nothing, "", "", "").CovertToString)
 			ShowOne = False

@@ -265,6 +265,14 @@ Friend Module UDP
         End If
     End Function
 
+    ''' <summary>
+    ''' The address messages and the online request are sent to: SendTo under the plug-in's key,
+    ''' the broadcast address unless it is set.
+    ''' </summary>
+    Public Function SendToAddress() As IPAddress
+        Return IPAddress.Parse(My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll").GetValue("SendTo", IPAddress.Broadcast.ToString))
+    End Function
+
 
     '得到本机ipv4地址
     Public Function GetIp() As System.Net.IPAddress

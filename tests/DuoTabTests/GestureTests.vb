@@ -1,17 +1,10 @@
 Imports AutoCAD_DuoTab
-Imports Microsoft.Win32
 
 ''' <summary>D20 mouse gestures: right-drags in a drawing's view, through GestureClass's window procedure.</summary>
 <Collection("Host")>
 Public Class GestureTests
-    Private Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
-
     Private Shared Function View() As Control
         Return HostFixture.Ui(Function() Control.FromHandle(AcadApp.DocumentManager.MdiActiveDocument.Window.Handle).Controls.OfType(Of DrawingView)().First())
-    End Function
-
-    Private Shared Function ActiveName() As String
-        Return HostFixture.Ui(Function() Path.GetFileName(AcadApp.DocumentManager.MdiActiveDocument.Name))
     End Function
 
     ''' <summary>A right-drag from the middle of the view: strokes of 12 steps of 10 pixels each way.</summary>
@@ -46,9 +39,7 @@ Public Class GestureTests
         HostFixture.Type("SHORTCUTMENU")
         HostFixture.Type("0")
         SetGestures(True)
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
-            Assert.Equal(1, k.GetValue("UseGesture"))
-        End Using
+        Assert.Equal(1, HostFixture.Value("UseGesture"))
         Dim third As String = HostFixture.Drawing("third.dwg", "AC1024", "Line|0|1|Continuous|0,0,0|5,5,0")
         Try
             HostFixture.Type("FILEDIA 0")
@@ -57,9 +48,9 @@ Public Class GestureTests
             Dim names As String() = HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().Select(Function(t) Path.GetFileName(CStr(t.Tag.doc.Name))).ToArray())
             Dim i As Integer = Array.IndexOf(names, "third.dwg")
             Gesture(Left)
-            Assert.Equal(names(i - 1), ActiveName())
+            Assert.Equal(names(i - 1), HostFixture.ActiveName())
             Gesture(Right)
-            Assert.Equal("third.dwg", ActiveName())
+            Assert.Equal("third.dwg", HostFixture.ActiveName())
             Gesture(Up)
             Assert.Equal(names.Length + 1, HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Count))
             HostFixture.UiAsync(Sub() AcadApp.DocumentManager.MdiActiveDocument.CloseAndDiscard())
@@ -67,9 +58,9 @@ Public Class GestureTests
             HostFixture.Ui(Sub() AcadApp.DocumentManager.MdiActiveDocument = Com.TP.DocsPanels.Items(i).Tag.doc)
             ' Down then right closes the drawing; right then left opens the last closed file again.
             Gesture(Down, Right)
-            Assert.DoesNotContain("third.dwg", HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().Select(Function(t) t.Text).ToArray()))
+            Assert.DoesNotContain("third.dwg", HostFixture.Tabs())
             Gesture(Right, Left)
-            Assert.Equal("third.dwg", ActiveName())
+            Assert.Equal("third.dwg", HostFixture.ActiveName())
             HostFixture.UiAsync(Sub() AcadApp.DocumentManager.MdiActiveDocument.CloseAndDiscard())
             HostFixture.Idle()
         Finally
@@ -82,10 +73,10 @@ Public Class GestureTests
     <Fact>
     Public Sub RightDragDoesNothingWhenGesturesAreOff()
         Dim count As Integer = HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Count)
-        Dim active As String = ActiveName()
+        Dim active As String = HostFixture.ActiveName()
         Gesture(Up)
         Gesture(Left)
         Assert.Equal(count, HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Count))
-        Assert.Equal(active, ActiveName())
+        Assert.Equal(active, HostFixture.ActiveName())
     End Sub
 End Class

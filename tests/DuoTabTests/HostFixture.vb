@@ -1,6 +1,7 @@
 Imports System.Threading
 Imports System.Runtime.InteropServices
 Imports AutoCAD_DuoTab
+Imports Microsoft.Win32
 
 ''' <summary>
 ''' Starts the AutoCAD stand-in host once for all the plug-in's tests, as its user starts it: the
@@ -13,6 +14,8 @@ Public Class HostFixture
 
     ''' <summary>The drawings and files the tests make, in the test host's own home.</summary>
     Public Shared ReadOnly Folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "files")
+    ''' <summary>The plug-in's registry key, under HKCU.</summary>
+    Public Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
     Private ReadOnly UiThread As Thread
 
     Public Sub New()
@@ -20,7 +23,7 @@ Public Class HostFixture
         If home.StartsWith("/tmp/") AndAlso Directory.Exists(Path.Combine(home, ".mono")) Then Directory.Delete(Path.Combine(home, ".mono"), True)
         If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
         ' The update check at the bar's start asks this machine (no server there), not the vendor's site.
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey(Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll").SetValue("UpdateUrl", "http://127.0.0.1:9/")
+        Registry.CurrentUser.CreateSubKey(Key).SetValue("UpdateUrl", "http://127.0.0.1:9/")
         Directory.CreateDirectory(Folder)
         Dim first As String = Drawing("first.dwg", "AC1024", "Line|0|1|Continuous|0,0,0|50,50,0", "Circle|0|3|Continuous|20,10,0|8")
         Dim second As String = Drawing("second.dwg", "AC1018", "Line|0|2|Continuous|-20,0,0|20,0,0")
@@ -52,6 +55,56 @@ Public Class HostFixture
 
     ''' <summary>What the shell stand-ins were asked to show or open.</summary>
     Public Shared ReadOnly ShellLog As String = Path.Combine(Folder, "shell.log")
+
+    ''' <summary>A value of the plug-in's key.</summary>
+    Public Shared Function Value(ByVal name As String) As Object
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
+            Return k.GetValue(name)
+        End Using
+    End Function
+
+    ''' <summary>The values of a key of the plug-in's (made if missing), each read with the key opened for it alone.</summary>
+    Public Shared Function Values(ByVal subKey As String) As Dictionary(Of String, Object)
+        Using k As RegistryKey = Registry.CurrentUser.CreateSubKey(Key & "\" & subKey)
+            Return k.GetValueNames().ToDictionary(Function(n) n, Function(n) k.GetValue(n))
+        End Using
+    End Function
+
+    ''' <summary>Replaces the values of a key of the plug-in's.</summary>
+    Public Shared Sub SetValues(ByVal subKey As String, ByVal values As Dictionary(Of String, Object))
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key & "\" & subKey, True)
+            For Each n As String In k.GetValueNames()
+                k.DeleteValue(n)
+            Next
+            For Each kv As KeyValuePair(Of String, Object) In values
+                k.SetValue(kv.Key, kv.Value)
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>The texts of the bar's tabs, in order.</summary>
+    Public Shared Function Tabs() As String()
+        Return Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().Select(Function(t) t.Text).ToArray())
+    End Function
+
+    ''' <summary>The file name of the active drawing.</summary>
+    Public Shared Function ActiveName() As String
+        Return Ui(Function() Path.GetFileName(AcadApp.DocumentManager.MdiActiveDocument.Name))
+    End Function
+
+    ''' <summary>What the host's command line has shown.</summary>
+    Public Shared Function CommandLine() As String
+        Return Ui(Function() Session.Main.CommandLine.History.Text)
+    End Function
+
+    ''' <summary>Raises a protected event method (OnMouseUp...) on the host's thread, as the toolkit does for a user's action.</summary>
+    Public Shared Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
+        Ui(Sub()
+               Dim m As Reflection.MethodInfo = target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, New Type() {e.GetType()}, Nothing)
+               If m Is Nothing Then m = target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+               m.Invoke(target, New Object() {e})
+           End Sub)
+    End Sub
 
     ''' <summary>Starts code on the host's thread without waiting: for code that shows a modal dialog.</summary>
     Public Shared Sub UiAsync(ByVal a As Action)
@@ -96,7 +149,7 @@ Public Class HostFixture
                 If Ui(condition) Then Return
             Catch ex As Exception
             End Try
-            If sw.ElapsedMilliseconds > timeout Then Throw New TimeoutException("condition not met; command line:" & vbLf & Ui(Function() Session.Main.CommandLine.History.Text))
+            If sw.ElapsedMilliseconds > timeout Then Throw New TimeoutException("condition not met; command line:" & vbLf & CommandLine())
             Thread.Sleep(50)
         Loop
     End Sub

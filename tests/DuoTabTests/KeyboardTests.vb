@@ -4,17 +4,11 @@ Imports Microsoft.Win32
 ''' <summary>D17 MagicHook and D18 built-in shortcuts, through Com.MyKeyboardProc as the host's keyboard hook calls it.</summary>
 <Collection("Host")>
 Public Class KeyboardTests
-    Private Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
-
     Private Shared ReadOnly Property Input() As Control
         Get
             Return Session.Main.CommandLine.Input
         End Get
     End Property
-
-    Private Shared Function ActiveName() As String
-        Return HostFixture.Ui(Function() Path.GetFileName(AcadApp.DocumentManager.MdiActiveDocument.Name))
-    End Function
 
     Private Shared Function ActiveTab() As String
         Return HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().First(Function(t) t.ActiveDoc).Text)
@@ -23,7 +17,7 @@ Public Class KeyboardTests
     <Fact>
     Public Sub MagicHookBindingsMadeInTheEditorAct()
         HostFixture.Type("NEW")
-        Dim drawing As String = ActiveName()
+        Dim drawing As String = HostFixture.ActiveName()
         HostFixture.UiAsync(Sub() Call New MagicHookWin().ShowDialog())
         Dim w As MagicHookWin = HostFixture.WaitForm(Function(f) TypeOf f Is MagicHookWin)
         Dim tips As Func(Of String) = Function() HostFixture.Ui(Function() w.ShowTips1.TipsText)
@@ -47,7 +41,7 @@ Public Class KeyboardTests
         Assert.Equal("该组合键已经被指定", tips())
         commit("Shift", "K", 3, "")
         HostFixture.Ui(Sub() w.Close())
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key & "\MagicHooks")
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key & "\MagicHooks")
             Assert.Equal({"Ctrl+Q|0|LINE 0,0 10,10 ", "Shift+K|3|"}, k.GetValueNames().OrderBy(Function(n) n).Select(Function(n) CStr(k.GetValue(n))).ToArray())
         End Using
         Try
@@ -60,7 +54,7 @@ Public Class KeyboardTests
             Assert.Equal("x", HostFixture.Ui(Function() Input.Text))
         Finally
             HostFixture.Ui(Sub() Input.Text = "")
-            Registry.CurrentUser.DeleteSubKeyTree(Key & "\MagicHooks")
+            Registry.CurrentUser.DeleteSubKeyTree(HostFixture.Key & "\MagicHooks")
             HostFixture.Ui(Sub() MagicHookSub.ReinitMHList())
             HostFixture.UiAsync(Sub() AcadApp.DocumentManager.MdiActiveDocument.CloseAndDiscard())
             HostFixture.Idle()
@@ -70,7 +64,7 @@ Public Class KeyboardTests
     <Fact>
     Public Sub BuiltInShortcutsMoveBetweenDrawingsLayoutsAndMenus()
         HostFixture.Ui(Sub() Input.Focus())
-        Dim tabs As String() = HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().Select(Function(t) t.Text).ToArray())
+        Dim tabs As String() = HostFixture.Tabs()
         ' Alt+2 activates the second tab, Alt+9 a tab that is not there: nothing.
         HostFixture.PressKeys(Input, "Alt_L", "2")
         Assert.Equal(tabs(1), ActiveTab())
@@ -90,9 +84,7 @@ Public Class KeyboardTests
         ' Ctrl+~ hides the menus and saves it, and shows them again.
         HostFixture.PressKeys(Input, "Control_L", "grave")
         Assert.False(HostFixture.Ui(Function() Com.TP.MenuBa.Visible))
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
-            Assert.Equal(1, k.GetValue("HideMenu"))
-        End Using
+        Assert.Equal(1, HostFixture.Value("HideMenu"))
         HostFixture.PressKeys(Input, "Control_L", "grave")
         Assert.True(HostFixture.Ui(Function() Com.TP.MenuBa.Visible))
         ' Ctrl+Up opens a new drawing.

@@ -4,8 +4,6 @@ Imports Microsoft.Win32
 ''' <summary>D21 settings dialog, D28 AutoSweeper and D29 uninstall at quit.</summary>
 <Collection("Host")>
 Public Class SettingsTests
-    Private Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
-
     ''' <summary>Opens the settings dialog, changes it and presses 确定.</summary>
     Private Shared Sub Settings(ByVal change As Action(Of AboutTab))
         HostFixture.UiAsync(Sub() Call New AboutTab().ShowDialog())
@@ -17,15 +15,8 @@ Public Class SettingsTests
         HostFixture.Idle()
     End Sub
 
-    Private Shared Function Value(ByVal name As String) As Object
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
-            Return k.GetValue(name)
-        End Using
-    End Function
-
     <Fact>
     Public Sub SettingsAreSavedAndShowOnTheBar()
-        Dim tabs As Func(Of String()) = Function() HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().Select(Function(t) t.Text).ToArray())
         Dim back As Color = Com.BBclr
         Settings(Sub(f)
                      f.BackClrPanel.BackColor = Color.FromArgb(128, 255, 255)
@@ -35,9 +26,9 @@ Public Class SettingsTests
                      f.ThemeList.SelectedItem = "DuoTab 经典"
                  End Sub)
         Try
-            Assert.Contains("first", tabs())
+            Assert.Contains("first", HostFixture.Tabs())
             Assert.True(HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().All(Function(t) t.ForeColor = Color.White)))
-            Assert.Equal({1, 1, 1, "DuoTab 经典"}, New Object() {Value("HideExtension"), Value("WHITE"), Value("BASESTLoc"), Value("THEMEICO")})
+            Assert.Equal({1, 1, 1, "DuoTab 经典"}, New Object() {HostFixture.Value("HideExtension"), HostFixture.Value("WHITE"), HostFixture.Value("BASESTLoc"), HostFixture.Value("THEMEICO")})
             ' The location is read at the next start: the bar stays on top.
             Assert.Equal(0, HostFixture.Ui(Function() CInt(Com.IsBaseLoc)))
             ' The bar a start makes has the colour.
@@ -61,7 +52,7 @@ Public Class SettingsTests
                          f.ThemeList.SelectedItem = "预设"
                      End Sub)
         End Try
-        Assert.Contains("first.dwg", tabs())
+        Assert.Contains("first.dwg", HostFixture.Tabs())
     End Sub
 
     <Fact>
@@ -81,7 +72,7 @@ Public Class SettingsTests
                      f.ASRenameRadio.Checked = True
                  End Sub)
         Try
-            Assert.Equal({"@me.bak;*.tmp", 2}, New Object() {Value("AutoSweeper"), Value("AutoSweeperHandle")})
+            Assert.Equal({"@me.bak;*.tmp", 2}, New Object() {HostFixture.Value("AutoSweeper"), HostFixture.Value("AutoSweeperHandle")})
             HostFixture.Type("FILEDIA 0")
             HostFixture.UiAsync(Sub() AcadApp.DocumentManager.Open(drawing, False))
             Assert.StartsWith(stuck & "  这些文件无法自动处理", HostFixture.AnswerMessageBox())
@@ -144,21 +135,21 @@ Public Class SettingsTests
     <Fact>
     Public Sub UninstallBlanksTheLoaderOrDeletesTheKeyAtQuit()
         Dim copy As String = Registration.ProductRootKey & "\DuoTabTests copy"
-        CopyKey(Key, copy)
-        Dim history As Integer = HostFixture.Ui(Function() Session.Main.CommandLine.History.Text.Length)
+        CopyKey(HostFixture.Key, copy)
+        Dim history As Integer = HostFixture.CommandLine().Length
         Try
             UninstallAndQuit(True)
-            Assert.Equal("", Value("LOADER"))
-            Assert.Equal(1, Value("SHOWTHUM"))
+            Assert.Equal("", HostFixture.Value("LOADER"))
+            Assert.Equal(1, HostFixture.Value("SHOWTHUM"))
             ' Without 保留设置 the key goes, and the drawings close without an exception.
             UninstallAndQuit(False)
-            Assert.Null(Registry.CurrentUser.OpenSubKey(Key))
-            Assert.DoesNotContain("异常", HostFixture.Ui(Function() Session.Main.CommandLine.History.Text.Substring(history)))
+            Assert.Null(Registry.CurrentUser.OpenSubKey(HostFixture.Key))
+            Assert.DoesNotContain("异常", HostFixture.CommandLine().Substring(history))
         Finally
             Com.Unistalled = False
             Com.HoldInis = False
-            Registry.CurrentUser.DeleteSubKeyTree(Key, False)
-            CopyKey(copy, Key)
+            Registry.CurrentUser.DeleteSubKeyTree(HostFixture.Key, False)
+            CopyKey(copy, HostFixture.Key)
             Registry.CurrentUser.DeleteSubKeyTree(copy)
             HostFixture.Ui(Sub() If Com.UseHotKey Then Com.SetHook())
         End Try

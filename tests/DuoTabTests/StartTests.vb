@@ -4,12 +4,6 @@ Imports Microsoft.Win32
 ''' <summary>D1 load and D2 tabs that follow the drawings.</summary>
 <Collection("Host")>
 Public Class StartTests
-    Private Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
-
-    Private Shared Function Tabs() As String()
-        Return HostFixture.Ui(Function() Com.TP.DocsPanels.Items.Cast(Of ToolstripButtonWithCloseButton)().Select(Function(t) t.Text).ToArray())
-    End Function
-
     <Fact>
     Public Sub LoadDocksTheBarWithOneTabPerDrawing()
         HostFixture.Idle()
@@ -18,13 +12,11 @@ Public Class StartTests
         Dim barTop As Integer = HostFixture.Ui(Function() Com.PureN.Top)
         Dim areaTop As Integer = HostFixture.Ui(Function() Session.Main.DrawingArea.PointToScreen(Point.Empty).Y)
         Assert.Equal(areaTop, barTop)
-        Assert.Contains("first.dwg", Tabs())
-        Assert.Contains("second.dwg", Tabs())
+        Assert.Contains("first.dwg", HostFixture.Tabs())
+        Assert.Contains("second.dwg", HostFixture.Tabs())
         ' Ining wrote the defaults that the next start reads back.
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key)
-            Assert.Equal(1, k.GetValue("SHOWTHUM"))
-            Assert.NotNull(k.GetValue("BACKCLR"))
-        End Using
+        Assert.Equal(1, HostFixture.Value("SHOWTHUM"))
+        Assert.NotNull(HostFixture.Value("BACKCLR"))
         ' A later start without the DLL, as AutoCAD starts once it is installed, loads the file LOADER names.
         Assert.Contains(GetType(DuoTab).Assembly.Location, Registration.StartupApplications())
     End Sub
@@ -32,24 +24,24 @@ Public Class StartTests
     <Fact>
     Public Sub TabsFollowNewEditSaveAndClose()
         HostFixture.Type("NEW")
-        Dim name As String = HostFixture.Ui(Function() Path.GetFileName(AcadApp.DocumentManager.MdiActiveDocument.Name))
-        Assert.Contains(name, Tabs())
+        Dim name As String = HostFixture.ActiveName()
+        Assert.Contains(name, HostFixture.Tabs())
         HostFixture.Type("LINE 0,0 10,10 ")
-        Assert.Contains(name & "*", Tabs())
+        Assert.Contains(name & "*", HostFixture.Tabs())
         Dim saved As String = Path.Combine(HostFixture.Folder, "saved.dwg")
         HostFixture.Ui(Sub() Session.SetSystemVariable("FILEDIA", 0))
         HostFixture.Type("QSAVE")
         HostFixture.Type(saved)
-        Assert.Contains("saved.dwg", Tabs())
+        Assert.Contains("saved.dwg", HostFixture.Tabs())
         Assert.StartsWith("AC1024", File.ReadAllText(saved))
         HostFixture.Type("CLOSE")
-        Assert.DoesNotContain("saved.dwg", Tabs())
+        Assert.DoesNotContain("saved.dwg", HostFixture.Tabs())
         Assert.Equal(saved, HostFixture.Ui(Function() Com.TP.ClosedFile.Last()))
         ' A drawing opened from disk is held in CrashDeal while it is open.
         HostFixture.Type("OPEN")
         HostFixture.Type(saved)
-        Assert.Contains("saved.dwg", Tabs())
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key & "\CrashDeal")
+        Assert.Contains("saved.dwg", HostFixture.Tabs())
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key & "\CrashDeal")
             Assert.Contains(saved, k.GetValueNames())
         End Using
     End Sub

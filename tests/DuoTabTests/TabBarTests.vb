@@ -10,8 +10,6 @@ Imports Microsoft.Win32
 ''' </summary>
 <Collection("Host")>
 Public Class TabBarTests
-    Private Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
-
     Private Shared ReadOnly Property TP() As DocumentsTabPanel
         Get
             Return Com.TP
@@ -33,13 +31,6 @@ Public Class TabBarTests
                            Dim t As ToolstripButtonWithCloseButton = Tab(name)
                            If t IsNot Nothing Then t.Tag.doc.CloseAndDiscard()
                        End Sub)
-    End Sub
-
-    ''' <summary>Raises a protected event method (OnMouseUp...) as the toolkit does for a user's action.</summary>
-    Private Shared Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
-        Dim m As MethodInfo = target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {e.GetType()}, Nothing)
-        If m Is Nothing Then m = target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance)
-        m.Invoke(target, New Object() {e})
     End Sub
 
     Private Shared Sub SetField(ByVal name As String, ByVal value As Object)
@@ -76,27 +67,8 @@ Public Class TabBarTests
         End Get
     End Property
 
-    ''' <summary>The values of a key of the plug-in's, each read with the key opened for it alone.</summary>
-    Private Shared Function Values(ByVal subKey As String) As Dictionary(Of String, Object)
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key & "\" & subKey)
-            Return k.GetValueNames().ToDictionary(Function(n) n, Function(n) k.GetValue(n))
-        End Using
-    End Function
-
-    ''' <summary>Replaces the values of a key of the plug-in's.</summary>
-    Private Shared Sub SetValues(ByVal subKey As String, ByVal values As Dictionary(Of String, Object))
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key & "\" & subKey, True)
-            For Each n As String In k.GetValueNames()
-                k.DeleteValue(n)
-            Next
-            For Each kv As KeyValuePair(Of String, Object) In values
-                k.SetValue(kv.Key, kv.Value)
-            Next
-        End Using
-    End Sub
-
     Private Shared Function Errors() As Integer
-        Return HostFixture.Ui(Function() Session.Main.CommandLine.History.Text.Split(New String() {"异常"}, StringSplitOptions.None).Length)
+        Return HostFixture.CommandLine().Split(New String() {"异常"}, StringSplitOptions.None).Length
     End Function
 
     ''' <summary>The pointer rests on a tab (its centre) until the strip's hover time has passed.</summary>
@@ -186,7 +158,7 @@ Public Class TabBarTests
             HostFixture.Ui(Sub() AcadApp.DocumentManager.MdiActiveDocument = Tab(name).Tag.doc)
             HostFixture.Type("LINE 0,0 5,5 ")
         Next
-        HostFixture.Ui(Sub() Raise(TP.MainMenuS, "OnKeyDown", New KeyEventArgs(Keys.S)))
+        HostFixture.Raise(TP.MainMenuS, "OnKeyDown", New KeyEventArgs(Keys.S))
         HostFixture.Idle()
         Assert.Contains("5,5,0", File.ReadAllText(m1))
         Assert.Contains("5,5,0", File.ReadAllText(m2))
@@ -204,12 +176,12 @@ Public Class TabBarTests
     <Fact>
     Public Sub CrashListOffersTheOneDrawingLeftOpen()
         Dim file As String = HostFixture.Drawing("crash.dwg", "AC1024", "Circle|0|1|Continuous|0,0,0|5")
-        Dim kept As Dictionary(Of String, Object) = Values("CrashDeal")
+        Dim kept As Dictionary(Of String, Object) = HostFixture.Values("CrashDeal")
         ' A name with no folder is no file to offer.
-        SetValues("CrashDeal", New Dictionary(Of String, Object) From {{"Drawing9.dwg", "Opened"}})
+        HostFixture.SetValues("CrashDeal", New Dictionary(Of String, Object) From {{"Drawing9.dwg", "Opened"}})
         Invoke("LoadCrashfiles")
         Assert.False(HostFixture.Ui(Function() TP.Crashdeal.Enabled))
-        SetValues("CrashDeal", New Dictionary(Of String, Object) From {{file, "Opened"}})
+        HostFixture.SetValues("CrashDeal", New Dictionary(Of String, Object) From {{file, "Opened"}})
         Invoke("LoadCrashfiles")
         Assert.True(HostFixture.Ui(Function() TP.Crashdeal.Enabled))
         Dim entry As ToolStripItem = HostFixture.Ui(Function() TP.CrashFiles.Items(TP.CrashFiles.Items.Count - 1))
@@ -219,7 +191,7 @@ Public Class TabBarTests
         Assert.NotNull(Tab("crash.dwg"))
         Assert.False(HostFixture.Ui(Function() TP.Crashdeal.Enabled))
         Discard("crash.dwg")
-        SetValues("CrashDeal", kept)
+        HostFixture.SetValues("CrashDeal", kept)
     End Sub
 
     <Fact>
@@ -232,7 +204,7 @@ Public Class TabBarTests
                              End Sub
         menu()
         Assert.True(HostFixture.Ui(Function() TP.Rmenu.Visible))
-        HostFixture.UiAsync(Sub() Raise(TP.SetRemark, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 40, 5, 0)))
+        HostFixture.UiAsync(Sub() HostFixture.Raise(TP.SetRemark, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 40, 5, 0)))
         Dim dialog As GetRemarkName = HostFixture.WaitForm(Function(f) TypeOf f Is GetRemarkName)
         HostFixture.Ui(Sub()
                            dialog.RemarkName.Text = "Ground floor"
@@ -241,7 +213,7 @@ Public Class TabBarTests
         HostFixture.WaitUntil(Function() Not dialog.Visible)
         HostFixture.Idle()
         Assert.Equal("Ground floor.dwg", HostFixture.Ui(Function() t.Text))
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key & "\Remark")
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key & "\Remark")
             Assert.Equal("Ground floor.dwg", k.GetValue(file))
         End Using
         ' With extensions hidden the remark, longer than the file name, loses its own.
@@ -253,7 +225,7 @@ Public Class TabBarTests
         ' The remark cleared with the mark at the menu's right end.
         HostFixture.Ui(Sub() TP.HideExtension = False)
         menu()
-        HostFixture.Ui(Sub() Raise(TP.SetRemark, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, TP.Rmenu.Width - 5, 5, 0)))
+        HostFixture.Ui(Sub() HostFixture.Raise(TP.SetRemark, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, TP.Rmenu.Width - 5, 5, 0)))
         Assert.Equal("rm.dwg", HostFixture.Ui(Function() t.Text))
         ' Closed without related files listed, the menu keeps its last item.
         HostFixture.Ui(Sub() TP.Rmenu.Close())
@@ -281,7 +253,7 @@ Public Class TabBarTests
         Dim count As Integer = HostFixture.Ui(Function() strip.Items.Count)
         HostFixture.Ui(Sub()
                            TP.InAddNewDwgRegion = True
-                           Raise(strip, "OnMouseUp", blank)
+                           HostFixture.Raise(strip, "OnMouseUp", blank)
                        End Sub)
         Assert.Equal(count + 1, HostFixture.Ui(Function() strip.Items.Count))
         HostFixture.Ui(Sub() AcadApp.DocumentManager.MdiActiveDocument.CloseAndDiscard())
@@ -290,7 +262,7 @@ Public Class TabBarTests
         File.WriteAllText(AppFolder & "/AutoCAD DuoTab Template/plan.dwt", "AC1024" & vbLf)
         HostFixture.Ui(Sub()
                            TP.InAddNewDwgRegion = True
-                           Raise(strip, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, blank.X, 5, 0))
+                           HostFixture.Raise(strip, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, blank.X, 5, 0))
                        End Sub)
         Assert.Equal({"默认模板(acadiso.dwt)", "", "plan.dwt"}, HostFixture.Ui(Function() TP.DwtFiles.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text).ToArray()))
         HostFixture.Ui(Sub() TP.DwtFiles.Close())
@@ -301,13 +273,13 @@ Public Class TabBarTests
                            Dim files As New Specialized.StringCollection
                            files.AddRange(New String() {recent, HostFixture.ShellLog})
                            Clipboard.SetFileDropList(files)
-                           Raise(strip, "OnDoubleClick", EventArgs.Empty)
+                           HostFixture.Raise(strip, "OnDoubleClick", EventArgs.Empty)
                        End Sub)
         Assert.Equal({"recent.dwg"}, HostFixture.Ui(Function() TP.SysDwg.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text).ToArray()))
         HostFixture.Ui(Sub()
                            TP.SysDwg.Close()
                            Clipboard.Clear()
-                           Raise(strip, "OnDoubleClick", EventArgs.Empty)
+                           HostFixture.Raise(strip, "OnDoubleClick", EventArgs.Empty)
                        End Sub)
         Assert.Equal(0, HostFixture.Ui(Function() TP.SysDwg.Items.Count))
         ' Press and hold: the files closed last first; one picked opens again.
@@ -326,14 +298,14 @@ Public Class TabBarTests
 
     <Fact>
     Public Sub FavouritesPinReorderRemoveAndKeepTheOrder()
-        Dim kept As Dictionary(Of String, Object) = Values("WorkGroupStick")
+        Dim kept As Dictionary(Of String, Object) = HostFixture.Values("WorkGroupStick")
         Dim files As String() = {HostFixture.Drawing("fav-1.dwg", "AC1024"), HostFixture.Drawing("fav-2.dwg", "AC1024")}
-        SetValues("WorkGroupStick", New Dictionary(Of String, Object) From {{"Stick000", files(0)}, {"Stick001", files(1)}})
+        HostFixture.SetValues("WorkGroupStick", New Dictionary(Of String, Object) From {{"Stick000", files(0)}, {"Stick001", files(1)}})
         ' A tab dropped on the menu bar is pinned.
         Dim pinned As String = Open("fav-3.dwg")
         HostFixture.Ui(Sub() SetField("DragTbn", Tab("fav-3.dwg")))
         Drop(TP.MenuBa, pinned, HostFixture.Ui(Function() New Point(TP.MenuBa.Width - 3, 3)))
-        Assert.Equal(pinned, Values("WorkGroupStick")("Stick002"))
+        Assert.Equal(pinned, HostFixture.Values("WorkGroupStick")("Stick002"))
         HostFixture.Ui(Sub() TP.WorkGroup.PerformClick())
         Dim rows As FileBang() = HostFixture.Ui(Function() Com.WGS.Panel2.Controls.Cast(Of FileBang)().OrderBy(Function(r) r.index).ToArray())
         Assert.Equal({"fav-1.dwg", "fav-2.dwg", "fav-3.dwg"}, rows.Select(Function(r) r.Title).ToArray())
@@ -345,15 +317,15 @@ Public Class TabBarTests
         HostFixture.WaitUntil(Function() rows(0).Top = 25 AndAlso rows(1).Top = 50 AndAlso rows(2).Top = 0)
         ' The remove button of the middle row (fav-1).
         HostFixture.Ui(Sub()
-                           Raise(rows(0), "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 250, 5, 0))
-                           Raise(rows(0), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 250, 5, 0))
+                           HostFixture.Raise(rows(0), "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 250, 5, 0))
+                           HostFixture.Raise(rows(0), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 250, 5, 0))
                        End Sub)
         HostFixture.WaitUntil(Function() rows(1).Top = 25)
         ' Losing activation, the popup keeps the new order.
-        HostFixture.Ui(Sub() Raise(Com.WGS, "OnDeactivate", EventArgs.Empty))
-        Assert.Equal({pinned, files(1)}, Values("WorkGroupStick").OrderBy(Function(kv) kv.Key).Select(Function(kv) CStr(kv.Value)).ToArray())
+        HostFixture.Raise(Com.WGS, "OnDeactivate", EventArgs.Empty)
+        Assert.Equal({pinned, files(1)}, HostFixture.Values("WorkGroupStick").OrderBy(Function(kv) kv.Key).Select(Function(kv) CStr(kv.Value)).ToArray())
         Discard("fav-3.dwg")
-        SetValues("WorkGroupStick", kept)
+        HostFixture.SetValues("WorkGroupStick", kept)
     End Sub
 
     <Fact>

@@ -6,7 +6,7 @@ Imports Microsoft.Win32
 ''' <summary>D19 object info tips: the dialog's settings, and the tip over the entity under the cursor.</summary>
 <Collection("Host")>
 Public Class TipsTests
-    Private Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll\BuffTips"
+    Private Shared ReadOnly Key As String = HostFixture.Key & "\BuffTips"
 
     ''' <summary>Puts the cursor on a point of the active drawing, as a user moves the mouse there.</summary>
     Private Shared Function Hover(ByVal x As Double, ByVal y As Double) As Point

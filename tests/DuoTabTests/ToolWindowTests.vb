@@ -9,7 +9,6 @@ Imports Autodesk.AutoCAD.ApplicationServices
 ''' </summary>
 <Collection("Host")>
 Public Class ToolWindowTests
-    Private Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
     Private Shared ReadOnly AcadFolder As String = Path.GetDirectoryName(GetType(Session).Assembly.Location)
 
     Private Shared Function Doc(ByVal name As String) As Document
@@ -39,11 +38,6 @@ Public Class ToolWindowTests
                                   Return v.ToWorld(New Point(v.Width \ 2, v.Height \ 2))
                               End Function)
     End Function
-
-    ''' <summary>Raises an event of a control as the toolkit does (double-click, key, drop).</summary>
-    Private Shared Sub Raise(ByVal c As Control, ByVal handler As String, ByVal e As EventArgs)
-        HostFixture.Ui(Sub() c.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {e}))
-    End Sub
 
     Private Shared Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) New Control() {x}.Concat(Descendants(x)))
@@ -123,7 +117,7 @@ Public Class ToolWindowTests
         Dim pasted As Document = Scratch("clip.dwg")
         ' The older entry (the line) is pasted by a double-click; its refill of the clipboard is
         ' not collected again.
-        Raise(HostFixture.Ui(Function() list.Controls(1)), "OnDoubleClick", EventArgs.Empty)
+        HostFixture.Raise(HostFixture.Ui(Function() list.Controls(1)), "OnDoubleClick", EventArgs.Empty)
         HostFixture.WaitUntil(Function() Session.IsWaiting)
         HostFixture.Type("100,100")
         Assert.True(HasEntityAt(pasted, 125, 125))
@@ -133,24 +127,24 @@ Public Class ToolWindowTests
         HostFixture.Type("COPYCLIP 125,125 ")
         HostFixture.WaitUntil(Function() list.Controls.Count = n + 3)
         HostFixture.Ui(Sub() pasted.CloseAndDiscard())
-        Raise(CommonUse.ClipBoardC.ClearAllClip, "OnClick", EventArgs.Empty)
+        HostFixture.Raise(CommonUse.ClipBoardC.ClearAllClip, "OnClick", EventArgs.Empty)
     End Sub
 
     <Fact>
     Public Sub ClipboardDoubleClickModeIsKept()
         Dim list As FlowLayoutPanel = Palette()
-        Raise(CommonUse.ClipBoardC.ClipMode, "OnClick", EventArgs.Empty)
+        HostFixture.Raise(CommonUse.ClipBoardC.ClipMode, "OnClick", EventArgs.Empty)
         Try
-            Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key & "\ClipBoard")
+            Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key & "\ClipBoard")
                 Assert.Equal(CommonUse.DbMode, k.GetValue("DBMODE"))
             End Using
             ' Only the clipboard is refilled: no paste command runs.
             Activate(Doc("first.dwg"))
             HostFixture.Type("COPYCLIP 25,25 ")
             HostFixture.WaitUntil(Function() list.Controls.Count > 0)
-            Raise(HostFixture.Ui(Function() list.Controls(0)), "OnDoubleClick", EventArgs.Empty)
+            HostFixture.Raise(HostFixture.Ui(Function() list.Controls(0)), "OnDoubleClick", EventArgs.Empty)
             HostFixture.Idle()
-            Assert.EndsWith("选定项已重新填充到系统剪贴板" & vbCrLf, HostFixture.Ui(Function() Session.Main.CommandLine.History.Text))
+            Assert.EndsWith("选定项已重新填充到系统剪贴板" & vbCrLf, HostFixture.CommandLine())
             ' The palette of the next start reads the mode back.
             Dim mode As Integer = CommonUse.DbMode
             HostFixture.Ui(Sub()
@@ -162,8 +156,8 @@ Public Class ToolWindowTests
                            End Sub)
             Assert.Equal(mode, CommonUse.DbMode)
         Finally
-            If CommonUse.DbMode = 0 Then Raise(CommonUse.ClipBoardC.ClipMode, "OnClick", EventArgs.Empty)
-            Raise(CommonUse.ClipBoardC.ClearAllClip, "OnClick", EventArgs.Empty)
+            If CommonUse.DbMode = 0 Then HostFixture.Raise(CommonUse.ClipBoardC.ClipMode, "OnClick", EventArgs.Empty)
+            HostFixture.Raise(CommonUse.ClipBoardC.ClearAllClip, "OnClick", EventArgs.Empty)
         End Try
     End Sub
 
@@ -186,18 +180,13 @@ Public Class ToolWindowTests
             HostFixture.WaitUntil(Function() c.FlowLayoutPanel1.Controls.Count = 1)
         Finally
             HostFixture.Ui(Sub() f.Dispose())
-            Raise(CommonUse.ClipBoardC.ClearAllClip, "OnClick", EventArgs.Empty)
+            HostFixture.Raise(CommonUse.ClipBoardC.ClearAllClip, "OnClick", EventArgs.Empty)
         End Try
     End Sub
 
     <Fact>
     Public Sub ExtraCommandButtonIsEditedAndRuns()
-        Dim saved As New Dictionary(Of String, Object)
-        Using k As RegistryKey = Registry.CurrentUser.CreateSubKey(Key & "\ExtraB")
-            For Each v As String In k.GetValueNames()
-                saved(v) = k.GetValue(v)
-            Next
-        End Using
+        Dim saved As Dictionary(Of String, Object) = HostFixture.Values("ExtraB")
         HostFixture.UiAsync(Sub() Com.TP.ExTraButtons.PerformClick())
         Dim ed As ExtraEditerForm = HostFixture.WaitForm(Function(f) TypeOf f Is ExtraEditerForm)
         HostFixture.Ui(Sub()
@@ -225,14 +214,7 @@ Public Class ToolWindowTests
         Assert.True(HasEntityAt(d, 3.5, 3.5))
         HostFixture.Ui(Sub() d.CloseAndDiscard())
         HostFixture.Ui(Sub() button.Dispose())
-        Using k As RegistryKey = Registry.CurrentUser.CreateSubKey(Key & "\ExtraB")
-            For Each v As String In k.GetValueNames()
-                k.DeleteValue(v)
-            Next
-            For Each v As KeyValuePair(Of String, Object) In saved
-                k.SetValue(v.Key, v.Value)
-            Next
-        End Using
+        HostFixture.SetValues("ExtraB", saved)
     End Sub
 
     <Fact>
@@ -284,12 +266,12 @@ Public Class ToolWindowTests
         Dim item As ListViewItem = HostFixture.Ui(Function() m.Dlllist.Items.Cast(Of ListViewItem)().First(Function(i) String.Equals(i.Text, "Tool.dll", StringComparison.OrdinalIgnoreCase)))
         ' A double-click below the items does nothing.
         Cursor.Position = at(New Point(5, HostFixture.Ui(Function() m.Dlllist.ClientSize.Height) - 5))
-        Raise(m.Dlllist, "OnDoubleClick", EventArgs.Empty)
+        HostFixture.Raise(m.Dlllist, "OnDoubleClick", EventArgs.Empty)
         Cursor.Position = at(HostFixture.Ui(Function() item.SubItems(2).Bounds.Location + New Size(3, 3)))
-        Raise(m.Dlllist, "OnDoubleClick", EventArgs.Empty)
+        HostFixture.Raise(m.Dlllist, "OnDoubleClick", EventArgs.Empty)
         Dim box As CeTextbox = HostFixture.Ui(Function() m.Dlllist.Controls.OfType(Of CeTextbox)().Single())
         HostFixture.Ui(Sub() box.Text = "说明")
-        Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        HostFixture.Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Registration.ProductRootKey & "\Applications\Tool.dll")
             Assert.Equal("说明", k.GetValue("DESCRIPTION"))
         End Using
@@ -318,7 +300,7 @@ Public Class ToolWindowTests
         Assert.EndsWith("*", HostFixture.Ui(Function() node.Text))
         ' Renamed with unsaved edits: the file is renamed, the text kept.
         Dim old As String = HostFixture.Ui(Function() node.Text.TrimEnd("*"c))
-        Raise(js.ScrTV, "OnAfterLabelEdit", New NodeLabelEditEventArgs(node, "jstest"))
+        HostFixture.Raise(js.ScrTV, "OnAfterLabelEdit", New NodeLabelEditEventArgs(node, "jstest"))
         Assert.True(File.Exists(Path.Combine(folder, "jstest.scr")))
         Assert.False(File.Exists(Path.Combine(folder, old & ".scr")))
         HostFixture.Ui(Sub() node.Text = "jstest")
@@ -354,9 +336,9 @@ Public Class ToolWindowTests
         Next
         HostFixture.Ui(Sub() Com.TP.Batch.PerformClick())
         Dim b As BatchWindow = HostFixture.Ui(Function() Com.BatchW)
-        Raise(b.FileList, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, dwgs), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        HostFixture.Raise(b.FileList, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, dwgs), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
         HostFixture.Ui(Sub() b.LispList.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "batchtest.lsp").Selected = True)
-        Raise(b.LispList, "OnDoubleClick", EventArgs.Empty)
+        HostFixture.Raise(b.LispList, "OnDoubleClick", EventArgs.Empty)
         HostFixture.UiAsync(Sub() b.SaveasPreset.PerformClick())
         Dim ask As GetPresetName = HostFixture.WaitForm(Function(f) TypeOf f Is GetPresetName)
         HostFixture.Ui(Sub()
@@ -376,15 +358,15 @@ Public Class ToolWindowTests
         Assert.All(HostFixture.Ui(Function() b.FileList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()), Sub(t) Assert.Equal("*完成：文件处理完成", t))
         Assert.All(dwgs, Sub(f) Assert.True(File.GetLastWriteTime(f) > New Date(2020, 1, 1)))
         Assert.DoesNotContain(HostFixture.Ui(Function() AcadApp.DocumentManager.Cast(Of Document)().Select(Function(d) Path.GetFileName(d.Name)).ToArray()), Function(n) n.StartsWith("batch"))
-        Assert.Contains("已加载 " & Path.Combine(lisps, "batchtest.lsp"), HostFixture.Ui(Function() Session.Main.CommandLine.History.Text))
+        Assert.Contains("已加载 " & Path.Combine(lisps, "batchtest.lsp"), HostFixture.CommandLine())
         ' After a run on the placeholder, the placeholder cannot be deleted.
         HostFixture.Ui(Sub()
                            b.DeletPreset.PerformClick()
                            b.FileList.Items.Clear()
                            b.CeButton5.PerformClick()
                        End Sub)
-        Raise(b.FileList, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, dwgs.Take(1).ToArray()), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
-        Raise(b.LispList, "OnDoubleClick", EventArgs.Empty)
+        HostFixture.Raise(b.FileList, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, dwgs.Take(1).ToArray()), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        HostFixture.Raise(b.LispList, "OnDoubleClick", EventArgs.Empty)
         HostFixture.Ui(Sub() b.CeButton5.PerformClick())
         HostFixture.AnswerMessageBox()
         Assert.False(HostFixture.Ui(Function() b.DeletPreset.Enabled))

@@ -10,11 +10,9 @@ Imports System.Net.Sockets
 ''' </summary>
 <Collection("Host")>
 Public Class UpdateTests
-    Private Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
-
     ''' <summary>Runs CheckUp as the bar's start does, with UpdateUrl pointing at the given address.</summary>
     Private Shared Function CheckUp(ByVal url As String) As Boolean
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key, True)
             k.SetValue("UpdateUrl", url)
         End Using
         Return HostFixture.Ui(Function()
@@ -55,7 +53,7 @@ Public Class UpdateTests
             Assert.False(CheckUp(url))
         Finally
             If Not server.HasExited Then server.Kill()
-            Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
+            Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key, True)
                 k.DeleteValue("UpdateUrl", False)
             End Using
         End Try
@@ -67,7 +65,7 @@ Public Class UpdateTests
         Assert.NotNull(item)
         HostFixture.Ui(Sub() item.PerformClick())
         HostFixture.Type("SAMPLEHELLO")
-        Assert.Contains("示例插件向你问好", HostFixture.Ui(Function() Session.Main.CommandLine.History.Text))
+        Assert.Contains("示例插件向你问好", HostFixture.CommandLine())
         HostFixture.Ui(Sub() Com.TP.PluginStore.PerformClick())
         Dim store As PluginForm = HostFixture.WaitForm(Function(f) TypeOf f Is PluginForm)
         Dim row As String() = HostFixture.Ui(Function() store.PluginList.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text).ToArray())

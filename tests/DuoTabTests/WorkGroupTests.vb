@@ -9,7 +9,6 @@ Imports System.Net.Sockets
 ''' </summary>
 <Collection("Host")>
 Public Class WorkGroupTests
-    Private Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
     Private Shared ReadOnly Pid As Integer = Process.GetCurrentProcess().Id
     Private Shared ReadOnly Adapter As String = "dtwg" & Pid
     Private Shared ReadOnly Address As String = "127." & (100 + (Pid >> 16) Mod 100) & "." & ((Pid >> 8) And 255) & "." & ((Pid And 255) Or 1)
@@ -20,15 +19,11 @@ Public Class WorkGroupTests
         End Using
     End Sub
 
-    Private Shared Function CommandLine() As String
-        Return HostFixture.Ui(Function() Session.Main.CommandLine.History.Text)
-    End Function
-
     Private Shared Sub WithAdapter(ByVal test As Action)
         Ip("link add " & Adapter & " type veth peer name " & Adapter & "p")
         Ip("addr add " & Address & "/32 dev " & Adapter)
         Ip("link set " & Adapter & " up")
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key, True)
             k.SetValue("SendTo", Address)
         End Using
         Try
@@ -39,7 +34,7 @@ Public Class WorkGroupTests
                                Com.TP.LocalMsg.Visible = False
                                Com.TP.ToolStripSeparator6.Visible = False
                            End Sub)
-            Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
+            Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key, True)
                 For Each v As String In New String() {"SendTo", "EGG", "Port", "InterfaceID", "WorkName", "notShowMsgTip"}
                     k.DeleteValue(v, False)
                 Next
@@ -64,13 +59,13 @@ Public Class WorkGroupTests
                 HostFixture.Idle()
                 HostFixture.Type(":")
                 HostFixture.Type("hello")
-                HostFixture.WaitUntil(Function() CommandLine().Contains("▲ " & UDP.WorkName & "(" & Address & ")"))
-                Assert.EndsWith("]:hello", CommandLine().TrimEnd())
+                HostFixture.WaitUntil(Function() HostFixture.CommandLine().Contains("▲ " & UDP.WorkName & "(" & Address & ")"))
+                Assert.EndsWith("]:hello", HostFixture.CommandLine().TrimEnd())
                 ' The popup says the message went out.
                 HostFixture.WaitForm(Function(f) TypeOf f Is LocalMsgForm AndAlso DirectCast(f, LocalMsgForm).Label1.Text = "发送成功")
                 HostFixture.Type(":")
                 HostFixture.Type("@LIST")
-                HostFixture.WaitUntil(Function() CommandLine().Contains("-------" & UDP.WorkName & "(" & Address & ")-------（在线）"))
+                HostFixture.WaitUntil(Function() HostFixture.CommandLine().Contains("-------" & UDP.WorkName & "(" & Address & ")-------（在线）"))
                 ' The settings dialog's user tab lists who answered.
                 HostFixture.UiAsync(Sub() Com.TP.LocalMsg.PerformClick())
                 dlg = HostFixture.WaitForm(Function(f) TypeOf f Is LocalWorkSet)
@@ -90,7 +85,7 @@ Public Class WorkGroupTests
     Public Sub MalformedPacketKeepsTheServiceAndASendWithoutItFails()
         WithAdapter(
             Sub()
-                Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, True)
+                Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key, True)
                     k.SetValue("EGG", GetSystemCode.f())
                 End Using
                 HostFixture.Ui(Sub()
@@ -103,13 +98,13 @@ Public Class WorkGroupTests
                     Dim msg As Byte() = System.Text.Encoding.GetEncoding("gb2312").GetBytes("still here|0|peer||||")
                     peer.Send(msg, msg.Length, target)
                 End Using
-                HostFixture.WaitUntil(Function() CommandLine().Contains("▼ peer(127.0.0.1)"))
-                Assert.EndsWith("]:still here", CommandLine().TrimEnd())
+                HostFixture.WaitUntil(Function() HostFixture.CommandLine().Contains("▼ peer(127.0.0.1)"))
+                Assert.EndsWith("]:still here", HostFixture.CommandLine().TrimEnd())
                 ' With the service closed the send fails and says so.
                 HostFixture.Ui(Sub() UDP.Udpsever.Close())
                 HostFixture.Type(":")
                 HostFixture.Type("lost")
-                Assert.EndsWith("×", CommandLine().TrimEnd())
+                Assert.EndsWith("×", HostFixture.CommandLine().TrimEnd())
             End Sub)
     End Sub
 End Class
