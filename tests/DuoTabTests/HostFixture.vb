@@ -107,9 +107,9 @@ Public Class HostFixture
     End Sub
 
     ''' <summary>Starts code on the host's thread without waiting: for code that shows a modal dialog.</summary>
-    Public Shared Sub UiAsync(ByVal a As Action)
-        Session.Main.BeginInvoke(a)
-    End Sub
+    Public Shared Function UiAsync(ByVal a As Action) As IAsyncResult
+        Return Session.Main.BeginInvoke(a)
+    End Function
 
     ''' <summary>Waits for an open form that satisfies the condition and returns it.</summary>
     Public Shared Function WaitForm(ByVal condition As Func(Of Form, Boolean), Optional ByVal timeout As Integer = 5000) As Form

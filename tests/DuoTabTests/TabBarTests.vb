@@ -204,14 +204,14 @@ Public Class TabBarTests
                              End Sub
         menu()
         Assert.True(HostFixture.Ui(Function() TP.Rmenu.Visible))
-        HostFixture.UiAsync(Sub() HostFixture.Raise(TP.SetRemark, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 40, 5, 0)))
+        Dim released As IAsyncResult = HostFixture.UiAsync(Sub() HostFixture.Raise(TP.SetRemark, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 40, 5, 0)))
         Dim dialog As GetRemarkName = HostFixture.WaitForm(Function(f) TypeOf f Is GetRemarkName)
         HostFixture.Ui(Sub()
                            dialog.RemarkName.Text = "Ground floor"
                            dialog.Confirm.PerformClick()
                        End Sub)
-        HostFixture.WaitUntil(Function() Not dialog.Visible)
-        HostFixture.Idle()
+        ' The remark is written once the dialog has returned to the menu's handler.
+        Assert.True(released.AsyncWaitHandle.WaitOne(5000))
         Assert.Equal("Ground floor.dwg", HostFixture.Ui(Function() t.Text))
         Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key & "\Remark")
             Assert.Equal("Ground floor.dwg", k.GetValue(file))
