@@ -4,7 +4,8 @@
 ' host window receive that window's messages (the host's windows call Dispatch), the thread
 ' keyboard hook is called by the host for each key (KeyboardEvent), and clipboard listeners get
 ' WM_CLIPBOARDUPDATE (viewers WM_DRAWCLIPBOARD) for each change of the X clipboard, whoever made
-' it (WatchClipboard), and pictures travel on it (ClipboardPictures).
+' it (WatchClipboard), and pictures travel on it (ClipboardPictures). The window manager's focus
+' moving to a window given a parent with SetParent closes no menu (ChildActivation).
 Imports System.Runtime.InteropServices
 
 Namespace Stubs.Win32
@@ -100,6 +101,7 @@ Namespace Stubs.Win32
             Next
             Installed = shimPath
             WatchClipboard()
+            System.Windows.Forms.Application.AddMessageFilter(New ChildActivation)
         End Sub
 
         ''' <summary>
@@ -155,6 +157,32 @@ Namespace Stubs.Win32
             End If
             Return old
         End Function
+
+        ''' <summary>
+        ''' A window given a parent with SetParent lies within that parent's window on Windows, so
+        ''' the window manager's focus moving between the two, or from one of them through no window
+        ''' of the program's (as it does on its way back to the parent), only marks the window
+        ''' inactive: their WM_ACTIVATE (WA_INACTIVE) goes no further. Mono would take it for the
+        ''' program's losing the focus and close the menus just opened from the child
+        ''' (ToolStripManager's AppFocusChange).
+        ''' </summary>
+        Private Class ChildActivation
+            Implements IMessageFilter
+            Private Shared ReadOnly IsActive As Reflection.PropertyInfo = GetType(Form).GetProperty("IsActive", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
+            ''' <summary>The window itself, or the parent it was given.</summary>
+            Private Shared Function Top(ByVal h As IntPtr) As IntPtr
+                Return If(VirtualParents.ContainsKey(h), VirtualParents(h), h)
+            End Function
+
+            Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                If m.Msg <> &H6 OrElse m.WParam <> IntPtr.Zero OrElse Not TypeOf Win(m.HWnd) Is Form Then Return False
+                If Not VirtualParents.ContainsKey(m.HWnd) AndAlso Not VirtualParents.ContainsValue(m.HWnd) Then Return False
+                If Form.ActiveForm IsNot Nothing AndAlso Top(Form.ActiveForm.Handle) <> Top(m.HWnd) Then Return False
+                IsActive.SetValue(Win(m.HWnd), False, Nothing)
+                Return True
+            End Function
+        End Class
 
         ''' <summary>A point of a window's client area on the screen: a host window's client area lies within its Padding (NonClient).</summary>
         Private Function ClientPointToScreen(ByVal c As Control, ByVal pt As Point) As Point

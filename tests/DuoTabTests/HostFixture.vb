@@ -17,6 +17,7 @@ Public Class HostFixture
     ''' <summary>The plug-in's registry key, under HKCU.</summary>
     Public Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
     Private ReadOnly UiThread As Thread
+    Private ReadOnly WindowManager As Process
 
     Public Sub New()
         Dim home As String = Environment.GetEnvironmentVariable("HOME")
@@ -32,6 +33,14 @@ Public Class HostFixture
         Dim stubsBin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(plugin), "..", "..", "..", "..", "..", "stubs", "bin"))
         Environment.SetEnvironmentVariable("PATH", stubsBin & ":" & Environment.GetEnvironmentVariable("PATH"))
         Environment.SetEnvironmentVariable("SHELL_STUB_LOG", ShellLog)
+        ' A window manager, as a user's desktop has one: openbox, which leaves a display that has one
+        ' as it is. The host starts once it holds the screen (the WM_S0 selection).
+        WindowManager = Process.Start(New ProcessStartInfo("openbox") With {.UseShellExecute = False})
+        XDisplay = XOpenDisplay(IntPtr.Zero)
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do While XGetSelectionOwner(XDisplay, XInternAtom(XDisplay, "WM_S0", 0)) = IntPtr.Zero AndAlso sw.ElapsedMilliseconds < 10000
+            Thread.Sleep(50)
+        Loop
         Dim started As New ManualResetEvent(False)
         UiThread = New Thread(Sub()
                                   Program.Start(New String() {plugin, first, second})
@@ -132,6 +141,21 @@ Public Class HostFixture
                   End Function)
     End Function
 
+    ''' <summary>Uninstalls in the settings dialog, 保留设置 as given: the plug-in acts on it at quit.</summary>
+    Public Shared Sub Uninstall(ByVal hold As Boolean)
+        UiAsync(Sub() Call New AboutTab().ShowDialog())
+        Dim f As AboutTab = WaitForm(Function(x) TypeOf x Is AboutTab)
+        Ui(Sub()
+               f.AboutTabControl.SelectedIndex = 1
+               f.HoldInisBox.Checked = hold
+           End Sub)
+        UiAsync(Sub() f.UninstallButton.PerformClick())
+        AnswerMessageBox(DialogResult.Yes)
+        WaitUntil(Function() Com.Unistalled)
+        AnswerMessageBox()
+        Ui(Sub() f.CancelButton1.PerformClick())
+    End Sub
+
     ''' <summary>Runs code on the host's thread, after the messages waiting there.</summary>
     Public Shared Function Ui(Of T)(ByVal f As Func(Of T)) As T
         Return DirectCast(Session.Main.Invoke(f), T)
@@ -174,6 +198,9 @@ Public Class HostFixture
     Private Declare Function XSendEvent Lib "libX11.so.6" (ByVal d As IntPtr, ByVal w As IntPtr, ByVal propagate As Integer, ByVal mask As IntPtr, ByVal ev As IntPtr) As Integer
     Private Declare Function XFlush Lib "libX11.so.6" (ByVal d As IntPtr) As Integer
     Private Declare Function XWarpPointer Lib "libX11.so.6" (ByVal d As IntPtr, ByVal src As IntPtr, ByVal dest As IntPtr, ByVal sx As Integer, ByVal sy As Integer, ByVal sw As Integer, ByVal sh As Integer, ByVal x As Integer, ByVal y As Integer) As Integer
+    Private Declare Ansi Function XInternAtom Lib "libX11.so.6" (ByVal d As IntPtr, ByVal name As String, ByVal onlyIfExists As Integer) As IntPtr
+    Private Declare Function XGetSelectionOwner Lib "libX11.so.6" (ByVal d As IntPtr, ByVal selection As IntPtr) As IntPtr
+    Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal d As IntPtr, ByVal button As Integer, ByVal press As Integer, ByVal delay As IntPtr) As Integer
     Private Shared XDisplay As IntPtr
 
     ''' <summary>Sends an X event (type, state, key code or button) at a point of a host window and waits until it is handled.</summary>
@@ -241,7 +268,23 @@ Public Class HostFixture
         SendX(c, 5, at, &H80 << button, button)
     End Sub
 
+    ''' <summary>
+    ''' Clicks with the left button at a point of a host window as a user does: the X server's own
+    ''' press, seen by the window manager too, held 0.2 s.
+    ''' </summary>
+    Public Shared Sub UserClick(ByVal c As Control, ByVal at As Point)
+        MoveTo(c, at)
+        XTestFakeButtonEvent(XDisplay, 1, 1, IntPtr.Zero)
+        XFlush(XDisplay)
+        Thread.Sleep(200)
+        XTestFakeButtonEvent(XDisplay, 1, 0, IntPtr.Zero)
+        XFlush(XDisplay)
+        Thread.Sleep(500)
+        Idle()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        If Not WindowManager.HasExited Then WindowManager.Kill()
     End Sub
 End Class
 

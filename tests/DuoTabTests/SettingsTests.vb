@@ -116,17 +116,7 @@ Public Class SettingsTests
     ''' <summary>Uninstalls in the settings dialog, then quits as the host does on QUIT: QuitWillStart, then a drawing closed.</summary>
     Private Shared Sub UninstallAndQuit(ByVal hold As Boolean)
         HostFixture.Type("NEW")
-        HostFixture.UiAsync(Sub() Call New AboutTab().ShowDialog())
-        Dim f As AboutTab = HostFixture.WaitForm(Function(x) TypeOf x Is AboutTab)
-        HostFixture.Ui(Sub()
-                           f.AboutTabControl.SelectedIndex = 1
-                           f.HoldInisBox.Checked = hold
-                       End Sub)
-        HostFixture.UiAsync(Sub() f.UninstallButton.PerformClick())
-        HostFixture.AnswerMessageBox(DialogResult.Yes)
-        HostFixture.WaitUntil(Function() Com.Unistalled)
-        HostFixture.AnswerMessageBox()
-        HostFixture.Ui(Sub() f.CancelButton1.PerformClick())
+        HostFixture.Uninstall(hold)
         Assert.True(Com.Unistalled AndAlso Com.HoldInis = hold)
         HostFixture.Ui(Sub() Call New DuoTab().AppQuit(Nothing, EventArgs.Empty))
         HostFixture.Type("CLOSE")

@@ -317,7 +317,12 @@ Namespace Autodesk.AutoCAD.Host
         ''' <summary>QuitWillStart, then each drawing closed (asking when unsaved); the window closes when all are.</summary>
         Public Function Quit() As Boolean
             If Quitting Then Return True
-            Application.RaiseQuitWillStart()
+            Try
+                Application.RaiseQuitWillStart()
+            Catch ex As Exception
+                ' A handler's exception is reported and the quit goes on, as AutoCAD does.
+                ReportError(ex)
+            End Try
             For Each d As Document In Application.DocumentManager.Docs.ToArray()
                 If Not Commands.CloseDocument(d) Then Return False
             Next
