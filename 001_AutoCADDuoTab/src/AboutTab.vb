@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 ''' the plug-in's key with the value name the start reads, and applied to the open bar; the bar's
 ''' location is read only at start.
 ''' </summary>
-Public Class AboutTab
+Class AboutTab
     Private Const BuiltInTheme As String = "预设"
 
     Private Function AppKey() As RegistryKey
@@ -57,8 +57,7 @@ Public Class AboutTab
             Next
         End If
         ThemeList.SelectedItem = CurTheme
-        ' The plug-in's own assembly, not AutoCAD's (My.Application.Info).
-        Dim Info As New ApplicationServices.AssemblyInfo(GetType(AboutTab).Assembly)
+        Dim Info As ApplicationServices.AssemblyInfo = My.Application.Info
         NameLabel.Text = Info.Title
         VerLabel.Text = "版本 " & Info.Version.ToString
         BuildLabel.Text = "编译时间 " & My.Resources.BuildTime

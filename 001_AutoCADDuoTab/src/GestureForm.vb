@@ -3,7 +3,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 ''' Switches the mouse gestures on or off (saved as UseGesture under the plug-in's key) and shows
 ''' the gestures GestureClass.MatchGesture acts on, each with its picture.
 ''' </summary>
-Public Class GestureForm
+Class GestureForm
 
     Private Sub GestureForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Icon = My.Resources.acad_exe

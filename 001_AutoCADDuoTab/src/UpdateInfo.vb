@@ -7,7 +7,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Class UpdateInfo
     Private Sub UpdateInfo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.Icon = My.Resources.acad_exe
-        VersionLabel.Text = "新版本：" & NewVersion(0) & "    当前版本：" & Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString
+        VersionLabel.Text = "新版本：" & NewVersion(0) & "    当前版本：" & My.Application.Info.Version.ToString
         Notes.Text = NewVersion(2)
     End Sub
 
@@ -37,7 +37,7 @@ Module UpdateCheck
                 Dim Adr As String = Reader.ReadLine.Trim
                 NewVersion = {Ver, Adr, Reader.ReadToEnd.Trim}
             End Using
-            Return New Version(NewVersion(0)) > Reflection.Assembly.GetExecutingAssembly().GetName().Version
+            Return New Version(NewVersion(0)) > My.Application.Info.Version
         Catch ex As System.Exception
             Return False
         End Try

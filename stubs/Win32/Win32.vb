@@ -176,10 +176,11 @@ Namespace Stubs.Win32
             End Function
 
             Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
-                If m.Msg <> &H6 OrElse m.WParam <> IntPtr.Zero OrElse Not TypeOf Win(m.HWnd) Is Form Then Return False
+                Dim f As Form = TryCast(Win(m.HWnd), Form)
+                If m.Msg <> &H6 OrElse m.WParam <> IntPtr.Zero OrElse f Is Nothing Then Return False
                 If Not VirtualParents.ContainsKey(m.HWnd) AndAlso Not VirtualParents.ContainsValue(m.HWnd) Then Return False
                 If Form.ActiveForm IsNot Nothing AndAlso Top(Form.ActiveForm.Handle) <> Top(m.HWnd) Then Return False
-                IsActive.SetValue(Win(m.HWnd), False, Nothing)
+                IsActive.SetValue(f, False, Nothing)
                 Return True
             End Function
         End Class

@@ -16,7 +16,6 @@ Public Class HostFixture
     Public Shared ReadOnly Folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "files")
     ''' <summary>The plug-in's registry key, under HKCU.</summary>
     Public Shared ReadOnly Key As String = Registration.ProductRootKey & "\Applications\AutoCAD DuoTab.dll"
-    Private ReadOnly UiThread As Thread
     Private ReadOnly WindowManager As Process
 
     Public Sub New()
@@ -42,14 +41,14 @@ Public Class HostFixture
             Thread.Sleep(50)
         Loop
         Dim started As New ManualResetEvent(False)
-        UiThread = New Thread(Sub()
-                                  Program.Start(New String() {plugin, first, second})
-                                  started.Set()
-                                  Program.RunLoop()
-                              End Sub)
-        UiThread.SetApartmentState(ApartmentState.STA)
-        UiThread.IsBackground = True
-        UiThread.Start()
+        Dim uiThread As New Thread(Sub()
+                                      Program.Start(New String() {plugin, first, second})
+                                      started.Set()
+                                      Program.RunLoop()
+                                  End Sub)
+        uiThread.SetApartmentState(ApartmentState.STA)
+        uiThread.IsBackground = True
+        uiThread.Start()
         started.WaitOne()
         ' The first run's splash writes the defaults (Ining) after three seconds.
         WaitUntil(Function() Com.TP IsNot Nothing AndAlso Com.TP.DocsPanels.Enabled, 20000)
@@ -226,7 +225,6 @@ Public Class HostFixture
 
     ''' <summary>Presses keys (X key names, e.g. "Control_L", "q") together in a host window, then lets them go.</summary>
     Public Shared Sub PressKeys(ByVal c As Control, ByVal ParamArray names As String())
-        If XDisplay = IntPtr.Zero Then XDisplay = XOpenDisplay(IntPtr.Zero)
         Dim masks As New Dictionary(Of String, Integer) From {{"Shift_L", 1}, {"Control_L", 4}, {"Alt_L", 8}}
         Dim state As Integer = 0
         For Each n As String In names
@@ -253,7 +251,6 @@ Public Class HostFixture
 
     ''' <summary>Moves the pointer itself to a point of a host window (its client coordinates).</summary>
     Public Shared Sub MoveTo(ByVal c As Control, ByVal at As Point)
-        If XDisplay = IntPtr.Zero Then XDisplay = XOpenDisplay(IntPtr.Zero)
         Dim screen As Point = Ui(Function() c.PointToScreen(at))
         XWarpPointer(XDisplay, IntPtr.Zero, XDefaultRootWindow(XDisplay), 0, 0, 0, 0, screen.X, screen.Y)
         XFlush(XDisplay)

@@ -41,9 +41,7 @@ Public Class KeyboardTests
         Assert.Equal("该组合键已经被指定", tips())
         commit("Shift", "K", 3, "")
         HostFixture.Ui(Sub() w.Close())
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key & "\MagicHooks")
-            Assert.Equal({"Ctrl+Q|0|LINE 0,0 10,10 ", "Shift+K|3|"}, k.GetValueNames().OrderBy(Function(n) n).Select(Function(n) CStr(k.GetValue(n))).ToArray())
-        End Using
+        Assert.Equal({"Ctrl+Q|0|LINE 0,0 10,10 ", "Shift+K|3|"}, HostFixture.Values("MagicHooks").OrderBy(Function(kv) kv.Key).Select(Function(kv) CStr(kv.Value)).ToArray())
         Try
             HostFixture.Ui(Sub() Input.Focus())
             HostFixture.PressKeys(Input, "Control_L", "q")

@@ -1,5 +1,4 @@
 Imports AutoCAD_DuoTab
-Imports Microsoft.Win32
 
 ''' <summary>D1 load and D2 tabs that follow the drawings.</summary>
 <Collection("Host")>
@@ -41,8 +40,6 @@ Public Class StartTests
         HostFixture.Type("OPEN")
         HostFixture.Type(saved)
         Assert.Contains("saved.dwg", HostFixture.Tabs())
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key & "\CrashDeal")
-            Assert.Contains(saved, k.GetValueNames())
-        End Using
+        Assert.Contains(saved, HostFixture.Values("CrashDeal").Keys)
     End Sub
 End Class

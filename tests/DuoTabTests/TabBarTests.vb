@@ -1,7 +1,5 @@
-Imports System.ComponentModel
 Imports System.Reflection
 Imports AutoCAD_DuoTab
-Imports Microsoft.Win32
 
 ''' <summary>
 ''' D3 tab mouse, D4 main menu file items, D5 crash recovery, D6 tab menu, D7 strip extras, D8
@@ -216,9 +214,7 @@ Public Class TabBarTests
         ' The remark is written once the dialog has returned to the menu's handler.
         Assert.True(released.AsyncWaitHandle.WaitOne(5000))
         Assert.Equal("Ground floor.dwg", HostFixture.Ui(Function() t.Text))
-        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key & "\Remark")
-            Assert.Equal("Ground floor.dwg", k.GetValue(file))
-        End Using
+        Assert.Equal("Ground floor.dwg", HostFixture.Values("Remark")(file))
         ' With extensions hidden the remark, longer than the file name, loses its own.
         HostFixture.Ui(Sub()
                            TP.HideExtension = True
@@ -239,9 +235,7 @@ Public Class TabBarTests
         HostFixture.Ui(Sub() props.Close())
         ' Related files: the folder's drawings, the open ones disabled.
         menu()
-        HostFixture.Ui(Sub()
-                           GetType(DocumentsTabPanel).GetMethod("MoreDwgs_MouseMove", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(TP, New Object() {TP.MoreDwgs, New MouseEventArgs(MouseButtons.Left, 0, 34, 1, 0)})
-                       End Sub)
+        Invoke("MoreDwgs_MouseMove", TP.MoreDwgs, New MouseEventArgs(MouseButtons.Left, 0, 34, 1, 0))
         Dim listed As ToolStripItem = HostFixture.Ui(Function() TP.Rmenu.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "rm.dwg"))
         Assert.False(HostFixture.Ui(Function() listed.Enabled))
         HostFixture.Ui(Sub() TP.Rmenu.Close())
@@ -289,7 +283,7 @@ Public Class TabBarTests
         Discard("recent.dwg")
         HostFixture.Ui(Sub()
                            SetField("OOldP", Control.MousePosition)
-                           GetType(DocumentsTabPanel).GetMethod("CheckTime_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(TP, New Object() {Nothing, EventArgs.Empty})
+                           Invoke("CheckTime_Tick", Nothing, EventArgs.Empty)
                        End Sub)
         Assert.Equal("recent.dwg", HostFixture.Ui(Function() TP.SysDwg.Items(0).Text))
         HostFixture.Ui(Sub() TP.SysDwg.Items(0).PerformClick())

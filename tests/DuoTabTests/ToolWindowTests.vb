@@ -135,9 +135,7 @@ Public Class ToolWindowTests
         Dim list As FlowLayoutPanel = Palette()
         HostFixture.Raise(CommonUse.ClipBoardC.ClipMode, "OnClick", EventArgs.Empty)
         Try
-            Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(HostFixture.Key & "\ClipBoard")
-                Assert.Equal(CommonUse.DbMode, k.GetValue("DBMODE"))
-            End Using
+            Assert.Equal(CommonUse.DbMode, HostFixture.Values("ClipBoard")("DBMODE"))
             ' Only the clipboard is refilled: no paste command runs.
             Activate(Doc("first.dwg"))
             HostFixture.Type("COPYCLIP 25,25 ")

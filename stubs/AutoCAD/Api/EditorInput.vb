@@ -173,8 +173,7 @@ Namespace Autodesk.AutoCAD.EditorInput
             Do
                 Dim s As String = Session.ReadInput(options.Message, InputKind.Entity)
                 If s Is Nothing Then Return New PromptEntityResult(PromptStatus.Cancel, Nothing)
-                Dim pt As Point3d
-                Dim ent As Entity = Session.FindEntity(_doc, s, pt)
+                Dim ent As Entity = Session.FindEntity(_doc, s)
                 If ent Is Nothing Then
                     WriteMessage(vbLf & "未找到对象。" & vbLf)
                 ElseIf options.Allowed.Count > 0 AndAlso Not options.Allowed.Exists(Function(t) t.IsInstanceOfType(ent)) Then
@@ -192,8 +191,7 @@ Namespace Autodesk.AutoCAD.EditorInput
                 Dim s As String = Session.ReadInput(If(options.MessageForAdding = "", "选择对象:", options.MessageForAdding), InputKind.Entity)
                 If s Is Nothing Then Return New PromptSelectionResult(PromptStatus.Cancel, Nothing)
                 If s = "" Then Exit Do
-                Dim pt As Point3d
-                Dim ent As Entity = Session.FindEntity(_doc, s, pt)
+                Dim ent As Entity = Session.FindEntity(_doc, s)
                 If ent Is Nothing Then
                     WriteMessage("未找到对象。" & vbLf)
                 ElseIf Not ids.Contains(ent.ObjectId) Then

@@ -42,7 +42,7 @@ Namespace Autodesk.AutoCAD.Host
 
         Private ReadOnly Property Doc() As Document
             Get
-                Dim d As Document = If(Session.CommandDocument, Application.DocumentManager.MdiActiveDocument)
+                Dim d As Document = Session.CommandDrawing
                 If d Is Nothing Then Throw New CancelCommand
                 Return d
             End Get
@@ -213,24 +213,12 @@ Namespace Autodesk.AutoCAD.Host
             Session.Main.CommandLine.Write("打印已写入 " & file & vbLf)
         End Sub
 
-        ''' <summary>Picks objects one by one (click or handle) until Enter.</summary>
-        Private Function SelectObjects(ByVal d As Document) As List(Of Entity)
-            Dim list As New List(Of Entity)
-            Do
-                Dim s As String = Ask("选择对象:", InputKind.Entity)
-                If s = "" Then Exit Do
-                Dim pt As Point3d
-                Dim e As Entity = Session.FindEntity(d, s, pt)
-                If e IsNot Nothing AndAlso Not list.Contains(e) Then list.Add(e)
-                Session.Main.CommandLine.Write("找到 " & list.Count & " 个" & vbLf)
-            Loop
-            Return list
-        End Function
-
         ''' <summary>Puts the objects on the clipboard as "AutoCAD.r18" (their drawing lines) with a picture of them.</summary>
         Private Sub CopyClip()
-            Dim sel As List(Of Entity) = SelectObjects(Doc)
-            If sel.Count = 0 Then Return
+            Dim r As EditorInput.PromptSelectionResult = Doc.Editor.GetSelection(New EditorInput.PromptSelectionOptions)
+            If r.Status = EditorInput.PromptStatus.Cancel Then Throw New CancelCommand
+            If r.Status <> EditorInput.PromptStatus.OK Then Return
+            Dim sel As List(Of Entity) = r.Value.GetObjectIds().Select(Function(id) DirectCast(Doc.Database.GetObject(id), Entity)).ToList()
             Dim text As New Text.StringBuilder
             For Each e As Entity In sel
                 text.Append(DrawingFile.LineOf(e)).Append(vbLf)

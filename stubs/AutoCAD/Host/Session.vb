@@ -174,7 +174,7 @@ Namespace Autodesk.AutoCAD.Host
 
         ''' <summary>Queued for the drawing the command runs in (or for none, or for one closed since).</summary>
         Private Function ForActive(ByVal doc As Document) As Boolean
-            Return doc Is Nothing OrElse doc Is If(CommandDocument, Application.DocumentManager.MdiActiveDocument) OrElse Not Application.DocumentManager.Docs.Contains(doc)
+            Return doc Is Nothing OrElse doc Is CommandDrawing OrElse Not Application.DocumentManager.Docs.Contains(doc)
         End Function
 
         ''' <summary>True while a command runs.</summary>
@@ -200,18 +200,16 @@ Namespace Autodesk.AutoCAD.Host
         End Function
 
         ''' <summary>An entity named by "#handle" (hex) or lying under a point "x,y".</summary>
-        Public Function FindEntity(ByVal doc As Document, ByVal s As String, ByRef pt As Point3d) As Entity
+        Public Function FindEntity(ByVal doc As Document, ByVal s As String) As Entity
             If s.StartsWith("#") Then
                 Dim h As Long
                 If Not Long.TryParse(s.Substring(1), Globalization.NumberStyles.HexNumber, Nothing, h) Then Return Nothing
                 For Each e As Entity In doc.Database.Entities
-                    If e.Handle.Value = h Then
-                        pt = e.GeometricExtents.MinPoint
-                        Return e
-                    End If
+                    If e.Handle.Value = h Then Return e
                 Next
                 Return Nothing
             End If
+            Dim pt As Point3d
             If Not TryParsePoint(s, pt) Then Return Nothing
             Dim found As Entity() = Picking.EntitiesAt(doc, pt, doc.ViewSize / 100)
             Return If(found.Length > 0, found(0), Nothing)
@@ -243,9 +241,16 @@ Namespace Autodesk.AutoCAD.Host
         ''' <summary>The drawing the queued command runs in; Nothing for the active drawing.</summary>
         Friend CommandDocument As Document
 
+        ''' <summary>The drawing a command runs in: CommandDocument, else the active drawing.</summary>
+        Friend ReadOnly Property CommandDrawing() As Document
+            Get
+                Return If(CommandDocument, Application.DocumentManager.MdiActiveDocument)
+            End Get
+        End Property
+
         ''' <summary>Runs one command (a name, "_name", "-name" or a Lisp expression) in its drawing.</summary>
         Public Sub RunCommand(ByVal name As String)
-            Dim doc As Document = If(CommandDocument, Application.DocumentManager.MdiActiveDocument)
+            Dim doc As Document = CommandDrawing
             Main.CommandLine.Write("命令: " & name & vbLf)
             If name.StartsWith("(") Then
                 Lisp.Evaluate(name)
