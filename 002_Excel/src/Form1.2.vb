@@ -108,6 +108,7 @@ Partial Public Class Form1
             objWorkbook.Save()
             objWorkbook.Close()
         Next
+        objApp.Quit()
         ToolStripStatusLabel1.Text = "处理完成"
 
         objApp = Nothing
@@ -191,6 +192,7 @@ Partial Public Class Form1
             objWorkbook.Save()
             objWorkbook.Close()
         Next
+        objApp.Quit()
         ToolStripStatusLabel1.Text = "处理完成"
         objApp = Nothing
     End Sub
@@ -302,6 +304,7 @@ Partial Public Class Form1
             objWorkbook.Save()
             objWorkbook.Close()
         Next
+        objApp.Quit()
         ToolStripStatusLabel1.Text = "处理完成"
         objApp = Nothing
     End Sub
@@ -345,6 +348,7 @@ Partial Public Class Form1
             fname = Dir
         Loop
         Mobj.Save()
+        objApp.Quit()
     End Sub
 
     Private Sub Button27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button27.Click

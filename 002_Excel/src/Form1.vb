@@ -135,6 +135,7 @@ Partial Public Class Form1
             Next
             StartIndex = StartIndex + 1   '文件名所在行数
         Next
+        MyApp.Quit()
 
         ToolStripStatusLabel1.Text = "处理完成"
         MyApp = Nothing
@@ -285,6 +286,7 @@ Partial Public Class Form1
             Next
             StartIndex = StartIndex + 1   '文件名所在行数
         Next
+        MyApp.Quit()
 
         ToolStripStatusLabel1.Text = "处理完成"
         MyApp = Nothing

@@ -86,6 +86,23 @@ Public Class Form1Tests
         Assert.Equal({"李四", "二组"}, Cells(Path.Combine(Folder, "b.xlsx"), "C1", "C2"))
     End Sub
 
+    ' Once the task workbooks are filled, the master is free for a job that writes it.
+    <Fact>
+    Public Sub E2_LeavesTheMasterFreeForTheNextJob()
+        Page(F.TabPage2)
+        F.TextBox1.Text = Book("名单.xlsx", "数据", {"姓名"}, {"张三"})
+        AddFiles(F.ListView1, F.TextBox5, Book("a.xlsx", "任务", {"任务"}))
+        F.ComboBox10.Text = "数据" : F.ComboBox9.Text = "任务"
+        F.ComboBox7.Text = "A" : F.ComboBox8.Text = "C1" : F.Button8.PerformClick()
+        F.Button7.PerformClick()
+        Page(F.TabPage7)
+        F.TextBox12.Text = Directory.CreateDirectory(Path.Combine(Folder, "listed")).FullName
+        File.WriteAllText(Path.Combine(F.TextBox12.Text, "a.txt"), "")
+        F.Button26.PerformClick()
+
+        Assert.Equal({F.TextBox12.Text & "\a.txt"}, Cells(F.TextBox1.Text, "A1"))
+    End Sub
+
     <Fact>
     Public Sub E3_MarksIdNumbersByTheirCheckCharacterInEveryFile()
         Page(F.TabPage3)
@@ -153,6 +170,10 @@ Public Class Form1Tests
 
         Dim rows = Cells(F.TextBox1.Text, "A1", "A2", "A3", "A4")
         Assert.Equal({listed & "\a.txt", listed & "\b.xlsx", listed & "\c.csv", ""}, rows.Take(3).OrderBy(Function(r) r, StringComparer.Ordinal).Concat({rows(3)}))
+        ' Listing again after a file is added saves the workbook once more.
+        File.WriteAllText(Path.Combine(listed, "d.txt"), "")
+        F.Button26.PerformClick()
+        Assert.Contains(listed & "\d.txt", Cells(F.TextBox1.Text, "A1", "A2", "A3", "A4"))
     End Sub
 
     <Fact>
