@@ -453,12 +453,17 @@ Partial Public Class DocumentsTabPanel
         ' Copies screen pixels in the window's area, so anything lying over the window ends up in
         ' the thumbnail.
         g.CopyFromScreen(win.Location.X, win.Location.Y, 0, 0, win.Size, CopyPixelOperation.SourceCopy)
+        g.Dispose()
+        image.Dispose()
         ' The thumbnail is 130 wide with height scaled to the window, e.g. 1600x900 gives 130x73.
         image = ColorMatrixBrightness(b.GetThumbnailImage(130, b.Height / b.Width * 130, Nothing, Nothing))
+        b.Dispose()
         For Each Tbn As System.Windows.Forms.ToolStripButton In DocsPanels.Items
             If Tbn.Tag.doc Is Application.DocumentManager.MdiActiveDocument Then
                 ' The thumbnail is stored by replacing Tag with a new DocumentAndThum that keeps
-                ' doc and ver.
+                ' doc and ver. The one replaced is released; a thumbnail tip showing it shows the new one.
+                If HBitmap IsNot Nothing AndAlso HBitmap Is Tbn.Tag.thum Then HBitmap = image
+                If Tbn.Tag.thum IsNot Nothing Then Tbn.Tag.thum.Dispose()
                 Tbn.Tag = New DocumentAndThum(Tbn.Tag.doc, image, Tbn.Tag.ver)
                 Exit For
             End If

@@ -159,10 +159,13 @@ Partial Public Class DocumentsTabPanel
             For i As Int16 = 0 To num - 1
                 ' An already stored path skips the write below but still runs the timer and the
                 ' message after Done.
-                If (L = C.GetValue(vs(i))) Then GoTo Done '有就走,显然已经有文件在收藏中了
+                If (L = C.GetValue(vs(i))) Then C.Close() : GoTo Done '有就走,显然已经有文件在收藏中了
             Next
             ' Value names take the current value count padded to three digits, so 3 existing
-            ' values give "Stick003".
+            ' values give "Stick003", or the next number not taken after an entry was removed.
+            Do While Array.IndexOf(vs, "Stick" & Format(num, "000")) >= 0
+                num += 1
+            Loop
             C.SetValue("Stick" & (Format(num, "000")), L)
             C.Close()
         Else
@@ -181,8 +184,11 @@ Partial Public Class DocumentsTabPanel
                     Dim vs As String() = Key.GetValueNames
                     Dim num As Integer = vs.Length
                     For i As Int16 = 0 To num - 1
-                        If (L = Key.GetValue(vs(i))) Then GoTo NextItem
+                        If (L = Key.GetValue(vs(i))) Then Key.Close() : GoTo NextItem
                     Next
+                    Do While Array.IndexOf(vs, "Stick" & Format(num, "000")) >= 0
+                        num += 1
+                    Loop
                     Key.SetValue("Stick" & (Format(num, "000")), L)
                     Key.Close()
                 End If

@@ -46,49 +46,51 @@ Partial Public Class DocumentsTabPanel
     ''' FileShare.ReadWrite lets the read succeed while AutoCAD still holds the drawing open.
     ''' </summary>
     Private Sub SaveABak(FilePath As String)
-        Dim B As New FileStream(FilePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite) 'initialize the object that will actually read the bytes for us
-        Dim lenB As Long = B.Length()
-        Dim BakDic As String = FileIO.FileSystem.GetParentPath(FilePath) + "\" + FileIO.FileSystem.GetName(FilePath) + " 备份"
-        If Not FileIO.FileSystem.DirectoryExists(BakDic) Then FileIO.FileSystem.CreateDirectory(BakDic)
-        Dim SaveAsName As String = FileIO.FileSystem.GetName(FilePath)
-        Dim T = InStrRev(SaveAsName, ".", , CompareMethod.Binary)
-        ' The name is split at the last dot, and the time is put between the parts. For
-        ' "plan.dwg", T = 5, Left gives "plan" and Right(8 - 5 + 1) gives ".dwg". "/" and ":" are
-        ' replaced because file names cannot contain them.
-        SaveAsName = BakDic & "\" & Strings.Left(SaveAsName, T - 1) & " " & Now.ToString.Replace("/", "_").Replace(":", "_") & Strings.Right(SaveAsName, SaveAsName.Length - T + 1)
-        Dim newFileStream As New FileStream(SaveAsName, FileMode.Create, FileAccess.Write) 'initialize the object that will write to the new file
-        ' Files of 524,288 bytes or more are copied in 512 KB chunks. For 1,200,000 bytes that is
-        ' 2 full chunks (1,048,576) and a remainder of 151,424.
-        If lenB >= (1024 * 512) Then
-            Dim wr(1024 * 512 - 1) As Byte 'initialize the array that will temporarily hold data
-            Dim i0 As Long, no As Long = lenB \ wr.Length, remainder As Integer = CInt(lenB Mod wr.Length), nPer As Integer, Nowper As Integer
+        Using B As New FileStream(FilePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite) 'initialize the object that will actually read the bytes for us
+            Dim lenB As Long = B.Length()
+            Dim BakDic As String = FileIO.FileSystem.GetParentPath(FilePath) + "\" + FileIO.FileSystem.GetName(FilePath) + " 备份"
+            If Not FileIO.FileSystem.DirectoryExists(BakDic) Then FileIO.FileSystem.CreateDirectory(BakDic)
+            Dim SaveAsName As String = FileIO.FileSystem.GetName(FilePath)
+            Dim T = InStrRev(SaveAsName, ".", , CompareMethod.Binary)
+            ' The name is split at the last dot, and the time is put between the parts. For
+            ' "plan.dwg", T = 5, Left gives "plan" and Right(8 - 5 + 1) gives ".dwg". "/" and ":" are
+            ' replaced because file names cannot contain them.
+            SaveAsName = BakDic & "\" & Strings.Left(SaveAsName, T - 1) & " " & Now.ToString.Replace("/", "_").Replace(":", "_") & Strings.Right(SaveAsName, SaveAsName.Length - T + 1)
+            Using newFileStream As New FileStream(SaveAsName, FileMode.Create, FileAccess.Write) 'initialize the object that will write to the new file
+                ' Files of 524,288 bytes or more are copied in 512 KB chunks. For 1,200,000 bytes that is
+                ' 2 full chunks (1,048,576) and a remainder of 151,424.
+                If lenB >= (1024 * 512) Then
+                    Dim wr(1024 * 512 - 1) As Byte 'initialize the array that will temporarily hold data
+                    Dim i0 As Long, no As Long = lenB \ wr.Length, remainder As Integer = CInt(lenB Mod wr.Length), nPer As Integer, Nowper As Integer
 
-            For i0 = 0 To no - 1
-                B.Read(wr, 0, wr.Length)
-                newFileStream.Write(wr, 0, wr.Length)
-                Nowper = CLng(i0 / no * 100) \ 1
-                nPer = Nowper
-            Next
-            ' A remainder of 0 gives ReDim wr(-1), an empty array, so the last read and write move
-            ' nothing.
-            ReDim wr(remainder - 1)
-            B.Read(wr, 0, wr.Length)
-            newFileStream.Write(wr, 0, wr.Length)
-            B.Dispose()
-            newFileStream.Dispose()
-        Else
-            ' A zero-length file also gives an empty array here, so an empty backup is still
-            ' created.
-            Dim wr(CInt(lenB - 1)) As Byte
-            B.Read(wr, 0, wr.Length)
-            newFileStream.Write(wr, 0, wr.Length)
-            B.Dispose()
-            newFileStream.Dispose()
-        End If
-        ' The backup keeps the source's last write time, while its name records when the backup
-        ' was taken.
-        FileIO.FileSystem.GetFileInfo(SaveAsName).LastWriteTime = FileIO.FileSystem.GetFileInfo(FilePath).LastWriteTime
-        Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf + "备份保存在 " + SaveAsName + vbLf)
+                    For i0 = 0 To no - 1
+                        B.Read(wr, 0, wr.Length)
+                        newFileStream.Write(wr, 0, wr.Length)
+                        Nowper = CLng(i0 / no * 100) \ 1
+                        nPer = Nowper
+                    Next
+                    ' A remainder of 0 gives ReDim wr(-1), an empty array, so the last read and write move
+                    ' nothing.
+                    ReDim wr(remainder - 1)
+                    B.Read(wr, 0, wr.Length)
+                    newFileStream.Write(wr, 0, wr.Length)
+                    B.Dispose()
+                    newFileStream.Dispose()
+                Else
+                    ' A zero-length file also gives an empty array here, so an empty backup is still
+                    ' created.
+                    Dim wr(CInt(lenB - 1)) As Byte
+                    B.Read(wr, 0, wr.Length)
+                    newFileStream.Write(wr, 0, wr.Length)
+                    B.Dispose()
+                    newFileStream.Dispose()
+                End If
+            End Using
+            ' The backup keeps the source's last write time, while its name records when the backup
+            ' was taken.
+            FileIO.FileSystem.GetFileInfo(SaveAsName).LastWriteTime = FileIO.FileSystem.GetFileInfo(FilePath).LastWriteTime
+            Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf + "备份保存在 " + SaveAsName + vbLf)
+        End Using
     End Sub
     Private Sub MakeABak_Click(sender As Object, e As EventArgs) Handles MakeABak.Click
         SaveABak(Pare.Tag.doc.name)
@@ -217,7 +219,13 @@ Partial Public Class DocumentsTabPanel
     Private Sub Copyto(ByVal s() As String)
         ' AllDialogs shows the shell's progress and overwrite prompts. DoNothing makes a user
         ' cancel end the copy without an exception.
-        FileIO.FileSystem.CopyFile(s(0), s(1), FileIO.UIOption.AllDialogs, FileIO.UICancelOption.DoNothing)
+        ' A drive that fills up or is taken out fails the copy; the message is shown here, as an
+        ' exception left on this thread would end AutoCAD.
+        Try
+            FileIO.FileSystem.CopyFile(s(0), s(1), FileIO.UIOption.AllDialogs, FileIO.UICancelOption.DoNothing)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
     End Sub
 
     Private Sub JSScr_Click(sender As Object, e As EventArgs) Handles JSScr.Click

@@ -241,8 +241,11 @@ Partial Public Class DocumentsTabPanel
         Dim reg As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
         Dim valueNames As String() = reg.GetValueNames()
         Dim count As Integer = valueNames.Length
-        ' The generated name comes from the current value count, e.g. 3 existing values give
-        ' "Stick003".
+        ' The generated name starts from the current value count, e.g. 3 existing values give
+        ' "Stick003", and moves on past a name still taken after an entry was removed.
+        Do While Array.IndexOf(valueNames, "Stick" & Format(count, "000")) >= 0
+            count += 1
+        Loop
         If DocFileKeyName = "" Then
             reg.SetValue("Stick" & Format(count, "000"), DocFiles2)
         Else
@@ -292,9 +295,13 @@ Partial Public Class DocumentsTabPanel
                     ' A path already pinned ends the block without writing, but the animation
                     ' below still runs.
                     If Check = Tem.GetValue(valueNames(I)) Then
+                        Tem.Close()
                         Exit Try
                     End If
                 Next
+                Do While Array.IndexOf(valueNames, "Stick" & Format(count, "000")) >= 0
+                    count += 1
+                Loop
                 ' A single pinned drawing is stored as a bare path with no group name in front.
                 Tem.SetValue("Stick" & Format(count, "000"), Check)
                 Tem.Close()

@@ -142,45 +142,48 @@ Partial Public Class DocumentsTabPanel
         End Try
         ' Holds off SynTimer_Tick until the end of this method.
         SetSynOffset = True
-        Dim ppo As New PromptPointOptions("")
-        ppo.AllowNone = False
-        ppo.Message = "请在""" & IO.Path.GetFileName(SynDocs.CurDoc.Name) & """文件内选取基准点"
-        Dim ppr As PromptPointResult = SynDocs.CurDoc.Editor.GetPoint(ppo)
-        If ppr.Status = PromptStatus.OK Then
-            Dim Pt1 As Point3d = ppr.Value
-            Application.DocumentManager.MdiActiveDocument = SynDocs.SynDoc
-            ppo.Message = "请在""" & IO.Path.GetFileName(SynDocs.SynDoc.Name) & """文件内选取基准点"
-            ppo.UseBasePoint = True
-            ' The second pick rubber-bands from the first point, which is given in CurDoc
-            ' coordinates.
-            ppo.BasePoint = Pt1
-            ppr = SynDocs.SynDoc.Editor.GetPoint(ppo)
+        Try
+            Dim ppo As New PromptPointOptions("")
+            ppo.AllowNone = False
+            ppo.Message = "请在""" & IO.Path.GetFileName(SynDocs.CurDoc.Name) & """文件内选取基准点"
+            Dim ppr As PromptPointResult = SynDocs.CurDoc.Editor.GetPoint(ppo)
             If ppr.Status = PromptStatus.OK Then
-                Dim Pt2 As Point3d = ppr.Value
-                Try
-                    Application.DocumentManager.MdiActiveDocument = SynDocs.CurDoc
-                Catch ex As System.Exception
-                End Try
-                ' With Pt1 (10,20,0) and Pt2 (110,20,0), the offset is (100,0,0), so SynDoc is
-                ' centred 100 units to the right. If either pick is cancelled, the old offset
-                ' stays.
-                SynOffset = New Point3d(Pt2.X - Pt1.X, Pt2.Y - Pt1.Y, Pt2.Z - Pt1.Z)
+                Dim Pt1 As Point3d = ppr.Value
+                Application.DocumentManager.MdiActiveDocument = SynDocs.SynDoc
+                ppo.Message = "请在""" & IO.Path.GetFileName(SynDocs.SynDoc.Name) & """文件内选取基准点"
+                ppo.UseBasePoint = True
+                ' The second pick rubber-bands from the first point, which is given in CurDoc
+                ' coordinates.
+                ppo.BasePoint = Pt1
+                ppr = SynDocs.SynDoc.Editor.GetPoint(ppo)
+                If ppr.Status = PromptStatus.OK Then
+                    Dim Pt2 As Point3d = ppr.Value
+                    Try
+                        Application.DocumentManager.MdiActiveDocument = SynDocs.CurDoc
+                    Catch ex As System.Exception
+                    End Try
+                    ' With Pt1 (10,20,0) and Pt2 (110,20,0), the offset is (100,0,0), so SynDoc is
+                    ' centred 100 units to the right. If either pick is cancelled, the old offset
+                    ' stays.
+                    SynOffset = New Point3d(Pt2.X - Pt1.X, Pt2.Y - Pt1.Y, Pt2.Z - Pt1.Z)
+                End If
             End If
-        End If
-        Try
-            Application.DocumentManager.MdiActiveDocument = SynDocs.CurDoc
-        Catch ex As System.Exception
+            Try
+                Application.DocumentManager.MdiActiveDocument = SynDocs.CurDoc
+            Catch ex As System.Exception
+            End Try
+            ' ViewCTR and ViewSize are read from the active document, which is why CurDoc is activated
+            ' just above.
+            Dim CrPoint As Point3d = Application.GetSystemVariable("ViewCTR")
+            OldPoint = CrPoint
+            Dim NewSize As Double = Application.GetSystemVariable("ViewSize")
+            Try
+                SynDocs.SynDoc.SendStringToExecute("ZOOM C " & CrPoint.X + SynOffset.X & "," & CrPoint.Y + SynOffset.Y & "," & CrPoint.Z + SynOffset.Z & " " & NewSize & " ", False, True, False)
+            Catch ex As System.Exception
+            End Try
+        Finally
+            SetSynOffset = False
         End Try
-        ' ViewCTR and ViewSize are read from the active document, which is why CurDoc is activated
-        ' just above.
-        Dim CrPoint As Point3d = Application.GetSystemVariable("ViewCTR")
-        OldPoint = CrPoint
-        Dim NewSize As Double = Application.GetSystemVariable("ViewSize")
-        Try
-            SynDocs.SynDoc.SendStringToExecute("ZOOM C " & CrPoint.X + SynOffset.X & "," & CrPoint.Y + SynOffset.Y & "," & CrPoint.Z + SynOffset.Z & " " & NewSize & " ", False, True, False)
-        Catch ex As System.Exception
-        End Try
-        SetSynOffset = False
     End Sub
     Friend CADsList As List(Of CADs)
 

@@ -5,7 +5,7 @@ Imports AutoCAD_DuoTab.AcadExtensionFunc
 Public Class GetGroupFileName
     Friend KeyName As String = ""
     Private Sub CeTextbox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CeTextbox1.KeyDown
-        If e.KeyCode = Keys.Enter Then
+        If e.KeyCode = Keys.Enter AndAlso CeButton1.Enabled Then
             CeButton1_Click(Nothing, Nothing)
         End If
     End Sub

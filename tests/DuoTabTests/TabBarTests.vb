@@ -87,7 +87,10 @@ Public Class TabBarTests
         ' A click in the middle of the second, then of the third tab activates it and closes nothing.
         For i As Integer = 1 To 2
             Dim t As ToolstripButtonWithCloseButton = HostFixture.Ui(Function() strip.Items(i))
+            Dim oldThumbnail As Bitmap = HostFixture.Ui(Function() t.Tag.thum)
             HostFixture.Click(strip, Center(t))
+            ' The thumbnail taken anew replaces the old one, which is released.
+            Assert.Throws(Of ArgumentException)(Function() oldThumbnail.Width)
             Assert.Equal(count, HostFixture.Ui(Function() strip.Items.Count))
             Assert.True(HostFixture.Ui(Function() t.ActiveDoc AndAlso AcadApp.DocumentManager.MdiActiveDocument Is t.Tag.doc))
         Next
@@ -322,6 +325,31 @@ Public Class TabBarTests
         HostFixture.Raise(Com.WGS, "OnDeactivate", EventArgs.Empty)
         Assert.Equal({pinned, files(1)}, HostFixture.Values("WorkGroupStick").OrderBy(Function(kv) kv.Key).Select(Function(kv) CStr(kv.Value)).ToArray())
         Discard("fav-3.dwg")
+        HostFixture.SetValues("WorkGroupStick", kept)
+    End Sub
+
+    <Fact>
+    Public Sub PinnedTabAndFileGroupTakeANameNotInUse()
+        Dim kept As Dictionary(Of String, Object) = HostFixture.Values("WorkGroupStick")
+        Dim files As String() = {HostFixture.Drawing("gap-1.dwg", "AC1024"), HostFixture.Drawing("gap-2.dwg", "AC1024")}
+        ' Stick001 was removed earlier: two values, and Stick002 is taken.
+        HostFixture.SetValues("WorkGroupStick", New Dictionary(Of String, Object) From {{"Stick000", files(0)}, {"Stick002", files(1)}})
+        Dim pinned As String = Open("gap-3.dwg")
+        HostFixture.Ui(Sub() SetField("DragTbn", Tab("gap-3.dwg")))
+        Drop(TP.MenuBa, pinned, HostFixture.Ui(Function() New Point(TP.MenuBa.Width - 3, 3)))
+        Assert.Equal(files(1), HostFixture.Values("WorkGroupStick")("Stick002"))
+        Assert.Equal(pinned, HostFixture.Values("WorkGroupStick")("Stick003"))
+        ' The chosen tab added as a file group: Enter with no name given leaves the dialog open.
+        HostFixture.Ui(Sub() Tab("gap-3.dwg").Choosed = True)
+        Dim added As IAsyncResult = HostFixture.UiAsync(Sub() TP.AddAsGroupFile.PerformClick())
+        Dim dialog As GetGroupFileName = HostFixture.WaitForm(Function(f) TypeOf f Is GetGroupFileName)
+        HostFixture.PressKeys(dialog.CeTextbox1, "Return")
+        Assert.True(HostFixture.Ui(Function() dialog.Visible))
+        HostFixture.Ui(Sub() dialog.CeTextbox1.Text = "Site")
+        HostFixture.PressKeys(dialog.CeTextbox1, "Return")
+        Assert.True(added.AsyncWaitHandle.WaitOne(5000))
+        Assert.Equal({files(0), files(1), pinned, "Site|" & pinned}, HostFixture.Values("WorkGroupStick").OrderBy(Function(kv) kv.Key).Select(Function(kv) CStr(kv.Value)).ToArray())
+        Discard("gap-3.dwg")
         HostFixture.SetValues("WorkGroupStick", kept)
     End Sub
 

@@ -88,6 +88,22 @@ Public Class ToolWindowTests
         Threading.Thread.Sleep(300)
         HostFixture.Idle()
         Assert.InRange(ViewCenter(second).X, 29.5, 30.5)
+        ' The second drawing closed while its base point is awaited: the pick fails, and the bar
+        ' is given back.
+        Dim third As Document = Scratch("syn-third.dwg")
+        Activate(first)
+        HostFixture.UiAsync(Sub() Com.TP.SynViewButton.PerformClick())
+        pick = HostFixture.WaitForm(Function(f) TypeOf f Is SynchronousRollingSelect)
+        HostFixture.Ui(Sub()
+                           pick.CLV.Items.Cast(Of ListViewItem)().First(Function(i) i.Tag.Tag.doc Is third).Selected = True
+                           pick.LOK.PerformClick()
+                       End Sub)
+        HostFixture.WaitUntil(Function() Com.TP.IsSyning)
+        HostFixture.UiAsync(Sub() Com.TP.CustomSynPoint.PerformClick())
+        HostFixture.WaitUntil(Function() Session.IsWaiting AndAlso Com.TP.SetSynOffset)
+        HostFixture.Ui(Sub() third.CloseAndDiscard())
+        HostFixture.Type("0,0")
+        Assert.True(HostFixture.Ui(Function() Com.TP.Enabled AndAlso Not Com.TP.SetSynOffset))
         Activate(second)
         HostFixture.Type("ZOOM C 0,0 100")
         HostFixture.Ui(Sub()
