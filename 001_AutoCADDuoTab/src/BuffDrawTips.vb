@@ -83,8 +83,9 @@ Public Class BuffDrawTips
         Next
         G.Dispose()
 
-        ' 10px left margin, 20px column gap, 20px right pad. Columns of 80 and 120 give 250.
-        w = 10 + ContentWidths(0) + 20 + ContentWidths(1) + 20
+        ' 10px left margin, 20px column gap, 20px right pad. Columns of 80 and 120 give 250; a
+        ' wider title keeps its own width.
+        w = Math.Max(w, 10 + ContentWidths(0) + 20 + ContentWidths(1) + 20)
 
         ShowBitmap = New Bitmap(w, H)
         G = Graphics.FromImage(ShowBitmap)

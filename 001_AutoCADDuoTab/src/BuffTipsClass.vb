@@ -94,7 +94,8 @@ Partial Public Class BuffTipsClass
         End Sub
     End Structure
 
-    Public Declare Ansi Function SetWindowLong Lib "user32.dll" Alias "SetWindowLong" (ByVal hwnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As CallProc) As Integer
+    Public Declare Ansi Function SetWindowLong Lib "user32.dll" Alias "SetWindowLongA" (ByVal hwnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As CallProc) As Integer
+    Public Declare Ansi Function SetWindowLongPtr Lib "user32.dll" Alias "SetWindowLongPtrA" (ByVal hwnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As CallProc) As IntPtr
     Public Shared AutoCADOldProc As IntPtr
     ''' <summary>
     ''' Kept in a shared field so the delegate stays reachable while the main window holds a pointer
@@ -141,15 +142,15 @@ Partial Public Class BuffTipsClass
 
     Public Const WM_ENTERIDLE As Integer = &H121
     Public Const WM_INITMENUPOPUP As Integer = &H117
-    Public Const WM_FLOATSTATUS As Integer = &H365 '悬浮状态 
+    Public Const WM_FLOATSTATUS As Integer = &H36D '悬浮状态 
 
     Public Shared Sub IniBuffTips()
         Dim hwnd As IntPtr = Autodesk.AutoCAD.ApplicationServices.Application.MainWindow.Handle
         ' -4 is GWL_WNDPROC. The previous procedure is saved before the replacement so CallWndProc
-        ' can forward every message to it.
-        AutoCADOldProc = PureSpace.Common.GetWindowLong(hwnd, -4)
+        ' can forward every message to it. A 64-bit process needs the pointer-sized calls.
+        AutoCADOldProc = If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(hwnd, -4), PureSpace.Common.GetWindowLong(hwnd, -4))
         AcadCallWProc = New BuffTipsClass.CallProc(AddressOf CallWndProc)
-        SetWindowLong(hwnd, -4, AcadCallWProc)
+        If IntPtr.Size = 8 Then SetWindowLongPtr(hwnd, -4, AcadCallWProc) Else SetWindowLong(hwnd, -4, AcadCallWProc)
         Timers.Interval = 500
         AddHandler Timers.Tick, AddressOf Timers_tick
         LoadBuffTips()
@@ -331,7 +332,10 @@ Partial Public Class BuffTipsClass
         ElseIf TypeOf R Is Point2d Then
             Dim p As Point2d = R
             Return "(" & Math.Round(p.X, 4) & "," & Math.Round(p.Y, 4) & ")"
-        ElseIf TypeOf R Is IntPtr OrElse TypeOf R Is Autodesk.AutoCAD.DatabaseServices.ObjectId OrElse TypeOf R Is Autodesk.AutoCAD.DatabaseServices.Handle Then
+        ElseIf TypeOf R Is Autodesk.AutoCAD.DatabaseServices.Handle Then
+            ' A handle's text is already hexadecimal.
+            Return R.ToString
+        ElseIf TypeOf R Is IntPtr OrElse TypeOf R Is Autodesk.AutoCAD.DatabaseServices.ObjectId Then
             Try
                 ' Hex converts a numeric string; for any other text it throws and the catch
                 ' returns the text unchanged.

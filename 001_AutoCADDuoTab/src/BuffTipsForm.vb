@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.EditorInput
 ''' <summary>
 ''' Settings dialog for hover tooltips. Each EntityList item holds one entity type's title and shown
 ''' properties. Edits in the right-hand panel are written back to that item only when the selection
-''' changes or the form closes.
+''' changes, the settings are exported or the form closes.
 ''' </summary>
 Class BuffTipsForm
     ''' <summary>
@@ -354,6 +354,18 @@ Class BuffTipsForm
         Dim f As System.IO.StreamWriter
         If save.ShowDialog() = Windows.Forms.DialogResult.OK Then
             savep = save.FileName
+            ' The panel is flushed into PrevTWP first, as on closing, so the selected item's edits
+            ' are exported too.
+            Try
+                PrevTWP.Title = TitleText.Text
+                Dim nplist As New List(Of ShowPros)
+                For Each tap As TitleAndPro In FlowLayoutPanel1.Controls
+                    nplist.Add(New ShowPros(tap.Title, tap.Prop, ProType.NetType))
+                Next
+                PrevTWP.ShowProperties = nplist
+            Catch ex As Exception
+
+            End Try
             f = My.Computer.FileSystem.OpenTextFileWriter(savep, False)
             For i As Integer = 0 To EntityList.Items.Count - 1
                 Dim twp As TypeWithPropeties = EntityList.Items(i)

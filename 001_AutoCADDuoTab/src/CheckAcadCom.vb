@@ -186,7 +186,7 @@ Public Class CheckAcadCom
                     Dim flg As UShort = If((funcDesc.invkind And System.Runtime.InteropServices.ComTypes.INVOKEKIND.INVOKE_PROPERTYGET) <> 0, InvokeFlag.DISPATCH_PROPERTYGET, InvokeFlag.DISPATCH_METHOD)
 
                     ' IDispatch.Invoke requires the null IID here.
-                    dispW.Invoke(funcDesc.memid, New Guid("00000000-0000-0000-C000-000000000000"), 0, flg, p, result, IntPtr.Zero, 0)
+                    dispW.Invoke(funcDesc.memid, Guid.Empty, 0, flg, p, result, IntPtr.Zero, 0)
 
                     Dim value As Object = result.GetObject()
                     If result.vt = VarEnum.VT_PTR AndAlso result.ptr <> IntPtr.Zero Then
@@ -255,7 +255,7 @@ Public Class CheckAcadCom
         Sub stub_GetIDsOfNames()
         Sub Invoke(ByVal dispIdMember As Integer, ByRef riid As Guid, ByVal lcid As UInt32, _
             ByVal dwFlags As UInt16, ByRef pDispParams As System.Runtime.InteropServices.ComTypes.DISPPARAMS, ByRef pVarResult As [VARIANT], _
-            ByRef pExcepInfo As IntPtr, ByRef pArgErr As UInt32)
+            ByVal pExcepInfo As IntPtr, ByRef pArgErr As UInt32)
     End Interface
 End Class
 Public Enum InvokeFlag As UShort

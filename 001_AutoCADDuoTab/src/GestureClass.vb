@@ -84,6 +84,12 @@ Public Class GestureClass
         Public Shared Function SetWindowLong(ByVal hwnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As CallProc) As Integer
         End Function
         <DllImport("user32.dll")> _
+        Public Shared Function GetWindowLongPtr(ByVal hwnd As IntPtr, ByVal nIndex As Integer) As IntPtr
+        End Function
+        <DllImport("user32.dll")> _
+        Public Shared Function SetWindowLongPtr(ByVal hwnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As CallProc) As IntPtr
+        End Function
+        <DllImport("user32.dll")> _
         Public Shared Function GetClassName(ByVal hwnd As IntPtr, ByVal lpClassName As System.Text.StringBuilder, ByVal nMaxCount As Integer) As Integer
         End Function
         <DllImport("user32.dll")> _
@@ -131,19 +137,19 @@ Public Class GestureClass
         If hwndafx = IntPtr.Zero Then Exit Sub
         AfxIntptrTable.Add(Hwnd, hwndafx)
         ' The original procedure must be saved before it is replaced, because CallWndProc forwards
-        ' every unhandled message through this table.
-        OldWndProc.Add(hwndafx, Api.GetWindowLong(hwndafx, GWL_WNDPROC))
-        Api.SetWindowLong(hwndafx, GWL_WNDPROC, CallWndP)
+        ' every unhandled message through this table. A 64-bit process needs the pointer-sized calls.
+        OldWndProc.Add(hwndafx, If(IntPtr.Size = 8, Api.GetWindowLongPtr(hwndafx, GWL_WNDPROC), Api.GetWindowLong(hwndafx, GWL_WNDPROC)))
+        If IntPtr.Size = 8 Then Api.SetWindowLongPtr(hwndafx, GWL_WNDPROC, CallWndP) Else Api.SetWindowLong(hwndafx, GWL_WNDPROC, CallWndP)
     End Sub
     Public Shared Sub ChageGesture(ByVal Hwnd As IntPtr)
         Try
 
             Dim HWnd1 As IntPtr = AfxIntptrTable(Hwnd)
-            Dim RC As IntPtr = Api.GetWindowLong(HWnd1, GWL_WNDPROC)
+            Dim RC As IntPtr = If(IntPtr.Size = 8, Api.GetWindowLongPtr(HWnd1, GWL_WNDPROC), Api.GetWindowLong(HWnd1, GWL_WNDPROC))
 
             ' The hook is reinstalled only when the procedure has been reset to the saved
             ' original. Any other procedure installed since then is left in place.
-            If RC = OldWndProc(HWnd1) Then Api.SetWindowLong(HWnd1, GWL_WNDPROC, CallWndP)
+            If RC = OldWndProc(HWnd1) Then If IntPtr.Size = 8 Then Api.SetWindowLongPtr(HWnd1, GWL_WNDPROC, CallWndP) Else Api.SetWindowLong(HWnd1, GWL_WNDPROC, CallWndP)
 
         Catch ex As Exception
 
@@ -282,12 +288,13 @@ Public Class GestureClass
                     ' The press was swallowed when SHORTCUTMENU is 0, so it is replayed before the
                     ' release is forwarded, which gives a plain right-click. IsRbuttonHold is
                     ' still set, so the replayed press is forwarded rather than starting a new
-                    ' gesture.
+                    ' gesture; the release then ends the hold.
                     Case WM_RUTTONUP   ' 按下右键没有移动鼠标,同时快速弹起右键,发送按下右键事件
                         If Application.GetSystemVariable("SHORTCUTMENU") = 0 Then
                             SendMessage(hWnd, WM_RBUTTONDOWN, wParam, lParam)
 
                         End If
+                        IsRbuttonHold = False
 
                 End Select
                 Return CallWindowProc(OldWndProc(hWnd), hWnd, msg, wParam, lParam)

@@ -40,8 +40,8 @@ Public Class TitleAndPro
         InitializeComponent()
         Title = Sp.Title
         Prop = Sp.Pro
-        ' A row whose key is "属性" keeps its title read-only.
-        If Prop = "属性" Then Me.CanEdit = False
+        ' A row whose key is "属性" keeps its title read-only, as does one made with CanEdit False.
+        If Prop = "属性" OrElse Not CanEdit Then Me.CanEdit = False
     End Sub
     Private Sub CeButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CeButton1.Click
         Dispose()

@@ -1,6 +1,6 @@
 ' Stand-in for the Windows API (user32, shell32, kernel32) that the plug-in declares: the managed
 ' side of shim.c. Install fills the shim's table with these functions, which do the work over
-' Windows Forms (Control.FromHandle). Window procedures set with SetWindowLong(GWL_WNDPROC) on a
+' Windows Forms (Control.FromHandle). Window procedures set with SetWindowLongPtr(GWL_WNDPROC) on a
 ' host window receive that window's messages (the host's windows call Dispatch), the thread
 ' keyboard hook is called by the host for each key (KeyboardEvent), and clipboard listeners get
 ' WM_CLIPBOARDUPDATE (viewers WM_DRAWCLIPBOARD) for each change of the X clipboard, whoever made
@@ -30,6 +30,7 @@ Namespace Stubs.Win32
         Private Delegate Function FnI_PI(ByVal a As IntPtr, ByVal b As Integer) As Integer
         Private Delegate Function FnI_PPI(ByVal a As IntPtr, ByVal b As IntPtr, ByVal c As Integer) As Integer
         Private Delegate Function FnI_PIP(ByVal a As IntPtr, ByVal b As Integer, ByVal c As IntPtr) As Integer
+        Private Delegate Function FnP_PIP(ByVal a As IntPtr, ByVal b As Integer, ByVal c As IntPtr) As IntPtr
         Private Delegate Function FnP_PI(ByVal a As IntPtr, ByVal b As Integer) As IntPtr
         Private Delegate Function FnP_I(ByVal a As Integer) As IntPtr
         Private Delegate Function FnI_I(ByVal a As Integer) As Integer
@@ -66,7 +67,7 @@ Namespace Stubs.Win32
         ''' <summary>Kept so that the collector never frees a function the shim points at.</summary>
         Private ReadOnly Keep As New List(Of [Delegate])
         Private ReadOnly Procs As New Dictionary(Of IntPtr, IntPtr)
-        ''' <summary>The value GetWindowLong gives for a window's own processing, one per window.</summary>
+        ''' <summary>The value GetWindowLongPtr gives for a window's own processing, one per window.</summary>
         Private ReadOnly DefaultTokens As New Dictionary(Of IntPtr, IntPtr)
         Private ReadOnly Hooks As New List(Of KeyValuePair(Of Integer, IntPtr))
         Private NextHook As Integer = 1
@@ -94,7 +95,7 @@ Namespace Stubs.Win32
                 New FnP_I(AddressOf SetClipboardViewer), New FnI_PP(AddressOf ChangeClipboardChain), _
                 New FnP_P(AddressOf GetDC), New FnI_I(AddressOf GetWindowDC), New FnI_PP(AddressOf ReleaseDC), New FnI_P(AddressOf DestroyIcon), _
                 New FnI_PI(AddressOf KillTimer), New FnP_PIIPI(AddressOf ExtractIconEx), New FnI(AddressOf GetCurrentThreadId), _
-                New FnI_P(AddressOf ShellExecuteEx)}
+                New FnI_P(AddressOf ShellExecuteEx), New FnP_PI(AddressOf GetWindowLongPtr), New FnP_PIP(AddressOf SetWindowLongPtr)}
             For i As Integer = 0 To fns.Length - 1
                 Keep.Add(fns(i))
                 reg(i, Marshal.GetFunctionPointerForDelegate(fns(i)))
@@ -313,24 +314,39 @@ Namespace Stubs.Win32
             Return DefaultTokens(h)
         End Function
 
+        ''' <summary>
+        ''' As on 64-bit Windows, a 64-bit process's GetWindowLong and SetWindowLong refuse
+        ''' GWL_WNDPROC (an address does not fit their 32 bits); GetWindowLongPtr and
+        ''' SetWindowLongPtr take it.
+        ''' </summary>
         Private Function GetWindowLong(ByVal h As IntPtr, ByVal index As Integer) As IntPtr
+            If IntPtr.Size = 8 Then Return IntPtr.Zero
+            Return GetWindowLongPtr(h, index)
+        End Function
+
+        Private Function SetWindowLong(ByVal h As IntPtr, ByVal index As Integer, ByVal proc As IntPtr) As Integer
+            If IntPtr.Size = 8 Then Return 0
+            Return CInt(SetWindowLongPtr(h, index, proc).ToInt64() And &H7FFFFFFFL)
+        End Function
+
+        Private Function GetWindowLongPtr(ByVal h As IntPtr, ByVal index As Integer) As IntPtr
             If index <> GWL_WNDPROC Then Return IntPtr.Zero
             If Procs.ContainsKey(h) Then Return Procs(h)
             Return DefaultToken(h)
         End Function
 
-        Private Function SetWindowLong(ByVal h As IntPtr, ByVal index As Integer, ByVal proc As IntPtr) As Integer
-            If index <> GWL_WNDPROC OrElse Win(h) Is Nothing Then Return 0
-            Dim old As IntPtr = GetWindowLong(h, index)
+        Private Function SetWindowLongPtr(ByVal h As IntPtr, ByVal index As Integer, ByVal proc As IntPtr) As IntPtr
+            If index <> GWL_WNDPROC OrElse Win(h) Is Nothing Then Return IntPtr.Zero
+            Dim old As IntPtr = GetWindowLongPtr(h, index)
             If proc = DefaultToken(h) Then
                 Procs.Remove(h)
             Else
                 Procs(h) = proc
             End If
-            Return CInt(old.ToInt64() And &H7FFFFFFFL)
+            Return old
         End Function
 
-        ''' <summary>Calls a procedure that GetWindowLong gave: a set one, or the window's own processing.</summary>
+        ''' <summary>Calls a procedure that GetWindowLongPtr gave: a set one, or the window's own processing.</summary>
         Private Function CallWindowProc(ByVal prev As IntPtr, ByVal h As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
             If prev = IntPtr.Zero OrElse DefaultTokens.ContainsValue(prev) Then Return DefaultProcess(h, msg, wParam, lParam)
             Return CallPointer(prev, GetType(WndProc), h, msg, wParam, lParam)

@@ -41,3 +41,6 @@ int KillTimer(void *h, int id) { return F(24, int, void *, int)(h, id); }
 void *ExtractIconEx(char *file, int index, int large, void **small, int n) { return F(25, void *, char *, int, int, void **, int)(file, index, large, small, n); }
 int GetCurrentThreadId(void) { return F(26, int, void)(); }
 int ShellExecuteEx(void *info) { return F(27, int, void *)(info); }
+void *GetWindowLongPtr(void *h, int index) { return F(28, void *, void *, int)(h, index); }
+void *SetWindowLongPtr(void *h, int index, void *proc) { return F(29, void *, void *, int, void *)(h, index, proc); }
+void *SetWindowLongPtrA(void *h, int index, void *proc) { return SetWindowLongPtr(h, index, proc); }

@@ -18,10 +18,12 @@ Public Class TipsTests
                               End Function)
     End Function
 
-    ''' <summary>Counts the tips that pop up.</summary>
+    ''' <summary>Counts the tips that pop up, and keeps the last one's size.</summary>
     Private Popups As Integer
+    Private TipSize As Size
     Private Sub Popped(ByVal sender As Object, ByVal e As PopupEventArgs)
         Popups += 1
+        TipSize = e.ToolTipSize
     End Sub
 
     Private Sub WithTips(ByVal name As String, ByVal entity As String, ByVal test As Action)
@@ -70,6 +72,70 @@ Public Class TipsTests
                 Assert.Equal("圆", BuffTipsClass.T.ToolTipTitle)
                 Assert.Equal("颜色|绿(3)" & vbLf & "图层|0" & vbLf & "线形|Continuous" & vbLf & "半径|10", BuffTipsClass.ShowText)
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TipShowsTheHandleAndAWideTitleWhole()
+        Dim title As String = "这个圆的标题比两列内容都宽得多"
+        WithTips("tiphandle.dwg", "Circle|0|3|Continuous|0,0,0|10",
+            Sub()
+                Using k As RegistryKey = Registry.CurrentUser.CreateSubKey(Key)
+                    k.SetValue("show", True)
+                    k.SetValue("show3", False)
+                    Using c As RegistryKey = k.CreateSubKey("Circle")
+                        c.SetValue("", title)
+                        c.SetValue("TP000", "句柄|Handle")
+                    End Using
+                End Using
+                HostFixture.Ui(Sub() BuffTipsClass.LoadBuffTips())
+                Hover(10, 0)
+                HostFixture.WaitUntil(Function() Popups = 1)
+                ' The drawing's first entity: handle 100, hexadecimal.
+                Assert.Equal("句柄|100", BuffTipsClass.ShowText)
+                ' The title is drawn from x = 10 in bold 11 point.
+                Dim titleWidth As Integer = HostFixture.Ui(Function() TextRenderer.MeasureText(title, New Font(Com.TP.Font.FontFamily, 11, FontStyle.Bold)).Width)
+                Assert.InRange(TipSize.Width, titleWidth + 10, Integer.MaxValue)
+            End Sub)
+    End Sub
+
+    Private Shared Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) New Control() {x}.Concat(Descendants(x)))
+    End Function
+
+    <Fact>
+    Public Sub ExportHoldsTheSelectedItemsUnsavedEdits()
+        Using k As RegistryKey = Registry.CurrentUser.CreateSubKey(Key & "\Circle")
+            k.SetValue("", "圆")
+        End Using
+        HostFixture.Ui(Sub() Com.TP.BuffTipsButton.PerformClick())
+        Dim f As BuffTipsForm = HostFixture.Ui(Function() BuffTipsClass.BuffTipsF)
+        Dim file As String = Path.Combine(HostFixture.Folder, "tips.Dtbt")
+        Try
+            HostFixture.Ui(Sub()
+                               f.UseBuffTipsCheck.Checked = True
+                               f.EntityList.SelectedIndex = 0
+                               f.TitleText.Text = "新圆"
+                           End Sub)
+            HostFixture.UiAsync(Sub() f.Output.PerformClick())
+            Dim dlg As Form = HostFixture.WaitForm(Function(x) x.GetType().FullName.EndsWith("DialogForm"))
+            HostFixture.Ui(Sub()
+                               Dim all As Control() = Descendants(dlg).ToArray()
+                               all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                               all.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
+                           End Sub)
+            Assert.Equal("导出完成！", HostFixture.AnswerMessageBox())
+            ' Each line is the UTF-8 bytes of "entity|title|..." in hexadecimal.
+            Dim hex As String = IO.File.ReadAllLines(file)(0)
+            Dim line As String = Text.Encoding.UTF8.GetString(Enumerable.Range(0, hex.Length \ 2).Select(Function(i) Convert.ToByte(hex.Substring(i * 2, 2), 16)).ToArray())
+            Assert.Equal("Circle|新圆", line)
+        Finally
+            HostFixture.Ui(Sub()
+                               f.Close()
+                               Registry.CurrentUser.DeleteSubKeyTree(Key, False)
+                               BuffTipsClass.Show = False
+                               BuffTipsClass.BuffTips.Clear()
+                           End Sub)
+        End Try
     End Sub
 
     <Fact>

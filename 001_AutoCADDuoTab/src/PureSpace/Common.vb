@@ -33,6 +33,10 @@ Friend Class Common
     End Function
 
     <DllImport("user32.dll")> _
+    Public Shared Function GetWindowLongPtr(ByVal hwnd As IntPtr, ByVal nIndex As Integer) As IntPtr
+    End Function
+
+    <DllImport("user32.dll")> _
     Public Shared Function GetWindowRect(ByVal hwnd As IntPtr, ByRef lpRect As stucts.RECT) As Boolean
     End Function
 
@@ -42,6 +46,10 @@ Friend Class Common
 
     <DllImport("user32.dll")> _
     Public Shared Function SetWindowLong(ByVal hwnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As CallProc) As Integer
+    End Function
+
+    <DllImport("user32.dll")> _
+    Public Shared Function SetWindowLongPtr(ByVal hwnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As CallProc) As IntPtr
     End Function
 
     <DllImport("user32.dll")> _
@@ -111,14 +119,14 @@ Friend Class Common
 
     Public Shared Sub AddPureN()
         ' -4 is GWL_WNDPROC. The old procedure is read before it is replaced so that messages can
-        ' be forwarded.
-        acOldWPro = GetWindowLong(AcadApp.MainWindow.Handle, -4)
+        ' be forwarded. A 64-bit process needs the pointer-sized calls.
+        acOldWPro = If(IntPtr.Size = 8, GetWindowLongPtr(AcadApp.MainWindow.Handle, -4), GetWindowLong(AcadApp.MainWindow.Handle, -4))
         acCallWProc = AddressOf acCallWndProc
-        SetWindowLong(AcadApp.MainWindow.Handle, -4, acCallWProc)
+        If IntPtr.Size = 8 Then SetWindowLongPtr(AcadApp.MainWindow.Handle, -4, acCallWProc) Else SetWindowLong(AcadApp.MainWindow.Handle, -4, acCallWProc)
 
-        ctOldWPro = GetWindowLong(acClientHwnd, -4)
+        ctOldWPro = If(IntPtr.Size = 8, GetWindowLongPtr(acClientHwnd, -4), GetWindowLong(acClientHwnd, -4))
         ctCallWProc = AddressOf ctCallWndProc
-        SetWindowLong(acClientHwnd, -4, ctCallWProc)
+        If IntPtr.Size = 8 Then SetWindowLongPtr(acClientHwnd, -4, ctCallWProc) Else SetWindowLong(acClientHwnd, -4, ctCallWProc)
 
         ' &H23 is SWP_NOSIZE | SWP_NOMOVE | SWP_FRAMECHANGED. It makes the drawing area send
         ' WM_NCCALCSIZE through the new hook so the space is reserved at once. This only works
