@@ -40,15 +40,15 @@ Public Class CeComboBox
                 Exit Sub
             End If
             Dim item As String
-            ' With ValueMember set, the row text is read by reflection from the public property of
+            ' With DisplayMember set, the row text is read by reflection from the public property of
             ' that name. A missing property, or a value that will not convert to String, throws,
             ' and the outer Catch leaves the row unpainted.
-            If Me.ValueMember <> "" Then
+            If Me.DisplayMember <> "" Then
                 Dim t As Type = Me.Items(e.Index).GetType
-                Dim p As PropertyInfo = t.GetProperty(Me.ValueMember)
+                Dim p As PropertyInfo = t.GetProperty(Me.DisplayMember)
                 item = p.GetValue(Me.Items(e.Index), Nothing)
             Else
-                item = Me.Items(e.Index)
+                item = Me.Items(e.Index).ToString
             End If
             ' e.State Mod 2 = 1 tests the lowest flag bit, DrawItemState.Selected, so selected
             ' rows get the blue fill and white text indented 10 px.
@@ -105,14 +105,14 @@ Public Class CeComboBox
             End If
             Try
                 Dim item As String
-                If Me.ValueMember <> "" Then
+                If Me.DisplayMember <> "" Then
                     ' SelectedItem is Nothing when nothing is selected; GetType then throws and
                     ' the Catch skips the text.
                     Dim t As Type = Me.SelectedItem.GetType
-                    Dim p As PropertyInfo = t.GetProperty(Me.ValueMember)
+                    Dim p As PropertyInfo = t.GetProperty(Me.DisplayMember)
                     item = p.GetValue(Me.SelectedItem, Nothing)
                 Else
-                    item = Me.SelectedItem
+                    item = Me.SelectedItem.ToString
                 End If
                 '»æÖÆ×ÖÌå
                 g.DrawString(item, Font, Brushes.Black, Me.ClientRectangle.X + 10, Me.ClientRectangle.Y + 3)
@@ -126,9 +126,8 @@ Public Class CeComboBox
                                                                                  New Point(Me.ClientRectangle.X + Me.Width - 12, Me.ClientRectangle.Y + Me.Height \ 2 + 2), _
                                                                                  New Point(Me.ClientRectangle.X + Me.Width - 15, Me.ClientRectangle.Y + Me.Height \ 2 - 2)})
             Try
-                ' Disabled text comes straight from SelectedItem; ValueMember is not consulted
-                ' here.
-                g.DrawString(Me.SelectedItem, Me.Font, New SolidBrush(Color.FromArgb(187, 197, 214)), Me.ClientRectangle.X + 10, Me.ClientRectangle.Y + 3)
+                ' Disabled text is the selected item's text as the list shows it.
+                g.DrawString(Me.GetItemText(Me.SelectedItem), Me.Font, New SolidBrush(Color.FromArgb(187, 197, 214)), Me.ClientRectangle.X + 10, Me.ClientRectangle.Y + 3)
             Catch ex As Exception
             End Try
 

@@ -28,7 +28,7 @@ Public Class CeListBox
         If SelectedIndex = -1 Then Return
         Dim v As String = ""
         If DisplayMember = "" Then
-            v = Items(SelectedIndex)
+            v = Items(SelectedIndex).ToString
         Else
             Dim arr() As System.Reflection.PropertyInfo = Items(SelectedIndex).GetType().GetProperties
             For Each p As System.Reflection.PropertyInfo In arr
@@ -57,7 +57,7 @@ Public Class CeListBox
         Try
             Dim v As String = ""
             If DisplayMember = "" Then
-                v = Items(e.Index)
+                v = Items(e.Index).ToString
             Else
                 Dim arr() As System.Reflection.PropertyInfo = Items(e.Index).GetType().GetProperties
                 For Each p As System.Reflection.PropertyInfo In arr

@@ -162,9 +162,9 @@ Public Class CeMenuStripRenderer
                     e.Graphics.DrawImage(Com.ML, e.ToolStrip.ClientRectangle.X + 1 + Com.LL.Width, e.ToolStrip.ClientRectangle.Y, e.Item.Bounds.Width - 2 - Com.LL.Width - Com.RL.Width, e.Item.Bounds.Height)
                     e.Graphics.DrawImage(Com.RL, e.ToolStrip.ClientRectangle.X + e.Item.Bounds.Width - 1 - Com.RL.Width, e.ToolStrip.ClientRectangle.Y, Com.RL.Width, e.Item.Bounds.Height)
                 Else
-                    e.Graphics.DrawImage(Com.LL2, e.ToolStrip.ClientRectangle.X + 1, e.ToolStrip.ClientRectangle.Y, Com.LL.Width, e.Item.Bounds.Height)
-                    e.Graphics.DrawImage(Com.ML2, e.ToolStrip.ClientRectangle.X + 1 + Com.LL.Width, e.ToolStrip.ClientRectangle.Y, e.Item.Bounds.Width - 2 - Com.LL.Width - Com.RL.Width, e.Item.Bounds.Height)
-                    e.Graphics.DrawImage(Com.RL2, e.ToolStrip.ClientRectangle.X + e.Item.Bounds.Width - 1 - Com.RL.Width, e.ToolStrip.ClientRectangle.Y, Com.RL.Width, e.Item.Bounds.Height)
+                    e.Graphics.DrawImage(Com.LL2, e.ToolStrip.ClientRectangle.X + 1, e.ToolStrip.ClientRectangle.Y, Com.LL2.Width, e.Item.Bounds.Height)
+                    e.Graphics.DrawImage(Com.ML2, e.ToolStrip.ClientRectangle.X + 1 + Com.LL2.Width, e.ToolStrip.ClientRectangle.Y, e.Item.Bounds.Width - 2 - Com.LL2.Width - Com.RL2.Width, e.Item.Bounds.Height)
+                    e.Graphics.DrawImage(Com.RL2, e.ToolStrip.ClientRectangle.X + e.Item.Bounds.Width - 1 - Com.RL2.Width, e.ToolStrip.ClientRectangle.Y, Com.RL2.Width, e.Item.Bounds.Height)
                 End If
                 ' Choosed adds a dark outline, but only on checked tab buttons.
                 If bc.Choosed Then

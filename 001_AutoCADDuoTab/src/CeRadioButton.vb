@@ -53,7 +53,9 @@ Public Class CeRadioButton
 
         End If
 
-        g.DrawString(Me.Text, Me.Font, New SolidBrush(IIf(Me.Enabled, Me.ForeColor, Color.FromArgb(187, 197, 214))), 17, 0)
+        Using TextBrush As New SolidBrush(IIf(Me.Enabled, Me.ForeColor, Color.FromArgb(187, 197, 214)))
+            g.DrawString(Me.Text, Me.Font, TextBrush, 17, 0)
+        End Using
 
     End Sub
 

@@ -19,12 +19,12 @@ Public Class ClipBoardContent
         OtherOle = 3
     End Enum
 
-    Private Sub Form1_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub Form1_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.HandleDestroyed
         Try
             '解绑定
             If OSVersion >= 6 Then
-                ' This must undo whichever registration Form1_Load made. Failures during teardown
-                ' are swallowed.
+                ' This must undo whichever registration Form1_Load made, while the handle still
+                ' exists (Disposed comes after it is gone). Failures during teardown are swallowed.
                 RemoveClipboardFormatListener(Me.Handle)
             Else
                 ChangeClipboardChain(Me.Handle, nextClipboardViewer)
@@ -73,7 +73,8 @@ Public Class ClipBoardContent
     End Sub
 
     ''' <summary>
-    ''' Set only on the viewer-chain path, and needed to leave the chain on dispose.
+    ''' Set only on the viewer-chain path, and needed to pass notifications on and to leave the
+    ''' chain when the handle is destroyed.
     ''' </summary>
     Dim nextClipboardViewer As IntPtr
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -105,6 +106,19 @@ Public Class ClipBoardContent
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
+        ' A viewer of the chain passes 0x308 WM_DRAWCLIPBOARD on to the next viewer, and on 0x30D
+        ' WM_CHANGECBCHAIN takes the new next viewer when its own next leaves, else passes it on.
+        If OSVersion < 6 Then
+            If m.Msg = &H30D Then
+                If m.WParam = nextClipboardViewer Then
+                    nextClipboardViewer = m.LParam
+                ElseIf nextClipboardViewer <> IntPtr.Zero Then
+                    SendMessage(nextClipboardViewer, m.Msg, m.WParam, m.LParam)
+                End If
+            ElseIf m.Msg = &H308 AndAlso nextClipboardViewer <> IntPtr.Zero Then
+                SendMessage(nextClipboardViewer, m.Msg, m.WParam, m.LParam)
+            End If
+        End If
         If Not Unistalled Then
             If OSVersion >= 6 Then
                 ' 0x31D is WM_CLIPBOARDUPDATE, which is sent to format listeners.
@@ -387,9 +401,7 @@ Public Class ClipBoardContent
 
     End Sub
     ''' <summary>
-    ''' Returns True whenever the two BMP encodings have equal buffer lengths. Pixels are never
-    ''' compared, so a new image with the same size and pixel format as the newest entry is skipped
-    ''' as a duplicate.
+    ''' Returns True when the two BMP encodings are the same, byte for byte.
     ''' </summary>
     Private Function MatchImage(ByVal Image1 As Bitmap, ByVal Image2 As Bitmap) As Boolean
         Dim returnV As Boolean = True
@@ -397,12 +409,11 @@ Public Class ClipBoardContent
         Dim ImgBytes1(), ImgBytes2() As Byte
         Image1.Save(ImgMem1, Imaging.ImageFormat.Bmp)
         Image2.Save(ImgMem2, Imaging.ImageFormat.Bmp)
-        ' GetBuffer returns the stream's whole internal buffer, so its length is the capacity, not
-        ' the number of bytes written.
-        ImgBytes1 = ImgMem1.GetBuffer
-        ImgBytes2 = ImgMem2.GetBuffer
+        ImgBytes1 = ImgMem1.ToArray
+        ImgBytes2 = ImgMem2.ToArray
 
         If ImgBytes1.Length <> ImgBytes2.Length Then Return False
+        If Not ImgBytes1.SequenceEqual(ImgBytes2) Then Return False
         Return returnV
 
     End Function

@@ -218,7 +218,8 @@ Public Class ClipLabel
 
         ' ImgW and ImgH are fields read by the edge functions, so they must be set before those
         ' calls.
-        Dim StrechL As Short = CShort(Math.Round(Img.Width / 120))
+        ' At least 1, so a preview 60 px wide or less is read at full size.
+        Dim StrechL As Short = CShort(Math.Max(1, Math.Round(Img.Width / 120)))
         ImgW = Math.Round(Img.Width / StrechL)
         ImgH = Math.Round(Img.Height / StrechL)
 

@@ -63,7 +63,7 @@ Public Class LocalMsgForm
     Private Sub Form1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         '声明一个Graphics
         Dim g As Graphics = e.Graphics
-        Dim BorderPen As New Pen(New SolidBrush(BorderClr))
+        Dim BorderPen As New Pen(BorderClr)
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         g.DrawArc(BorderPen, 0, 0, Radius, Radius, 180, 90)
         ' The -1 offsets keep the pen inside the last pixel column and row.
@@ -75,6 +75,7 @@ Public Class LocalMsgForm
         g.DrawLine(BorderPen, Me.Width - 1, Radius \ 2, Me.Width - 1, Me.Height - Radius \ 2 - 1) '窗体边沿，除圆角
         g.DrawLine(BorderPen, Me.Width - Radius \ 2 - 1, Me.Height - 1, Radius \ 2, Me.Height - 1)
         g.DrawLine(BorderPen, 0, Me.Height - Radius \ 2 - 1, 0, Radius \ 2)
+        BorderPen.Dispose()
     End Sub
 
     Private Sub LocalMsgForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed

@@ -70,6 +70,8 @@ Public Class LocalWorkSet
 					For Each a As Net.NetworkInformation.UnicastIPAddressInformation In addresses
 						If a.Address.AddressFamily = Net.Sockets.AddressFamily.InterNetwork Then
 							IP = a.Address
+							' The first, as GetIp binds.
+							Exit For
 						End If
 					Next
 					' One address a card, so the list keeps the cards' order.

@@ -197,10 +197,12 @@ Friend Module UDP
         Dim receiveBytes() As [Byte]
         Try
             ' EndReceive replaces e with the sender's endpoint, which the handlers below use
-            ' as the reply address. If it throws, as when the socket is closed, the callback
-            ' returns without re-arming, and that ends the receive loop.
+            ' as the reply address. If it throws because the socket is closed, the callback
+            ' returns without re-arming, and that ends the receive loop; any other error (such
+            ' as the reset reported after a reply to a closed port) loses only that packet.
             receiveBytes = c.EndReceive(ar, e)
         Catch ex As System.Exception
+            If Not TypeOf ex Is ObjectDisposedException Then ReceiveMsg()
             Return
         End Try
         ' Both ends must use the same code page, because Send encodes with gb2312 as well.
@@ -315,13 +317,15 @@ Friend Module UDP
     End Function
     Public Sub broadcastSendThread(ByVal msg As String)
         Dim ipsp() As String = Ip.ToString.Split(CChar("."))
+        ' The broadcast address sets the host bits of the chosen adapter's subnet mask.
+        Dim mask() As Byte = NetworkInterface.GetAllNetworkInterfaces().First(Function(a) a.Id = LastID).GetIPProperties().UnicastAddresses.First(Function(u) u.Address.Equals(Ip)).IPv4Mask.GetAddressBytes()
         Dim ipText As String = ""
         Dim i As Integer = 0
         Do
-            ipText = ipText & ipsp(i) & "."
+            ipText = ipText & (CInt(ipsp(i)) Or (255 - mask(i))) & "."
             i = i + 1
         Loop Until i > 2
-        ipText = ipText & "255"
+        ipText = ipText & (CInt(ipsp(3)) Or (255 - mask(3)))
         Send(New IPEndPoint(IPAddress.Parse(ipText), UsePort), New MessageClass(msg, MessageClass.MsgFlags.Message, WorkName, Nothing).CovertToString)
     End Sub
 

@@ -3,7 +3,7 @@
 ' Windows Forms (Control.FromHandle). Window procedures set with SetWindowLong(GWL_WNDPROC) on a
 ' host window receive that window's messages (the host's windows call Dispatch), the thread
 ' keyboard hook is called by the host for each key (KeyboardEvent), and clipboard listeners get
-' WM_CLIPBOARDUPDATE (viewers WM_DRAWCLIPBOARD) for each change of the X clipboard, whoever made
+' WM_CLIPBOARDUPDATE (the chain WM_DRAWCLIPBOARD) for each change of the X clipboard, whoever made
 ' it (WatchClipboard), and pictures travel on it (ClipboardPictures). The window manager's focus
 ' moving to a window given a parent with SetParent closes no menu (ChildActivation).
 Imports System.Runtime.InteropServices
@@ -71,7 +71,6 @@ Namespace Stubs.Win32
         Private ReadOnly Hooks As New List(Of KeyValuePair(Of Integer, IntPtr))
         Private NextHook As Integer = 1
         Private ReadOnly ClipListeners As New List(Of IntPtr)
-        Private ReadOnly ClipViewers As New List(Of IntPtr)
         Private ReadOnly DCs As New Dictionary(Of IntPtr, Graphics)
         Private ReadOnly LowDCs As New Dictionary(Of Integer, IntPtr)
         Private ReadOnly Icons As New Dictionary(Of IntPtr, Bitmap)
@@ -493,14 +492,30 @@ Namespace Stubs.Win32
             Return If(ClipListeners.Remove(h), 1, 0)
         End Function
 
+        Public Const WM_CHANGECBCHAIN As Integer = &H30D
+        ''' <summary>
+        ''' The first window of the clipboard viewer chain, the only one Windows knows: it is told of
+        ''' each change, and each viewer passes the message on to the next one it was given.
+        ''' </summary>
+        Private ClipViewer As IntPtr
+
         Private Function SetClipboardViewer(ByVal h As Integer) As IntPtr
-            Dim prev As IntPtr = If(ClipViewers.Count > 0, ClipViewers(ClipViewers.Count - 1), IntPtr.Zero)
-            ClipViewers.Add(New IntPtr(h))
+            Dim prev As IntPtr = ClipViewer
+            ClipViewer = New IntPtr(h)
             Return prev
         End Function
 
+        ''' <summary>
+        ''' The first viewer leaving makes its next the first; another leaving is told along the chain
+        ''' from the first, so that the viewer before it takes its next.
+        ''' </summary>
         Private Function ChangeClipboardChain(ByVal remove As IntPtr, ByVal [next] As IntPtr) As Integer
-            Return If(ClipViewers.Remove(remove), 1, 0)
+            If remove = ClipViewer Then
+                ClipViewer = [next]
+            ElseIf ClipViewer <> IntPtr.Zero Then
+                SendMessage(ClipViewer, WM_CHANGECBCHAIN, remove, [next])
+            End If
+            Return 1
         End Function
 
         <DllImport("libX11.so.6")> _
@@ -568,14 +583,12 @@ Namespace Stubs.Win32
             GetType(DataFormats.Format).GetField("id", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, XInternAtom(ClipDisplay, DataFormats.Bitmap, False).ToInt32())
         End Sub
 
-        ''' <summary>Tells the clipboard listeners and viewers that the clipboard changed.</summary>
+        ''' <summary>Tells the clipboard listeners and the first viewer that the clipboard changed.</summary>
         Private Sub ClipboardChanged()
             For Each h As IntPtr In ClipListeners.ToArray()
                 SendMessage(h, WM_CLIPBOARDUPDATE, IntPtr.Zero, IntPtr.Zero)
             Next
-            For Each h As IntPtr In ClipViewers.ToArray()
-                SendMessage(h, WM_DRAWCLIPBOARD, IntPtr.Zero, IntPtr.Zero)
-            Next
+            If ClipViewer <> IntPtr.Zero Then SendMessage(ClipViewer, WM_DRAWCLIPBOARD, IntPtr.Zero, IntPtr.Zero)
         End Sub
 
         ' ---- shell ----

@@ -131,6 +131,42 @@ Public Class ToolWindowTests
     End Sub
 
     <Fact>
+    Public Sub ClipboardPaletteTakesANarrowDrawingAndEachNewPicture()
+        Dim list As FlowLayoutPanel = Palette()
+        Dim n As Integer = Count(list)
+        Dim picture As Func(Of Color, Bitmap) = Function(c)
+                                                    Dim b As New Bitmap(40, 30)
+                                                    Using g As Graphics = Graphics.FromImage(b)
+                                                        g.Clear(Color.Black)
+                                                        g.DrawLine(New Pen(c), 5, 25, 35, 5)
+                                                    End Using
+                                                    Return b
+                                                End Function
+        ' Drawing objects whose picture is narrower than 60 pixels, as another AutoCAD copies them.
+        HostFixture.Ui(Sub()
+                           Dim data As New DataObject
+                           data.SetData(CommonUse.Fs, "Line|0|1|Continuous|0,0,0|3,2,0" & vbLf)
+                           data.SetData(DataFormats.Bitmap, picture(Color.Yellow))
+                           Clipboard.SetDataObject(data, True)
+                       End Sub)
+        HostFixture.WaitUntil(Function() list.Controls.Count = n + 1)
+        ' Its preview is made (the worker thread making it does not fail).
+        Dim preview As FieldInfo = GetType(ClipLabel).GetField("MySnapShot", BindingFlags.NonPublic Or BindingFlags.Instance)
+        HostFixture.WaitUntil(Function() HostFixture.Ui(Function() preview.GetValue(list.Controls(0))) IsNot Nothing)
+        ' With all data collected, a picture of the newest one's size but other pixels is kept.
+        HostFixture.Raise(CommonUse.ClipBoardC.MoreClip, "OnClick", EventArgs.Empty)
+        Try
+            HostFixture.Ui(Sub() Clipboard.SetImage(picture(Color.Red)))
+            HostFixture.WaitUntil(Function() list.Controls.Count = n + 2)
+            HostFixture.Ui(Sub() Clipboard.SetImage(picture(Color.Blue)))
+            HostFixture.WaitUntil(Function() list.Controls.Count = n + 3)
+        Finally
+            If CommonUse.AllClip = 1 Then HostFixture.Raise(CommonUse.ClipBoardC.MoreClip, "OnClick", EventArgs.Empty)
+            HostFixture.Raise(CommonUse.ClipBoardC.ClearAllClip, "OnClick", EventArgs.Empty)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ClipboardDoubleClickModeIsKept()
         Dim list As FlowLayoutPanel = Palette()
         HostFixture.Raise(CommonUse.ClipBoardC.ClipMode, "OnClick", EventArgs.Empty)
@@ -162,22 +198,34 @@ Public Class ToolWindowTests
     <Fact>
     Public Sub ClipboardViewerChainReachesThePalette()
         Palette()
-        Dim f As Form = Nothing
-        Dim c As ClipBoardContent = HostFixture.Ui(Function()
-                                                       Dim x As New ClipBoardContent
-                                                       ' Windows before Vista join the viewer chain.
-                                                       GetType(ClipBoardContent).GetField("OSVersion", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(x, 5)
-                                                       f = New Form
-                                                       f.Controls.Add(x)
-                                                       f.Show()
-                                                       Return x
-                                                   End Function)
+        Dim f As New List(Of Form)
+        Dim c As New List(Of ClipBoardContent)
+        ' Three palettes, the last joined first in the chain; each passes the change on.
+        HostFixture.Ui(Sub()
+                           For i As Integer = 0 To 2
+                               Dim x As New ClipBoardContent
+                               ' Windows before Vista join the viewer chain.
+                               GetType(ClipBoardContent).GetField("OSVersion", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(x, 5)
+                               f.Add(New Form)
+                               f(i).Controls.Add(x)
+                               f(i).Show()
+                               c.Add(x)
+                           Next
+                       End Sub)
+        Dim counts As Func(Of String) = Function() HostFixture.Ui(Function() String.Join(",", c.Select(Function(x) If(x.IsDisposed, "-", CStr(x.FlowLayoutPanel1.Controls.Count)))))
         Try
             Activate(Doc("first.dwg"))
             HostFixture.Type("COPYCLIP 25,25 ")
-            HostFixture.WaitUntil(Function() c.FlowLayoutPanel1.Controls.Count = 1)
+            HostFixture.WaitUntil(Function() counts() = "1,1,1")
+            ' The middle one leaves the chain, then the first in it: the others still hear each copy.
+            HostFixture.Ui(Sub() f(1).Dispose())
+            HostFixture.Type("COPYCLIP 28,10 ")
+            HostFixture.WaitUntil(Function() counts() = "2,-,2")
+            HostFixture.Ui(Sub() f(2).Dispose())
+            HostFixture.Type("COPYCLIP 25,25 ")
+            HostFixture.WaitUntil(Function() counts() = "3,-,-")
         Finally
-            HostFixture.Ui(Sub() f.Dispose())
+            HostFixture.Ui(Sub() f.ForEach(Sub(x) x.Dispose()))
             HostFixture.Raise(CommonUse.ClipBoardC.ClearAllClip, "OnClick", EventArgs.Empty)
         End Try
     End Sub

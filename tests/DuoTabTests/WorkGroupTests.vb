@@ -47,6 +47,8 @@ Public Class WorkGroupTests
     Public Sub ColonUnlocksThenMessagesAndTheOnlineListArrive()
         WithAdapter(
             Sub()
+                ' A second address on the card: the dialog shows the first, which the service binds.
+                Ip("addr add 127.99." & ((Pid >> 8) And 255) & "." & ((Pid And 255) Or 1) & "/32 dev " & Adapter)
                 HostFixture.Ui(Sub() Session.Main.CommandLine.Type(":"))
                 Assert.Contains("彩蛋", HostFixture.AnswerMessageBox())
                 Dim dlg As LocalWorkSet = HostFixture.WaitForm(Function(f) TypeOf f Is LocalWorkSet)
