@@ -182,7 +182,6 @@ Public Class ColorTextBox : Inherits RichTextBox
                 Te.SelectionBackColor = Te.BackColor
                 Te.Select(S, 0)
                 Te.SelectionColor = Color.Black
-                Te.EndUpdate()
                 Return True
             End If
         Catch ex As Exception

@@ -371,6 +371,7 @@ Public Function MyKeyboardProc(ByVal nCode As Integer, ByVal wParam As Integer, 
                             Next
                             g.Dispose()
                             g = TP.MenuBa.CreateGraphics()
+                            g.Dispose()
                     End Select
                     ' Alt with a key not matched above is swallowed only when shieldAlt is set;
                     ' otherwise it goes on to AutoCAD.
@@ -408,6 +409,7 @@ Public Function MyKeyboardProc(ByVal nCode As Integer, ByVal wParam As Integer, 
                     Dim ToolItem As ToolstripButtonWithCloseButton = DirectCast(TP.DocsPanels.Items(i), ToolstripButtonWithCloseButton)
                     g.DrawImage(MsgBoxIcon(i), ToolItem.Bounds.Location.X, ToolItem.Bounds.Y, 16, 16)
                 Next
+                g.Dispose()
             End If
         Else
             If Control.ModifierKeys = Keys.Alt Then
@@ -419,6 +421,7 @@ Public Function MyKeyboardProc(ByVal nCode As Integer, ByVal wParam As Integer, 
                 Next
                 g.Dispose()
                 g = TP.MenuBa.CreateGraphics()
+                g.Dispose()
                 If shieldAlt Then Return 1
             ElseIf Control.ModifierKeys <> Keys.Alt Then
                 TP.DocsPanels.Refresh() : TP.MenuBa.Refresh()

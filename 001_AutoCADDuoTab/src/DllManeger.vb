@@ -54,7 +54,9 @@ Public Class DllManeger
 
     Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
         ' Width - 1 and Height - 1 keep the right and bottom border lines inside the panel.
-        e.Graphics.DrawRectangle(New Pen(Color.FromArgb(196, 196, 196)), 0, 0, Me.Panel1.Width - 1, Me.Panel1.Height - 1)
+        Using P As New Pen(Color.FromArgb(196, 196, 196))
+            e.Graphics.DrawRectangle(P, 0, 0, Me.Panel1.Width - 1, Me.Panel1.Height - 1)
+        End Using
     End Sub
     Private Sub Dlllist_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Dlllist.DoubleClick
         Dim loc As Point = Me.PointToClient(MousePosition)
@@ -153,10 +155,10 @@ Public Class DllManeger
             KK = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath, True)
             For Each dllpath As String In d.FileNames
                 ' The file name with its extension becomes the registry key name. A DLL whose name
-                ' matches a listed one is refused, even if it is in another folder.
+                ' matches a listed one in any case is refused, even if it is in another folder.
                 Dllname = Microsoft.VisualBasic.FileIO.FileSystem.GetName(dllpath)
                 For Each oldLitm As ListViewItem In Dlllist.Items
-                    If oldLitm.Text = Dllname Then
+                    If LCase(oldLitm.Text) = LCase(Dllname) Then
                         MsgBox("存在相同名称的插件！ " & Dllname & " 插件未安装。", MsgBoxStyle.Information)
                         GoTo skip
                     End If

@@ -387,9 +387,9 @@ Public Class ExtraEditerForm
                     CBT.Tag = EBI
                     AddHandler CBT.Click, AddressOf ExtraButton_Click
                     ToolStrip1.Items.Add(CBT)
+                    num += 1
                 Catch ex As Exception
                 End Try
-                num += 1
             End If
         Loop
         InStr.Close()

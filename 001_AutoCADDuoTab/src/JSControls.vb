@@ -214,6 +214,7 @@ Public Class JSControls
 
 
     Private Sub Outport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Outport.Click
+        If ScrTV.SelectedNode Is Nothing Then Exit Sub
         Dim OFD As New SaveFileDialog
         OFD.Title = "导出scr脚本文件"
         OFD.Filter = "AutoCAD 脚本|*.scr"

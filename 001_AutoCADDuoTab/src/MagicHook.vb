@@ -87,6 +87,7 @@ Friend Class MagicHookSub
                 End If
             End If
         Next
+        MykeyOnUser.Close()
     End Sub
 
 

@@ -651,7 +651,7 @@ Public Class MagicHookWin
 
             Dim _selected As ListView.SelectedListViewItemCollection = MGview.SelectedItems
 
-            For i As Integer = 1 To _selected.Count - 1
+            For i As Integer = _selected.Count - 1 To 1 Step -1
                 _selected(i).Selected = False
             Next i
 
@@ -677,7 +677,7 @@ Public Class MagicHookWin
 
             Dim _selected As ListView.SelectedListViewItemCollection = MGview.SelectedItems
 
-            For i As Integer = 1 To _selected.Count - 1
+            For i As Integer = _selected.Count - 1 To 1 Step -1
                 _selected(i).Selected = False
             Next i
 

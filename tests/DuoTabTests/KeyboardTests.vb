@@ -60,6 +60,32 @@ Public Class KeyboardTests
     End Sub
 
     <Fact>
+    Public Sub MagicHookMovesTheFirstOfManySelectedRowsUp()
+        Using k As RegistryKey = Registry.CurrentUser.CreateSubKey(HostFixture.Key & "\MagicHooks")
+            For i As Integer = 0 To 3
+                k.SetValue("MH00" & i, "Ctrl+F" & (i + 1) & "|3|")
+            Next
+        End Using
+        HostFixture.UiAsync(Sub() Call New MagicHookWin().ShowDialog())
+        Dim w As MagicHookWin = HostFixture.WaitForm(Function(f) TypeOf f Is MagicHookWin)
+        Dim rows As Func(Of String()) = Function() HostFixture.Ui(Function() w.MGview.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+        Try
+            Dim before As String() = rows()
+            HostFixture.Ui(Sub()
+                               For i As Integer = 1 To 3
+                                   w.MGview.Items(i).Selected = True
+                               Next
+                           End Sub)
+            HostFixture.UserClick(w.CeButton1, New Point(5, 5))
+            Assert.Equal({before(1), before(0), before(2), before(3)}, rows())
+        Finally
+            HostFixture.Ui(Sub() w.Close())
+            Registry.CurrentUser.DeleteSubKeyTree(HostFixture.Key & "\MagicHooks")
+            HostFixture.Ui(Sub() MagicHookSub.ReinitMHList())
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BuiltInShortcutsMoveBetweenDrawingsLayoutsAndMenus()
         HostFixture.Ui(Sub() Input.Focus())
         Dim tabs As String() = HostFixture.Tabs()

@@ -216,6 +216,23 @@ Public Class ToolWindowTests
     End Sub
 
     <Fact>
+    Public Sub ExtraCommandImportCountsOnlyButtonsMade()
+        Dim saved As Dictionary(Of String, Object) = HostFixture.Values("ExtraB")
+        ' Five fields, but the kind is not a number: no button is made.
+        Dim dtc As String = Path.Combine(HostFixture.Folder, "bad.Dtc")
+        File.WriteAllText(dtc, String.Concat(System.Text.Encoding.UTF8.GetBytes("坏|x|LINE|| ").Select(Function(b) b.ToString("X2"))) & vbLf)
+        HostFixture.UiAsync(Sub() Com.TP.ExTraButtons.PerformClick())
+        Dim ed As ExtraEditerForm = HostFixture.WaitForm(Function(f) TypeOf f Is ExtraEditerForm)
+        Dim n As Integer = HostFixture.Ui(Function() ed.ToolStrip1.Items.Count)
+        HostFixture.UserClick(ed.PutIn, New Point(10, 10))
+        AnswerFileDialog(dtc)
+        Assert.Equal("成功导入 0 个命令！", HostFixture.AnswerMessageBox())
+        Assert.Equal(n, HostFixture.Ui(Function() ed.ToolStrip1.Items.Count))
+        HostFixture.Ui(Sub() ed.Close())
+        HostFixture.SetValues("ExtraB", saved)
+    End Sub
+
+    <Fact>
     Public Sub BackupFromTabIsListedOpenedLocatedDeleted()
         Dim dwg As String = HostFixture.Drawing("bak.dwg", "AC1024", "Line|0|1|Continuous|0,0,0|5,5,0")
         HostFixture.Ui(Sub() AcadApp.DocumentManager.Open(dwg, False))
