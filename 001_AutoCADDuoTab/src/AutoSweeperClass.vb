@@ -14,8 +14,9 @@ Friend Class AutoSweeperClass
     End Enum
 
     Public Shared Function GetASStyle() As ASHandleStyle
-        Dim RegKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll", True)
+        Dim RegKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll")
         Dim t As Object = RegKey.GetValue("AutoSweeperHandle", 0)
+        RegKey.Close()
         ' Any value other than 1 or 2, including a missing one, means Clear.
         If (t = 1) Then
             Return ASHandleStyle.SendToBin
@@ -26,8 +27,9 @@ Friend Class AutoSweeperClass
         End If
     End Function
     Public Shared Function GetASFile() As String()
-        Dim RegKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll", True)
+        Dim RegKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll")
         Dim t As String = RegKey.GetValue("AutoSweeper", "").ToString
+        RegKey.Close()
         ' Empty entries are dropped, so a missing value yields no patterns and nothing is swept.
         Return t.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
     End Function

@@ -39,9 +39,13 @@ Public Function ReleaseDC(ByVal Wnd As IntPtr, ByVal DCHwnd As IntPtr) As Intege
                     Case Else
                         Return PureSpace.Common.CallWindowProc(Code_OldP, hWnd, msg, wParam, lParam)
                 End Select
-                ' The image is drawn at (10,10) with a size of 198×217 through AlipayG, before the
-                ' original procedure runs.
-                AlipayG.DrawImage(My.Resources.AlipayB, 10, 10, 198, 217)
+                ' The image is drawn at (10,10) with a size of 198×217 through AlipayG, after the
+                ' original procedure has run, so its painting does not cover the image.
+                Dim Result As IntPtr = PureSpace.Common.CallWindowProc(Code_OldP, hWnd, msg, wParam, lParam)
+                Dim Alipay As Bitmap = My.Resources.AlipayB
+                AlipayG.DrawImage(Alipay, 10, 10, 198, 217)
+                Alipay.Dispose()
+                Return Result
             End If
         End If
         Return PureSpace.Common.CallWindowProc(Code_OldP, hWnd, msg, wParam, lParam)

@@ -260,8 +260,12 @@ Public Class DuoTab
         ' The first use reveals the hidden menu items, stores the system code under EGG and opens
         ' network setup; later uses send a message.
         If Global.AutoCAD_DuoTab.UDP.EggOn() = False Then
-            Com.TP.ToolStripSeparator6.Visible = True
-            Com.TP.LocalMsg.Visible = True
+            ' With no tab panel (profile excluded) there are no menu items to reveal; a panel made
+            ' later shows them once EGG is set.
+            If CType(Com.TP, Object) IsNot Nothing Then
+                Com.TP.ToolStripSeparator6.Visible = True
+                Com.TP.LocalMsg.Visible = True
+            End If
             MsgBox("恭喜你发现彩蛋！到菜单中去看一看多出来什么吧！", MsgBoxStyle.Information, "彩蛋")
             Dim Regs2 As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll", True)
             Regs2.SetValue("EGG", GetSystemCode.f())

@@ -10,11 +10,13 @@ Public Class FavGroup
 
     Private Sub Panels_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panels.Paint
         e.Graphics.SmoothingMode = SmoothingMode.AntiAlias
+        Dim B As New SolidBrush(Color.Black), P As New Pen(B)
         If IsBase AndAlso IsBaseLoc <> CreateLocType.UnderLeft Then
-            e.Graphics.DrawPolygon(New Pen(New SolidBrush(Color.Black)), New Point() {New Point(0, 0), New Point(Width - 1, 0), New Point(Width - 1, Height - 9), New Point(20, Height - 9), New Point(13, Height - 1), New Point(6, Height - 9), New Point(0, Height - 9)})
+            e.Graphics.DrawPolygon(P, New Point() {New Point(0, 0), New Point(Width - 1, 0), New Point(Width - 1, Height - 9), New Point(20, Height - 9), New Point(13, Height - 1), New Point(6, Height - 9), New Point(0, Height - 9)})
         Else
-            e.Graphics.DrawPolygon(New Pen(New SolidBrush(Color.Black)), New Point() {New Point(0, 8), New Point(6, 8), New Point(13, 0), New Point(20, 8), New Point(Width - 1, 8), New Point(Width - 1, Height - 1), New Point(0, Height - 1)})
+            e.Graphics.DrawPolygon(P, New Point() {New Point(0, 8), New Point(6, 8), New Point(13, 0), New Point(20, 8), New Point(Width - 1, 8), New Point(Width - 1, Height - 1), New Point(0, Height - 1)})
         End If
+        P.Dispose() : B.Dispose()
     End Sub
     Sub New()
         ' 此调用是设计器所必需的。

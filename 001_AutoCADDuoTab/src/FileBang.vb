@@ -350,10 +350,10 @@ a1:
                 End If
                 Me.Top = Math.Min(Math.Max(pp, 0), Me.Parent.Height - Me.Height)
                 Dim ptop = index
-                ' The row is the top divided by the height, using integer division. For example,
-                ' Top 50 with Height 24 gives row 2. It is capped at the last control so the index
-                ' cannot pass the end of the list.
-                Dim pindex As Integer = Me.Location.Y \ Me.Height
+                ' The row is the top divided by the row spacing (height plus the 1-pixel gap), using
+                ' integer division. For example, Top 50 with Height 24 gives row 2. It is capped at
+                ' the last control so the index cannot pass the end of the list.
+                Dim pindex As Integer = Me.Location.Y \ (Me.Height + 1)
                 ptop = Math.Min(pindex, WGS.Panel2.Controls.Count - 1)
                 If index <> ptop Then WGS.ReSortIndex(index, ptop)
                 Index1 = ptop
@@ -365,7 +365,7 @@ a1:
     Private Sub FileBang_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         If InFind = False AndAlso IsDel = False Then
             Dim ptop = index
-            Dim pindex As Integer = Me.Location.Y \ Me.Height
+            Dim pindex As Integer = Me.Location.Y \ (Me.Height + 1)
             ptop = Math.Min(pindex, WGS.Panel2.Controls.Count - 1)
             If index <> ptop Then WGS.ReSortIndex(index, ptop)
             index = ptop

@@ -15,9 +15,10 @@ Public Class ProFileSet
     Private Sub ProFileSet_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = Me.Text & " - " & Autodesk.AutoCAD.ApplicationServices.Application.GetSystemVariable("CPROFILE")
         Me.Icon = My.Resources.acad_exe
-        Dim regkey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD DuoTab.dll", True)
+        Dim appkey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD DuoTab.dll", True)
         ' Opens ProFiles, creating it on first use, so reading values works before any save.
-        regkey = regkey.CreateSubKey("ProFiles")
+        Dim regkey As Microsoft.Win32.RegistryKey = appkey.CreateSubKey("ProFiles")
+        appkey.Close()
         NotLoad = regkey.GetValueNames
         ' Value names are replaced by their data, so NotLoad holds profile names.
         For i As Integer = 0 To NotLoad.Length - 1

@@ -94,12 +94,13 @@ Public Class ThemeClass
     ''' <summary>
     ''' Returns False when the theme file or its config.xml is missing, or when config.xml has no
     ''' DTheme root. Otherwise it returns True even if every section failed, because each section
-    ''' swallows its own errors and leaves its items as they were.
+    ''' swallows its own errors and leaves its items built-in.
     ''' </summary>
     Public Shared Function SetTheme(ByVal ThemeName As String) As Boolean
         Try
-            ' Release the previous package before opening the new one.
-            ZipPackaging.Close()
+            ' Put back the built-in set, which releases the previous package, before opening the
+            ' new one, so no item keeps an image of a closed package.
+            ResetTheme()
         Catch ex As Exception
 
         End Try
@@ -149,7 +150,7 @@ Public Class ThemeClass
                             Dim imgidx = CType(imgitem.SelectSingleNode("Index").InnerText, Integer)
                             Dim imgUri = "/Resources/" & imgitem.SelectSingleNode("Image").InnerText
                             ' "Nothing" or an empty name clears the icon, and "Default" keeps the
-                            ' current one. Any other value is loaded as a part.
+                            ' built-in one. Any other value is loaded as a part.
                             Select Case imgUri
                                 Case "/Resources/Nothing", "/Resources/"
                                     .MainMenuS.Items(imgidx).Image = Nothing

@@ -246,8 +246,8 @@ Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
     End Property
     Private WW As Double
     ''' <summary>
-    ''' Redraws the pressed close image while IB stays True. It ends when IB clears or the thread is
-    ''' aborted, and exceptions are ignored.
+    ''' Redraws the pressed close image every 40 ms while IB stays True. It ends when IB clears or
+    ''' the thread is aborted, and exceptions are ignored.
     ''' </summary>
     Private Sub Drawme()
         Try
@@ -256,6 +256,8 @@ Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
                 Dim G As Graphics = GetCurrentParent.CreateGraphics()
                 ' Image index 2 is used while pressed, 1 while hovering and 0 otherwise.
                 G.DrawImage(Com.CloseB(2), Bounds.Left + Me.Width - 14, Bounds.Top, 14, 14)
+                G.Dispose()
+                Thread.Sleep(40)
 
             End While
         Catch ex As Exception

@@ -249,6 +249,15 @@ Public Class HostFixture
         SendX(c, 5, points(points.Length - 1), &H400, 3)
     End Sub
 
+    ''' <summary>Drags with the left button through points of a host window (its client coordinates).</summary>
+    Public Shared Sub Drag(ByVal c As Control, ByVal ParamArray points As Point())
+        For i As Integer = 0 To points.Length - 1
+            MoveTo(c, points(i))
+            If i = 0 Then SendX(c, 4, points(0), 0, 1)
+        Next
+        SendX(c, 5, points(points.Length - 1), &H100, 1)
+    End Sub
+
     ''' <summary>Moves the pointer itself to a point of a host window (its client coordinates).</summary>
     Public Shared Sub MoveTo(ByVal c As Control, ByVal at As Point)
         Dim screen As Point = Ui(Function() c.PointToScreen(at))
@@ -267,13 +276,13 @@ Public Class HostFixture
 
     ''' <summary>
     ''' Clicks with the left button at a point of a host window as a user does: the X server's own
-    ''' press, seen by the window manager too, held 0.2 s.
+    ''' press, seen by the window manager too, held 0.2 s unless told otherwise (milliseconds).
     ''' </summary>
-    Public Shared Sub UserClick(ByVal c As Control, ByVal at As Point)
+    Public Shared Sub UserClick(ByVal c As Control, ByVal at As Point, Optional ByVal hold As Integer = 200)
         MoveTo(c, at)
         XTestFakeButtonEvent(XDisplay, 1, 1, IntPtr.Zero)
         XFlush(XDisplay)
-        Thread.Sleep(200)
+        Thread.Sleep(hold)
         XTestFakeButtonEvent(XDisplay, 1, 0, IntPtr.Zero)
         XFlush(XDisplay)
         Thread.Sleep(500)

@@ -108,8 +108,11 @@ Public Class TabBarTests
         HostFixture.Ui(Sub() b.CloseLock = False)
         HostFixture.Click(strip, Center(b), 2)
         Assert.Null(Tab("mouse-b.dwg"))
-        ' The close corner closes the tab; the pointer rests where it was, and the tab gone gets no hover.
-        HostFixture.Click(strip, HostFixture.Ui(Function() New Point(a.Bounds.Right - 5, a.Bounds.Top + 5)))
+        ' The close corner closes the tab; held down 2 s, it keeps the processor mostly idle. The
+        ' pointer rests where it was, and the tab gone gets no hover.
+        Dim cpu As TimeSpan = Process.GetCurrentProcess().TotalProcessorTime
+        HostFixture.UserClick(strip, HostFixture.Ui(Function() New Point(a.Bounds.Right - 5, a.Bounds.Top + 5)), 2000)
+        Assert.True(Process.GetCurrentProcess().TotalProcessorTime - cpu < TimeSpan.FromSeconds(1))
         Assert.Null(Tab("mouse-a.dwg"))
         Threading.Thread.Sleep(800)
         HostFixture.Idle()
@@ -326,6 +329,28 @@ Public Class TabBarTests
     End Sub
 
     <Fact>
+    Public Sub FavouriteDraggedAFewPixelsInALongListKeepsItsRow()
+        Dim kept As Dictionary(Of String, Object) = HostFixture.Values("WorkGroupStick")
+        Dim pins As New Dictionary(Of String, Object)
+        For i As Integer = 0 To 25
+            pins.Add("Stick" & Format(i, "000"), HostFixture.Drawing("long-" & i & ".dwg", "AC1024"))
+        Next
+        HostFixture.SetValues("WorkGroupStick", pins)
+        HostFixture.Ui(Sub() TP.WorkGroup.PerformClick())
+        Dim row As FileBang = HostFixture.Ui(Function() Com.WGS.Panel2.Controls.Cast(Of FileBang)().First(Function(r) r.index = 24))
+        ' Scrolled to the end of the list, the 25th row pressed and let go 3 pixels lower.
+        For i As Integer = 1 To 6
+            HostFixture.Click(Com.WGS, New Point(50, 200), 5)
+        Next
+        HostFixture.Drag(row, New Point(40, 5), New Point(40, 8))
+        HostFixture.WaitUntil(Function() row.Top = 24 * 25)
+        Assert.Equal(24, HostFixture.Ui(Function() row.index))
+        HostFixture.Raise(Com.WGS, "OnDeactivate", EventArgs.Empty)
+        Assert.Equal(pins.Values, HostFixture.Values("WorkGroupStick").OrderBy(Function(kv) kv.Key).Select(Function(kv) kv.Value))
+        HostFixture.SetValues("WorkGroupStick", kept)
+    End Sub
+
+    <Fact>
     Public Sub BuiltInThemeIsAppliedAndTheLookRestored()
         Assert.True(File.Exists(AppFolder & "/AutoCAD DuoTab Themes/DuoTab 经典.dtheme"))
         Dim before As Bitmap = HostFixture.Ui(Function() Com.WG(0))
@@ -333,6 +358,15 @@ Public Class TabBarTests
         Assert.NotSame(before, HostFixture.Ui(Function() Com.WG(0)))
         Assert.Same(HostFixture.Ui(Function() Com.WG(0)), HostFixture.Ui(Function() TP.WorkGroup.Image))
         Assert.True(HostFixture.Ui(Function() Com.HasRecPen))
+        ' A package with no images, applied next, leaves none of the first one's.
+        Dim classic As Bitmap = HostFixture.Ui(Function() Com.WG(0))
+        Using bare As Packaging.Package = Packaging.Package.Open(AppFolder & "/AutoCAD DuoTab Themes/bare.dtheme", FileMode.Create)
+            Dim config As Byte() = Text.Encoding.UTF8.GetBytes("<DTheme><Main/></DTheme>")
+            bare.CreatePart(New Uri("/Content/config.xml", UriKind.Relative), "text/xml").GetStream().Write(config, 0, config.Length)
+        End Using
+        Assert.True(HostFixture.Ui(Function() ThemeClass.SetTheme("bare")))
+        File.Delete(AppFolder & "/AutoCAD DuoTab Themes/bare.dtheme")
+        Assert.NotSame(classic, HostFixture.Ui(Function() Com.WG(0)))
         Assert.False(HostFixture.Ui(Function() ThemeClass.SetTheme("no such theme")))
         HostFixture.Ui(Sub() ThemeClass.ResetTheme())
         Assert.Equal(Color.FromArgb(196, 196, 196), HostFixture.Ui(Function() Com.RecPen(0)))
