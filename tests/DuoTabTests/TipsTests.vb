@@ -125,9 +125,7 @@ Public Class TipsTests
                            End Sub)
             Assert.Equal("导出完成！", HostFixture.AnswerMessageBox())
             ' Each line is the UTF-8 bytes of "entity|title|..." in hexadecimal.
-            Dim hex As String = IO.File.ReadAllLines(file)(0)
-            Dim line As String = Text.Encoding.UTF8.GetString(Enumerable.Range(0, hex.Length \ 2).Select(Function(i) Convert.ToByte(hex.Substring(i * 2, 2), 16)).ToArray())
-            Assert.Equal("Circle|新圆", line)
+            Assert.Equal(String.Concat(Text.Encoding.UTF8.GetBytes("Circle|新圆").Select(Function(b) b.ToString("X2"))), IO.File.ReadAllLines(file)(0), True)
         Finally
             HostFixture.Ui(Sub()
                                f.Close()
