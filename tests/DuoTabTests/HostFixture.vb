@@ -129,15 +129,24 @@ Public Class HostFixture
         Return found
     End Function
 
-    ''' <summary>Waits for a message box (MsgBox), answers it and returns its text.</summary>
+    ''' <summary>
+    ''' Waits for a message box (MsgBox), answers it and returns its text once it is gone: a box
+    ''' answered while it was being shown, before its modal loop, is answered again.
+    ''' </summary>
     Public Shared Function AnswerMessageBox(Optional ByVal result As DialogResult = DialogResult.OK) As String
         Dim box As Form = WaitForm(Function(f) f.GetType().Name = "MessageBoxForm")
-        Return Ui(Function()
-                      Dim text As String = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
-                      box.DialogResult = result
-                      box.Close()
-                      Return text
-                  End Function)
+        Dim text As String = Ui(Function() CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
+        For attempt As Integer = 1 To 50
+            Try
+                Ui(Sub() If box.Visible Then box.DialogResult = result : box.Close())
+            Catch ex As Exception
+                ' The answer ended the host.
+                Exit For
+            End Try
+            Thread.Sleep(100)
+            If box.IsDisposed OrElse Not box.Visible Then Exit For
+        Next
+        Return text
     End Function
 
     ''' <summary>Uninstalls in the settings dialog, 保留设置 as given: the plug-in acts on it at quit.</summary>
