@@ -84,9 +84,6 @@ Public Class GestureClass
         Public Shared Function SetWindowLong(ByVal hwnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As CallProc) As Integer
         End Function
         <DllImport("user32.dll")> _
-        Public Shared Function GetWindowLongPtr(ByVal hwnd As IntPtr, ByVal nIndex As Integer) As IntPtr
-        End Function
-        <DllImport("user32.dll")> _
         Public Shared Function SetWindowLongPtr(ByVal hwnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As CallProc) As IntPtr
         End Function
         <DllImport("user32.dll")> _
@@ -138,14 +135,14 @@ Public Class GestureClass
         AfxIntptrTable.Add(Hwnd, hwndafx)
         ' The original procedure must be saved before it is replaced, because CallWndProc forwards
         ' every unhandled message through this table. A 64-bit process needs the pointer-sized calls.
-        OldWndProc.Add(hwndafx, If(IntPtr.Size = 8, Api.GetWindowLongPtr(hwndafx, GWL_WNDPROC), Api.GetWindowLong(hwndafx, GWL_WNDPROC)))
+        OldWndProc.Add(hwndafx, If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(hwndafx, GWL_WNDPROC), Api.GetWindowLong(hwndafx, GWL_WNDPROC)))
         If IntPtr.Size = 8 Then Api.SetWindowLongPtr(hwndafx, GWL_WNDPROC, CallWndP) Else Api.SetWindowLong(hwndafx, GWL_WNDPROC, CallWndP)
     End Sub
     Public Shared Sub ChageGesture(ByVal Hwnd As IntPtr)
         Try
 
             Dim HWnd1 As IntPtr = AfxIntptrTable(Hwnd)
-            Dim RC As IntPtr = If(IntPtr.Size = 8, Api.GetWindowLongPtr(HWnd1, GWL_WNDPROC), Api.GetWindowLong(HWnd1, GWL_WNDPROC))
+            Dim RC As IntPtr = If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(HWnd1, GWL_WNDPROC), Api.GetWindowLong(HWnd1, GWL_WNDPROC))
 
             ' The hook is reinstalled only when the procedure has been reset to the saved
             ' original. Any other procedure installed since then is left in place.

@@ -29,7 +29,6 @@ Namespace Stubs.Win32
         Private Delegate Function FnI_PP(ByVal a As IntPtr, ByVal b As IntPtr) As Integer
         Private Delegate Function FnI_PI(ByVal a As IntPtr, ByVal b As Integer) As Integer
         Private Delegate Function FnI_PPI(ByVal a As IntPtr, ByVal b As IntPtr, ByVal c As Integer) As Integer
-        Private Delegate Function FnI_PIP(ByVal a As IntPtr, ByVal b As Integer, ByVal c As IntPtr) As Integer
         Private Delegate Function FnP_PIP(ByVal a As IntPtr, ByVal b As Integer, ByVal c As IntPtr) As IntPtr
         Private Delegate Function FnP_PI(ByVal a As IntPtr, ByVal b As Integer) As IntPtr
         Private Delegate Function FnP_I(ByVal a As Integer) As IntPtr
@@ -88,13 +87,13 @@ Namespace Stubs.Win32
                 New FnI_PP(AddressOf GetWindowRect), New FnI_PP(AddressOf GetClientRect), New FnI_PP(AddressOf ClientToScreen), _
                 New FnI_PIIIIII(AddressOf SetWindowPos), New FnI_P(AddressOf SetForegroundWindow), _
                 New FnI_PPI(AddressOf GetClassName), New FnI_PPI(AddressOf EnumChildWindows), New FnP_PIPP(AddressOf SendMessage), _
-                New FnP_PI(AddressOf GetWindowLong), New FnI_PIP(AddressOf SetWindowLong), New FnP_PPIPP(AddressOf CallWindowProc), _
+                New FnP_PI(AddressOf GetWindowLongPtr), New FnP_PIP(AddressOf SetWindowLongPtr), New FnP_PPIPP(AddressOf CallWindowProc), _
                 New FnI_IPII(AddressOf SetWindowsHookEx), New FnI_IIII(AddressOf CallNextHookEx), New FnI_I(AddressOf UnhookWindowsHookEx), _
                 New FnI_P(AddressOf AddClipboardFormatListener), New FnI_P(AddressOf RemoveClipboardFormatListener), _
                 New FnP_I(AddressOf SetClipboardViewer), New FnI_PP(AddressOf ChangeClipboardChain), _
                 New FnP_P(AddressOf GetDC), New FnI_I(AddressOf GetWindowDC), New FnI_PP(AddressOf ReleaseDC), New FnI_P(AddressOf DestroyIcon), _
                 New FnI_PI(AddressOf KillTimer), New FnP_PIIPI(AddressOf ExtractIconEx), New FnI(AddressOf GetCurrentThreadId), _
-                New FnI_P(AddressOf ShellExecuteEx), New FnP_PI(AddressOf GetWindowLongPtr), New FnP_PIP(AddressOf SetWindowLongPtr)}
+                New FnI_P(AddressOf ShellExecuteEx)}
             For i As Integer = 0 To fns.Length - 1
                 Keep.Add(fns(i))
                 reg(i, Marshal.GetFunctionPointerForDelegate(fns(i)))
@@ -314,20 +313,10 @@ Namespace Stubs.Win32
         End Function
 
         ''' <summary>
-        ''' As on 64-bit Windows, a 64-bit process's GetWindowLong and SetWindowLong refuse
-        ''' GWL_WNDPROC (an address does not fit their 32 bits); GetWindowLongPtr and
-        ''' SetWindowLongPtr take it.
+        ''' The window procedure (GWL_WNDPROC), as a 64-bit process sets it. The 32-bit
+        ''' GetWindowLong and SetWindowLong, which the plug-in calls only in a 32-bit process, have no
+        ''' entry point here.
         ''' </summary>
-        Private Function GetWindowLong(ByVal h As IntPtr, ByVal index As Integer) As IntPtr
-            If IntPtr.Size = 8 Then Return IntPtr.Zero
-            Return GetWindowLongPtr(h, index)
-        End Function
-
-        Private Function SetWindowLong(ByVal h As IntPtr, ByVal index As Integer, ByVal proc As IntPtr) As Integer
-            If IntPtr.Size = 8 Then Return 0
-            Return CInt(SetWindowLongPtr(h, index, proc).ToInt64() And &H7FFFFFFFL)
-        End Function
-
         Private Function GetWindowLongPtr(ByVal h As IntPtr, ByVal index As Integer) As IntPtr
             If index <> GWL_WNDPROC Then Return IntPtr.Zero
             If Procs.ContainsKey(h) Then Return Procs(h)

@@ -23,8 +23,9 @@ int SetForegroundWindow(void *h) { return F(6, int, void *)(h); }
 int GetClassName(void *h, char *buf, int max) { return F(7, int, void *, char *, int)(h, buf, max); }
 int EnumChildWindows(void *h, void *cb, int lp) { return F(8, int, void *, void *, int)(h, cb, lp); }
 void *SendMessage(void *h, int msg, void *w, void *l) { return F(9, void *, void *, int, void *, void *)(h, msg, w, l); }
-void *GetWindowLong(void *h, int index) { return F(10, void *, void *, int)(h, index); }
-int SetWindowLong(void *h, int index, void *proc) { return F(11, int, void *, int, void *)(h, index, proc); }
+void *GetWindowLongPtr(void *h, int index) { return F(10, void *, void *, int)(h, index); }
+void *SetWindowLongPtr(void *h, int index, void *proc) { return F(11, void *, void *, int, void *)(h, index, proc); }
+void *SetWindowLongPtrA(void *h, int index, void *proc) { return SetWindowLongPtr(h, index, proc); }
 void *CallWindowProc(void *prev, void *h, int msg, void *w, void *l) { return F(12, void *, void *, void *, int, void *, void *)(prev, h, msg, w, l); }
 int SetWindowsHookExA(int id, void *proc, int hmod, int thread) { return F(13, int, int, void *, int, int)(id, proc, hmod, thread); }
 int CallNextHookEx(int hook, int code, int w, int l) { return F(14, int, int, int, int, int)(hook, code, w, l); }
@@ -41,6 +42,3 @@ int KillTimer(void *h, int id) { return F(24, int, void *, int)(h, id); }
 void *ExtractIconEx(char *file, int index, int large, void **small, int n) { return F(25, void *, char *, int, int, void **, int)(file, index, large, small, n); }
 int GetCurrentThreadId(void) { return F(26, int, void)(); }
 int ShellExecuteEx(void *info) { return F(27, int, void *)(info); }
-void *GetWindowLongPtr(void *h, int index) { return F(28, void *, void *, int)(h, index); }
-void *SetWindowLongPtr(void *h, int index, void *proc) { return F(29, void *, void *, int, void *)(h, index, proc); }
-void *SetWindowLongPtrA(void *h, int index, void *proc) { return SetWindowLongPtr(h, index, proc); }

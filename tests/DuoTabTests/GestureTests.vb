@@ -19,7 +19,7 @@ Public Class GestureTests
                 points.Add(p)
             Next
         Next
-        HostFixture.RightDrag(View(), points.ToArray())
+        HostFixture.Drag(View(), 3, points.ToArray())
     End Sub
 
     Private Shared Sub SetGestures(ByVal use As Boolean)

@@ -247,24 +247,15 @@ Public Class HostFixture
     End Sub
 
     ''' <summary>
-    ''' Drags with the right button through points of a host window (its client coordinates): the
-    ''' pointer itself moves, so Control.MousePosition follows.
+    ''' Drags with a button (1 left, 3 right) through points of a host window (its client
+    ''' coordinates): the pointer itself moves, so Control.MousePosition follows.
     ''' </summary>
-    Public Shared Sub RightDrag(ByVal c As Control, ByVal ParamArray points As Point())
+    Public Shared Sub Drag(ByVal c As Control, ByVal button As Integer, ByVal ParamArray points As Point())
         For i As Integer = 0 To points.Length - 1
             MoveTo(c, points(i))
-            If i = 0 Then SendX(c, 4, points(0), 0, 3)
+            If i = 0 Then SendX(c, 4, points(0), 0, button)
         Next
-        SendX(c, 5, points(points.Length - 1), &H400, 3)
-    End Sub
-
-    ''' <summary>Drags with the left button through points of a host window (its client coordinates).</summary>
-    Public Shared Sub Drag(ByVal c As Control, ByVal ParamArray points As Point())
-        For i As Integer = 0 To points.Length - 1
-            MoveTo(c, points(i))
-            If i = 0 Then SendX(c, 4, points(0), 0, 1)
-        Next
-        SendX(c, 5, points(points.Length - 1), &H100, 1)
+        SendX(c, 5, points(points.Length - 1), &H80 << button, button)
     End Sub
 
     ''' <summary>Moves the pointer itself to a point of a host window (its client coordinates).</summary>

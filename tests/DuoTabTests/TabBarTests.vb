@@ -370,7 +370,7 @@ Public Class TabBarTests
         For i As Integer = 1 To 6
             HostFixture.Click(Com.WGS, New Point(50, 200), 5)
         Next
-        HostFixture.Drag(row, New Point(40, 5), New Point(40, 8))
+        HostFixture.Drag(row, 1, New Point(40, 5), New Point(40, 8))
         HostFixture.WaitUntil(Function() row.Top = 24 * 25)
         Assert.Equal(24, HostFixture.Ui(Function() row.index))
         HostFixture.Raise(Com.WGS, "OnDeactivate", EventArgs.Empty)
