@@ -151,7 +151,7 @@ Partial Class Form1
         Me.Label37 = New System.Windows.Forms.Label()
         Me.Button26 = New System.Windows.Forms.Button()
         Me.StatusStrip1 = New System.Windows.Forms.StatusStrip()
-        Me.ToolStripProgresasBar1 = New System.Windows.Forms.ToolStripProgressBar()
+        Me.ToolStripProgressBar1 = New System.Windows.Forms.ToolStripProgressBar()
         Me.ToolStripStatusLabel1 = New System.Windows.Forms.ToolStripStatusLabel()
         Me.ToolStripStatusLabel2 = New System.Windows.Forms.ToolStripStatusLabel()
         Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
@@ -1206,16 +1206,16 @@ Partial Class Form1
         '
         'StatusStrip1
         '
-        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripProgresasBar1, Me.ToolStripStatusLabel1, Me.ToolStripStatusLabel2})
+        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripProgressBar1, Me.ToolStripStatusLabel1, Me.ToolStripStatusLabel2})
         Me.StatusStrip1.Location = New System.Drawing.Point(0, 548)
         Me.StatusStrip1.Name = "StatusStrip1"
         Me.StatusStrip1.Size = New System.Drawing.Size(800, 22)
         Me.StatusStrip1.Text = "StatusStrip1"
         '
-        'ToolStripProgresasBar1
+        'ToolStripProgressBar1
         '
-        Me.ToolStripProgresasBar1.Name = "ToolStripProgresasBar1"
-        Me.ToolStripProgresasBar1.Size = New System.Drawing.Size(200, 16)
+        Me.ToolStripProgressBar1.Name = "ToolStripProgressBar1"
+        Me.ToolStripProgressBar1.Size = New System.Drawing.Size(200, 16)
         '
         'ToolStripStatusLabel1
         '

@@ -7,7 +7,7 @@ Partial Public Class Form1
 
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents ToolStripProgresasBar1 As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents ToolStripProgressBar1 As System.Windows.Forms.ToolStripProgressBar
     Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ComboBox2 As System.Windows.Forms.ComboBox
     Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
@@ -36,7 +36,7 @@ Partial Public Class Form1
     Friend WithEvents TextBox14 As System.Windows.Forms.TextBox
 
     Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
-        ToolStripProgresasBar1.Value = 0
+        ToolStripProgressBar1.Value = 0
         Dim filetype As Integer
         Dim objApp As Excel.Application = CreateObject("Excel.Application")
         Dim objWorkbook As Workbook
@@ -87,7 +87,7 @@ Partial Public Class Form1
             ' This is the percent of files done: with 4 files, the second file gives 50. Value
             ' must stay within the bar's Maximum, or setting it throws.
             s = (100.0 / Val(TextBox7.Text)) * j
-            ToolStripProgresasBar1.Value = s
+            ToolStripProgressBar1.Value = s
             If CheckBox2.Checked = True Then
                 objApp.Visible = True
             Else
@@ -142,7 +142,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button19.Click
-        ToolStripProgresasBar1.Value = 0 '进度条清零
+        ToolStripProgressBar1.Value = 0 '进度条清零
         Dim i As Long
         ' The count starts from the current total rather than 0, so repeated picks add to it.
         i = TextBox6.Text
@@ -169,7 +169,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button20.Click
-        ToolStripProgresasBar1.Value = 0
+        ToolStripProgressBar1.Value = 0
         TextBox6.Text = ListView6.Items.Count
         Dim i As Integer = 0
         Dim objApp As Excel.Application = CreateObject("Excel.Application")
@@ -188,7 +188,7 @@ Partial Public Class Form1
             ' of every listed file.
             objWorksheet.Range(TextBox8.Text).Value = TextBox9.Text
             i = i + 1
-            ToolStripProgresasBar1.Value = 100 / Val(TextBox6.Text) * j
+            ToolStripProgressBar1.Value = 100 / Val(TextBox6.Text) * j
             objWorkbook.Save()
             objWorkbook.Close()
         Next
@@ -230,7 +230,7 @@ Partial Public Class Form1
 
     End Sub
     Private Sub Button24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button24.Click
-        ToolStripProgresasBar1.Value = 0 '进度条清零
+        ToolStripProgressBar1.Value = 0 '进度条清零
         Dim i As Long
         i = TextBox6.Text
         Dim lv1 As New ListViewItem
@@ -283,7 +283,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button23.Click
-        ToolStripProgresasBar1.Value = 0
+        ToolStripProgressBar1.Value = 0
         TextBox6.Text = ListView7.Items.Count
         Dim i As Integer = 0
         Dim objApp As Excel.Application = CreateObject("Excel.Application")
@@ -300,7 +300,7 @@ Partial Public Class Form1
             ' passed here follow Excel's last-used find/replace settings.
             objWorksheet.UsedRange.Replace(TextBox11.Text, TextBox10.Text)
             i = i + 1
-            ToolStripProgresasBar1.Value = 100 / Val(TextBox6.Text) * j
+            ToolStripProgressBar1.Value = 100 / Val(TextBox6.Text) * j
             objWorkbook.Save()
             objWorkbook.Close()
         Next

@@ -12,7 +12,7 @@ Partial Public Class Form1
         '一个工作簿，拷贝一个工作表内容，拷贝次数大于等于2，
         '修改A列内容，
         '保存拷贝的工作簿
-        ToolStripProgresasBar1.Value = 0
+        ToolStripProgressBar1.Value = 0
 
         Dim MyApp As Excel.Application
         Dim MyBook As Excel.Workbook
@@ -104,7 +104,7 @@ Partial Public Class Form1
                 ' With TextBox3 = 4, ii = 1 gives 25 and ii = 4 gives 100.
                 iPercent = 100 / Val(TextBox3.Text) * ii
 
-                ToolStripProgresasBar1.Value = iPercent
+                ToolStripProgressBar1.Value = iPercent
                 If CheckBox1.Checked Then
                     MyApp.Visible = True
                 Else
@@ -143,7 +143,7 @@ Partial Public Class Form1
     '选择文件
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
-        ToolStripProgresasBar1.Value = 0
+        ToolStripProgressBar1.Value = 0
         Dim file As String
         Dim myfiles As String
         Dim FileReName As String
@@ -201,7 +201,7 @@ Partial Public Class Form1
     ''生成任务工作簿
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
 
-        ToolStripProgresasBar1.Value = 0
+        ToolStripProgressBar1.Value = 0
 
         Dim MyApp As Excel.Application
         Dim MyBook As Excel.Workbook
@@ -273,7 +273,7 @@ Partial Public Class Form1
                 ToolStripStatusLabel2.Text = ii & "/" & TextBox5.Text
                 ' Progress counts files. It is recomputed for each pair with the same ii.
                 iPercent = 100 / Val(TextBox5.Text) * ii
-                ToolStripProgresasBar1.Value = iPercent
+                ToolStripProgressBar1.Value = iPercent
                 '-----------------------------------------------------------------------
                 '读取单元格中的名字作为内容放到清单中的指定名字
                 '-----------------------------------------------------------------------
@@ -300,7 +300,7 @@ Partial Public Class Form1
     End Sub
     ''校验身份证号码的校验位
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
-        ToolStripProgresasBar1.Value = 0  '设置第一个状态栏标签值
+        ToolStripProgressBar1.Value = 0  '设置第一个状态栏标签值
         Dim MyApp As Excel.Application
 
         MyApp = New Excel.Application
@@ -456,7 +456,7 @@ Partial Public Class Form1
                 ' Progress counts files, not rows. For example, with 4 files the third file shows
                 ' 75 for all of its rows.
                 iPercent = 100 / Val(TextBox6.Text) * ii3
-                ToolStripProgresasBar1.Value = iPercent  '第一个状态栏图标变化
+                ToolStripProgressBar1.Value = iPercent  '第一个状态栏图标变化
 
                 iii2 = iii2 + 1
 
@@ -477,7 +477,7 @@ Partial Public Class Form1
     '选择文件
 
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
-        ToolStripProgresasBar1.Value = 0
+        ToolStripProgressBar1.Value = 0
         Dim file As String
         Dim myfiles As String
         Dim FileReName As String
@@ -520,7 +520,7 @@ Partial Public Class Form1
 
     Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button15.Click
 
-        ToolStripProgresasBar1.Value = 0
+        ToolStripProgressBar1.Value = 0
         Dim file As String
         Dim myfiles As String
         Dim FileReName As String
