@@ -18,8 +18,8 @@ Partial Public Class Form1
         Dim MyBook As Excel.Workbook
         Dim Mysheet As Excel.Worksheet
         Dim StartIndex As Integer
-        Dim StartCoiumn As Integer
-        Dim ShhetName As String
+        Dim ColumnCount As Integer
+        Dim OutFileName As String
         Dim ii As Integer
         Dim ii2 As Integer
         Dim ii3 As Integer
@@ -68,19 +68,19 @@ Partial Public Class Form1
 
                 ' The cell in column ComboBox1 of the current row becomes the output file name
                 ' used by SaveAs.
-                ShhetName = Mysheet.Range(ComboBox1.Text & StartIndex).Value
+                OutFileName = Mysheet.Range(ComboBox1.Text & StartIndex).Value
 
                 '-----------------------------------------------------------------------
                 '一个工作簿，所有工作表生成数组，
                 '-----------------------------------------------------------------------
-                StartCoiumn = TextBox14.Text
+                ColumnCount = TextBox14.Text
 
-                ' This gives StartCoiumn + 1 slots, and only 0 to StartCoiumn - 1 are filled.
+                ' This gives ColumnCount + 1 slots, and only 0 to ColumnCount - 1 are filled.
                 ' TextBox14 must not exceed the number of items in ListView5.
-                ReDim Values(StartCoiumn)
+                ReDim Values(ColumnCount)
                 index = 0
                 jj_infile = 0
-                For jj_inColumn = 1 To StartCoiumn
+                For jj_inColumn = 1 To ColumnCount
                     ' Subitem 0 of each ListView5 item is the source column letter. The current
                     ' master row number is appended to it.
                     Values(index) = Mysheet.Range(ListView5.Items(jj_infile).SubItems(0).Text & StartIndex).Value
@@ -118,7 +118,7 @@ Partial Public Class Form1
                 index = 0
                 jj_infile = 0
 
-                For jj_inColumn = 1 To StartCoiumn
+                For jj_inColumn = 1 To ColumnCount
                     ' Subitem 1 is a full cell address used as it stands, so every output workbook
                     ' gets the values in the same cells.
                     Mysheet.Range(ListView5.Items(jj_infile).SubItems(1).Text).Value = Values(index)
@@ -128,7 +128,7 @@ Partial Public Class Form1
 
                 ' SaveAs writes to the TextBox4 folder under the new name. The template at
                 ' TextBox2 is reopened unchanged for the next row.
-                MyBook.SaveAs(TextBox4.Text & "\" & ShhetName)
+                MyBook.SaveAs(TextBox4.Text & "\" & OutFileName)
 
                 MyBook.Close()
 
