@@ -145,13 +145,12 @@ Partial Public Class Form1
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         ToolStripProgressBar1.Value = 0
         Dim file As String
-        Dim myfiles As String
         Dim FileReName As String
-        Dim TotleFileNum As Long
+        Dim TotalFileNum As Long
 
         ' The count continues from TextBox5, so repeated selections add to the list. Button6
         ' resets both together.
-        TotleFileNum = TextBox5.Text
+        TotalFileNum = TextBox5.Text
         Dim NewLi As New ListViewItem
 
         Dim OFD As New OpenFileDialog()
@@ -161,11 +160,10 @@ Partial Public Class Form1
             OFD.Title = "请选择文件"
             If OFD.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 For Each file In OFD.FileNames
-                    myfiles = file
-                    ListView1.Items.Add(myfiles, 2)
-                    TotleFileNum = TotleFileNum + 1
+                    ListView1.Items.Add(file, 2)
+                    TotalFileNum = TotalFileNum + 1
                 Next
-                TextBox5.Text = TotleFileNum
+                TextBox5.Text = TotalFileNum
             Else
 
             End If
@@ -173,7 +171,7 @@ Partial Public Class Form1
         Catch ex As Exception
         End Try
 
-        ToolStripStatusLabel1.Text = TotleFileNum
+        ToolStripStatusLabel1.Text = TotalFileNum
     End Sub
     ''清空清单
 
@@ -479,13 +477,12 @@ Partial Public Class Form1
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
         ToolStripProgressBar1.Value = 0
         Dim file As String
-        Dim myfiles As String
         Dim FileReName As String
-        Dim TotleFileNum As Long
+        Dim TotalFileNum As Long
 
         ' The count continues from TextBox6, which the ListView6 and ListView7 loaders add to as
         ' well. Button10 sets it to the number of ListView3 entries before it reads them.
-        TotleFileNum = TextBox6.Text
+        TotalFileNum = TextBox6.Text
         Dim NewLi As New ListViewItem
 
         Dim OFD As New OpenFileDialog()
@@ -495,11 +492,10 @@ Partial Public Class Form1
             OFD.Title = "请选择文件"
             If OFD.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 For Each file In OFD.FileNames
-                    myfiles = file
-                    ListView3.Items.Add(myfiles, 2)
-                    TotleFileNum = TotleFileNum + 1
+                    ListView3.Items.Add(file, 2)
+                    TotalFileNum = TotalFileNum + 1
                 Next
-                TextBox6.Text = TotleFileNum
+                TextBox6.Text = TotalFileNum
             Else
 
             End If
@@ -522,11 +518,10 @@ Partial Public Class Form1
 
         ToolStripProgressBar1.Value = 0
         Dim file As String
-        Dim myfiles As String
         Dim FileReName As String
-        Dim TotleFileNum As Long
+        Dim TotalFileNum As Long
 
-        TotleFileNum = TextBox7.Text
+        TotalFileNum = TextBox7.Text
         Dim NewLi As New ListViewItem
 
         Dim OFD As New OpenFileDialog()
@@ -536,11 +531,10 @@ Partial Public Class Form1
             OFD.Title = "请选择文件"
             If OFD.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 For Each file In OFD.FileNames
-                    myfiles = file
-                    ListView4.Items.Add(myfiles, 2)
-                    TotleFileNum = TotleFileNum + 1
+                    ListView4.Items.Add(file, 2)
+                    TotalFileNum = TotalFileNum + 1
                 Next
-                TextBox7.Text = TotleFileNum
+                TextBox7.Text = TotalFileNum
             Else
 
             End If
@@ -548,7 +542,7 @@ Partial Public Class Form1
         Catch ex As Exception
         End Try
 
-        ToolStripStatusLabel1.Text = TotleFileNum
+        ToolStripStatusLabel1.Text = TotalFileNum
 
     End Sub
     ''删除列表
