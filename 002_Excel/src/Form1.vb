@@ -318,10 +318,10 @@ Partial Public Class Form1
         Dim NewName
         Dim Mybook As Excel.Workbook
         Dim Mysheet As Excel.Worksheet
-        Dim ff As Object
+        Dim remainder As Object
         Dim f As Object
-        Dim xx As Object
-        Dim h As Object
+        Dim expected As Object
+        Dim weightedSum As Object
         Dim iPercent As Double
         Dim FileNum As Long
 
@@ -413,22 +413,22 @@ Partial Public Class Form1
                     ' and areaB as the 17th. The check character areaA is not summed. Each
                     ' one-character string is converted to a number here, so a non-digit among the
                     ' first 17 stops the run with a conversion error.
-                    h = areaR * 7 + areaQ * 9 + areaP * 10 + areaO * 5 + areaN * 8 + areaM * 4 + areaL * 2 + areaK * 1 + areaJ * 6 + areaI * 3 + areaH * 7 + areaG * 9 + areaF * 10 + areaE * 5 + areaD * 8 + areaC * 4 + areaB * 2  ''计算第18位
+                    weightedSum = areaR * 7 + areaQ * 9 + areaP * 10 + areaO * 5 + areaN * 8 + areaM * 4 + areaL * 2 + areaK * 1 + areaJ * 6 + areaI * 3 + areaH * 7 + areaG * 9 + areaF * 10 + areaE * 5 + areaD * 8 + areaC * 4 + areaB * 2  ''计算第18位
 
-                    ' h Mod 11 is always 0 to 10, so the loop below always finds a match in row 0
-                    ' and always sets xx.
-                    ff = h Mod 11
+                    ' weightedSum Mod 11 is always 0 to 10, so the loop below always finds a match in row 0
+                    ' and always sets expected.
+                    remainder = weightedSum Mod 11
                     f = 1
-                    For j = 0 To 10 Step 1  ''正确算法，对应数组
-                        If cmp(0, j) = ff Then
-                            xx = cmp(1, j)
+                    For j = 0 To 10  ''正确算法，对应数组
+                        If cmp(0, j) = remainder Then
+                            expected = cmp(1, j)
                             Exit For
                         Else
                             f = 0
                         End If
 
                     Next
-                    If xx = areaA Then
+                    If expected = areaA Then
                         Mysheet.Range(ComboBox14.Text & iii2).Value = "正确"
                     Else
                         Mysheet.Range(ComboBox14.Text & iii2).Value = "错误"
