@@ -37,7 +37,7 @@ Partial Public Class Form1
 
     Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
         ToolStripProgressBar1.Value = 0
-        Dim filetype As Integer
+        Dim fileCount As Integer
         Dim objApp As Excel.Application = CreateObject("Excel.Application")
         Dim objWorkbook As Workbook
         Dim objWorksheet As Worksheet
@@ -46,8 +46,8 @@ Partial Public Class Form1
         Dim n As Integer = 2
         ' TextBox7 is the number of files to process, converted implicitly. Non-numeric text
         ' throws, and the value must not exceed the items in ListView4.
-        filetype = TextBox7.Text
-        For j As Integer = 1 To filetype
+        fileCount = TextBox7.Text
+        For j As Integer = 1 To fileCount
             objWorkbook = objApp.Workbooks.Open(ListView4.Items(j - 1).Text)
 
             If CheckBox4.Checked = True Then
@@ -61,16 +61,16 @@ Partial Public Class Form1
             objWorksheet.Activate() '激活Worksheet,以下所作操作均针对此表
 
             '浏览Workbook文件,获得数据
-            Dim x1 As Integer = TextBox13.Text
-            ' VB arrays have an upper bound, so this gives x1 + 1 slots (0 to x1). Only slots 0 to
-            ' x1 - 1 are filled below.
-            Dim Data(x1) As Object
+            Dim mappingCount As Integer = TextBox13.Text
+            ' VB arrays have an upper bound, so this gives mappingCount + 1 slots (0 to mappingCount). Only slots 0 to
+            ' mappingCount - 1 are filled below.
+            Dim Data(mappingCount) As Object
             Dim row1 As Integer = 0
 
             ' TextBox13 holds the number of mappings in ListView8, kept in step by Button30 and
             ' Button29. In each mapping, SubItems(0) is the source cell and SubItems(1) is the
             ' target column.
-            For k As Integer = 1 To x1 Step 1
+            For k As Integer = 1 To mappingCount
                 Data(row1) = objWorksheet.Range(ListView8.Items(row1).SubItems(0).Text).Value
                 row1 = row1 + 1
             Next
@@ -83,11 +83,9 @@ Partial Public Class Form1
             objWorkbook = objApp.Workbooks.Open(TextBox1.Text)
             ToolStripStatusLabel1.Text = "正在处理：" + ListView4.Items(j - 1).Text
             ToolStripStatusLabel2.Text = j & "/" & TextBox7.Text
-            Dim s As Double
             ' This is the percent of files done: with 4 files, the second file gives 50. Value
             ' must stay within the bar's Maximum, or setting it throws.
-            s = (100.0 / Val(TextBox7.Text)) * j
-            ToolStripProgressBar1.Value = s
+            ToolStripProgressBar1.Value = (100.0 / Val(TextBox7.Text)) * j
             If CheckBox2.Checked = True Then
                 objApp.Visible = True
             Else
@@ -98,7 +96,7 @@ Partial Public Class Form1
             '往Workbook文件写入数据
             Dim row As Integer = 0
 
-            For k As Integer = 1 To x1 Step 1
+            For k As Integer = 1 To mappingCount
                 ' The target address is the column text from the mapping followed by the row
                 ' number. For example, column "C" with n = 5 gives "C5".
                 objWorksheet.Range(ListView8.Items(row).SubItems(1).Text + n.ToString).Value = Data(row)
