@@ -151,9 +151,7 @@ Partial Public Class Form1
             dig.Title = "请选择文件"
             If dig.ShowDialog = Windows.Forms.DialogResult.OK Then
                 Dim file As String
-                Dim Files() As String
-                Files = dig.FileNames
-                For Each file In Files
+                For Each file In dig.FileNames
                     ' The 2 is an image index in the ListView's ImageList, not a count.
                     ListView6.Items.Add(file, 2)
                     i = i + 1
@@ -196,7 +194,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button21.Click
-        Dim direct As String
+        Dim listFile As String
         OpenFileDialog1.InitialDirectory = "c:\"
         OpenFileDialog1.Filter = "Excel文件 (*.txt)|*.txt|All files (*.*)|*.*"
         ' FilterIndex is 1-based, so 2 preselects "All files".
@@ -204,22 +202,22 @@ Partial Public Class Form1
         OpenFileDialog1.RestoreDirectory = True
 
         If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
-            direct = OpenFileDialog1.FileName
+            listFile = OpenFileDialog1.FileName
         Else
             Exit Sub
         End If
 
         Dim i As Long
         i = TextBox6.Text
-        Dim SR As New System.IO.StreamReader(direct)
-        Dim ConFiguration As String = SR.ReadLine
+        Dim SR As New System.IO.StreamReader(listFile)
+        Dim FilePath As String = SR.ReadLine
 
         ' Reading stops at the end of the file, where ReadLine returns Nothing and VB treats that
         ' as equal to "", and also at the first blank line, so paths after a blank line are not
         ' loaded.
-        While ConFiguration <> ""
-            ListView6.Items.Add(ConFiguration, 2)
-            ConFiguration = SR.ReadLine
+        While FilePath <> ""
+            ListView6.Items.Add(FilePath, 2)
+            FilePath = SR.ReadLine
             i = i + 1
         End While
         TextBox6.Text = i '显示全部文件的个数
@@ -238,9 +236,7 @@ Partial Public Class Form1
             dig.Title = "请选择文件"
             If dig.ShowDialog = Windows.Forms.DialogResult.OK Then
                 Dim file As String
-                Dim Files() As String
-                Files = dig.FileNames
-                For Each file In Files
+                For Each file In dig.FileNames
                     ListView7.Items.Add(file, 2)
                     i = i + 1
                 Next
@@ -253,26 +249,26 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button22.Click
-        Dim direct As String
+        Dim listFile As String
         OpenFileDialog1.InitialDirectory = "c:\"
         OpenFileDialog1.Filter = "Excel文件 (*.txt)|*.txt|All files (*.*)|*.*"
         OpenFileDialog1.FilterIndex = 2
         OpenFileDialog1.RestoreDirectory = True
 
         If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
-            direct = OpenFileDialog1.FileName
+            listFile = OpenFileDialog1.FileName
         Else
             Exit Sub
         End If
 
         Dim i As Long
         i = TextBox6.Text
-        Dim SR As New System.IO.StreamReader(direct)
-        Dim ConFiguration As String = SR.ReadLine
+        Dim SR As New System.IO.StreamReader(listFile)
+        Dim FilePath As String = SR.ReadLine
 
-        While ConFiguration <> ""
-            ListView7.Items.Add(ConFiguration, 2)
-            ConFiguration = SR.ReadLine
+        While FilePath <> ""
+            ListView7.Items.Add(FilePath, 2)
+            FilePath = SR.ReadLine
             i = i + 1
         End While
         TextBox6.Text = i '显示全部文件的个数
@@ -310,8 +306,7 @@ Partial Public Class Form1
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Dim result As DialogResult = FolderBrowserDialog1.ShowDialog()
         If result = DialogResult.OK Then
-            Dim selectedpath = FolderBrowserDialog1.SelectedPath
-            TextBox4.Text = selectedpath
+            TextBox4.Text = FolderBrowserDialog1.SelectedPath
         End If
 
     End Sub
@@ -319,14 +314,13 @@ Partial Public Class Form1
     Private Sub Button25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button25.Click
         Dim result As DialogResult = FolderBrowserDialog1.ShowDialog()
         If result = DialogResult.OK Then
-            Dim selectedpath = FolderBrowserDialog1.SelectedPath
-            TextBox12.Text = selectedpath
+            TextBox12.Text = FolderBrowserDialog1.SelectedPath
         End If
     End Sub
 
     Private Sub Button26_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button26.Click
         Dim selpath As String
-        Dim array As String()
+        Dim fileList As String()
         Dim fil As Object
         Dim fname As Object, path As Object
         Dim r As Integer
@@ -340,8 +334,8 @@ Partial Public Class Form1
         fname = Dir(path & fil)
         Do While Len(fname)
             r = r + 1
-            ReDim Preserve array(r)
-            array(r) = path & fname
+            ReDim Preserve fileList(r)
+            fileList(r) = path & fname
             Msheet.Range("A" & r).Value = path & fname
             fname = Dir
         Loop
@@ -359,15 +353,15 @@ Partial Public Class Form1
 
     Private Sub Button30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button30.Click
         Dim lv As New ListViewItem
-        Dim p As Long
+        Dim Count As Long
         lv.Text = ComboBox19.Text
         lv.SubItems.Add(ComboBox18.Text)
         ListView8.Items.Add(lv)
         ' Incremented together with the ListView8 add, so Button13 reads exactly this many
         ' mappings.
-        p = TextBox13.Text
-        p = p + 1
-        TextBox13.Text = p
+        Count = TextBox13.Text
+        Count = Count + 1
+        TextBox13.Text = Count
     End Sub
 
     Private Sub Button29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button29.Click
