@@ -137,7 +137,7 @@ Public Class FileBang
 
     End Sub
 
-    Private Sub paths_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
+    Private Sub FileBang_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
         If IsGroup = False Then
             If IsMoving = False AndAlso IsDelete = False AndAlso e.Button = MouseButtons.Left Then
                 If InFind = False AndAlso IsDel = False Then
@@ -384,7 +384,7 @@ a1:
         Me.Refresh()
     End Sub
 
-    Private Sub paths_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub FileBang_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim g As Graphics = e.Graphics
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         g.CompositingQuality = Drawing2D.CompositingQuality.HighSpeed
