@@ -93,10 +93,8 @@ Public Class FileBang
         InitializeComponent()
         Me.FileName = name
         Index1 = ins
-        Dim tops As Integer
         ' Rows are spaced one pixel apart. For example, ins 3 with height 24 gives Top 75.
-        tops = ins * (Me.Height + 1)
-        Me.Top = tops
+        Me.Top = ins * (Me.Height + 1)
     End Sub
 
     Public Sub New(ByVal Key As String, ByVal ins As Integer, ByVal IsGroup As Boolean)
@@ -104,24 +102,20 @@ Public Class FileBang
         Me.IsGroup = IsGroup
         ' The key has the form "title|path1|path2...". Paths that no longer exist are dropped
         ' here, so GroupFiles can be empty. A click on an empty group removes the entry.
-        Dim str As String = Key
         Dim myArray() As String
-        Dim ch() As Char = {"|"c}
-        myArray = str.Split(ch)
+        myArray = Key.Split("|"c)
         Title = myArray(0)
         Length = Me.CreateGraphics.MeasureString(Title, Mfont).Width
-        Dim li1 As List(Of String)
+        Dim existing As List(Of String)
         Dim a As Integer
-        li1 = New List(Of String)
+        existing = New List(Of String)
         For a = 1 To myArray.Length - 1
-            If System.IO.File.Exists(myArray(a)) Then li1.Add(myArray(a))
+            If System.IO.File.Exists(myArray(a)) Then existing.Add(myArray(a))
 
         Next
-        GroupFiles = li1.ToArray
+        GroupFiles = existing.ToArray
         Index1 = ins
-        Dim tops As Integer
-        tops = ins * (Me.Height + 1)
-        Me.Top = tops
+        Me.Top = ins * (Me.Height + 1)
     End Sub
 
     Private Sub DeleteMe()
@@ -273,14 +267,14 @@ a1:
             End If
         Else
             Dim a As Integer
-            Dim li1 As List(Of String)
-            li1 = New List(Of String)
+            Dim existing As List(Of String)
+            existing = New List(Of String)
             For a = 0 To GroupFiles.Length - 1
-                If System.IO.File.Exists(GroupFiles(a)) Then li1.Add(GroupFiles(a))
+                If System.IO.File.Exists(GroupFiles(a)) Then existing.Add(GroupFiles(a))
             Next
-            Tips.ToolTipTitle = "共包含 " & li1.Count & " 个文件"
-            If li1.Count > 0 Then
-                Return String.Join(vbLf, li1.ToArray)
+            Tips.ToolTipTitle = "共包含 " & existing.Count & " 个文件"
+            If existing.Count > 0 Then
+                Return String.Join(vbLf, existing.ToArray)
             Else : Return "文件不可用或已被删除"
             End If
         End If
@@ -349,14 +343,12 @@ a1:
                     If Math.Abs(Me.PointToScreen(e.Location).Y - PrePoint.Y) >= 2 Then IsMoving = True
                 End If
                 Me.Top = Math.Min(Math.Max(pp, 0), Me.Parent.Height - Me.Height)
-                Dim ptop = index
                 ' The row is the top divided by the row spacing (height plus the 1-pixel gap), using
                 ' integer division. For example, Top 50 with Height 24 gives row 2. It is capped at
                 ' the last control so the index cannot pass the end of the list.
-                Dim pindex As Integer = Me.Location.Y \ (Me.Height + 1)
-                ptop = Math.Min(pindex, WGS.Panel2.Controls.Count - 1)
-                If index <> ptop Then WGS.ReSortIndex(index, ptop)
-                Index1 = ptop
+                Dim newIndex As Integer = Math.Min(Me.Location.Y \ (Me.Height + 1), WGS.Panel2.Controls.Count - 1)
+                If index <> newIndex Then WGS.ReSortIndex(index, newIndex)
+                Index1 = newIndex
             End If
         End If
         Me.Refresh()
@@ -364,11 +356,9 @@ a1:
 
     Private Sub FileBang_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         If InFind = False AndAlso IsDel = False Then
-            Dim ptop = index
-            Dim pindex As Integer = Me.Location.Y \ (Me.Height + 1)
-            ptop = Math.Min(pindex, WGS.Panel2.Controls.Count - 1)
-            If index <> ptop Then WGS.ReSortIndex(index, ptop)
-            index = ptop
+            Dim newIndex As Integer = Math.Min(Me.Location.Y \ (Me.Height + 1), WGS.Panel2.Controls.Count - 1)
+            If index <> newIndex Then WGS.ReSortIndex(index, newIndex)
+            index = newIndex
             IsMoving = False
             IsDelete = False
             Ms = MouseState.MouseIn
