@@ -44,14 +44,14 @@ Public Class FavGroup
     Private Sub FavGroup_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
         CType(TP.MenuBa.Items(2), ToolStripButton).Checked = False
         Dim FvReg As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
-        Dim KeyNames1() As String = FvReg.GetValueNames
+        Dim KeyNames() As String = FvReg.GetValueNames
         ' Every value is cleared first, so an item removed from the panel is not written back.
-        For i As Integer = 0 To KeyNames1.Length - 1 Step 1
-            FvReg.DeleteValue(KeyNames1(i))
+        For i As Integer = 0 To KeyNames.Length - 1
+            FvReg.DeleteValue(KeyNames(i))
         Next
         ' One slot per item loaded, so each index must stay within 0 to OrigenCount - 1. Empty
         ' slots are skipped below, so saved names are renumbered without gaps.
-        Dim Str(OrigenCount - 1) As String
+        Dim Values(OrigenCount - 1) As String
         For Each FI As FileBang In Panel2.Controls
             If FI.IsGroup Then
                 Dim FLists As New List(Of String)
@@ -59,17 +59,17 @@ Public Class FavGroup
                 FLists.AddRange(FI.GroupFiles)
                 ' A group is saved as its title followed by its files, joined by "|". Load treats
                 ' any value containing "|" as a group.
-                Str(FI.index) = String.Join("|", FLists.ToArray)
+                Values(FI.index) = String.Join("|", FLists.ToArray)
             Else
-                Str(FI.index) = FI.FileName
+                Values(FI.index) = FI.FileName
             End If
         Next
         Dim Ins As Integer = 0
-        For i As Integer = 0 To Str.Length - 1 Step 1
-            If Str(i) <> "" Then
+        For i As Integer = 0 To Values.Length - 1
+            If Values(i) <> "" Then
                 ' The counter is padded to three digits. 7 becomes Stick007 and 12 becomes
                 ' Stick012.
-                FvReg.SetValue("Stick" & Format(Ins, "000"), Str(i))
+                FvReg.SetValue("Stick" & Format(Ins, "000"), Values(i))
                 Ins += 1
             End If
         Next
@@ -88,24 +88,24 @@ Public Class FavGroup
 
     Private Sub FavGroup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim FvReg As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
-        Dim KeyNames1() As String = FvReg.GetValueNames
+        Dim KeyNames() As String = FvReg.GetValueNames
         ' The rows follow the value names (Stick000, Stick001...), which Mono's registry gives in no
         ' order.
-        Array.Sort(KeyNames1)
+        Array.Sort(KeyNames)
         ' Nineteen rows of 25 pixels fill the 475-pixel view. With 24 entries, Panel2 becomes 600
         ' high.
-        If KeyNames1.Length > 19 Then
+        If KeyNames.Length > 19 Then
             TipsText = "向下滚动显示更多"
-            Panel2.Height = KeyNames1.Length * 25
+            Panel2.Height = KeyNames.Length * 25
             CeVerScroll1.ClientHeight = Panel2.Height
         End If
-        For i As Integer = 0 To KeyNames1.Length - 1 Step 1
-            Dim StrJud As String = FvReg.GetValue(KeyNames1(i)).ToString
+        For i As Integer = 0 To KeyNames.Length - 1
+            Dim StrJud As String = FvReg.GetValue(KeyNames(i)).ToString
             Dim FI As FileBang
             If StrJud.Contains("|") Then
-                FI = New FileBang(FvReg.GetValue(KeyNames1(i)).ToString, i, True)
+                FI = New FileBang(FvReg.GetValue(KeyNames(i)).ToString, i, True)
             Else
-                FI = New FileBang(FvReg.GetValue(KeyNames1(i)).ToString, i)
+                FI = New FileBang(FvReg.GetValue(KeyNames(i)).ToString, i)
             End If
             FI.Visible = True
             Panel2.Controls.Add(FI)
@@ -158,10 +158,10 @@ Public Class FavGroup
         If Panel2.Height <= 475 Then Exit Sub
         ' One wheel notch of 120 moves 25 pixels, which is one row. At a height of 600, Top is
         ' held between -125 and 0.
-        Dim Delta As Integer = Panel2.Top + (e.Delta / 120 * 25)
-        If Delta > 0 Then Delta = 0
-        If Delta < 475 - Panel2.Height Then Delta = 475 - Panel2.Height
-        Panel2.Top = Delta
+        Dim NewTop As Integer = Panel2.Top + (e.Delta / 120 * 25)
+        If NewTop > 0 Then NewTop = 0
+        If NewTop < 475 - Panel2.Height Then NewTop = 475 - Panel2.Height
+        Panel2.Top = NewTop
     End Sub
 
     Private Sub Panel2_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel2.SizeChanged
