@@ -41,8 +41,6 @@ Public Class CeListView
     Protected Overrides Sub OnDrawSubItem(ByVal e As System.Windows.Forms.DrawListViewSubItemEventArgs)
         MyBase.OnDrawSubItem(e)
 
-        Dim idx As Integer = e.ColumnIndex
-
         Dim rect As Rectangle = e.Bounds
         ' Shrinking by one pixel on each side leaves a one-pixel unpainted gap between cells.
         rect.Inflate(-1, -1)
