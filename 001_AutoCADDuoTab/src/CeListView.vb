@@ -1,6 +1,5 @@
 Imports System.Windows.Forms
 Imports System.Drawing
-Imports Com.TP
 
 Public Class CeListView
     Inherits ListView
