@@ -70,7 +70,7 @@ Public Class CeTrackBar
     Private Sub CeTrackBar_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         ' Example: with Minimum 0, Maximum 100, Value 50 and Width 227, X is 0.5 * 200 + 9 = 109.
         ' X ranges from 9 to Width - 18, and Maximum must differ from Minimum.
-        BarPos.X = CInt((CDbl(Value - Minimum) / CDbl(Maximum - Minimum)) * (Width - 27)) + 9
+        BarPos.X = CInt(((Value - Minimum) / (Maximum - Minimum)) * (Width - 27)) + 9
         ' The thumb top sits 6 px above the centre. Y is only recomputed when the size changes.
         BarPos.Y = CInt(Height / 2) - 6
 
@@ -78,7 +78,7 @@ Public Class CeTrackBar
 
     Private Sub CeTrackBar_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ValueChanged
         ' A value change moves the thumb only horizontally, so Y keeps its last sized value.
-        BarPos.X = CInt((CDbl(Value - Minimum) / CDbl(Maximum - Minimum)) * (Width - 27)) + 9
+        BarPos.X = CInt(((Value - Minimum) / (Maximum - Minimum)) * (Width - 27)) + 9
         Refresh()
     End Sub
 
