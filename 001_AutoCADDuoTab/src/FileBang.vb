@@ -207,12 +207,12 @@ Public Class FileBang
                                 If tab.Tag.doc.name = sf Then
                                     ' Files in the group that are already open are skipped. Unlike
                                     ' a single entry, they are not brought to the front.
-                                    GoTo a1
+                                    GoTo NextFile
                                 End If
                             Next
                             Application.DocumentManager.Open(sf, False)
                         End If
-a1:
+NextFile:
                     Next
                 ElseIf InFind = True Then
                     Try
