@@ -18,7 +18,7 @@ Public Class GestureClass
 
     Public Const GWL_WNDPROC As Integer = -4
     Public Const WM_RBUTTONDOWN = &H204
-    Public Const WM_RUTTONUP = &H205
+    Public Const WM_RBUTTONUP = &H205
     Public Const WM_MOUSEMOVE = &H200
     Public Const WM_INPUT = &HFF
     Public Const WM_KEYDOWN = &H100
@@ -217,9 +217,9 @@ Public Class GestureClass
                         Return IntPtr.Zero
                     ' Only the button release runs MatchGesture. A key press or loss of focus just
                     ' ends the hold, and the message is forwarded.
-                    Case WM_RUTTONUP, WM_KEYDOWN, WM_KILLFOCUS ' 弹起右键,完成手势
+                    Case WM_RBUTTONUP, WM_KEYDOWN, WM_KILLFOCUS ' 弹起右键,完成手势
                         IsRbuttonHold = False
-                        If msg = WM_RUTTONUP Then
+                        If msg = WM_RBUTTONUP Then
                             Select Case MatchGesture(MousePosList, hWnd)
                                 ' OK, DUMP and NONE are handled identically, and the release is
                                 ' not forwarded.
@@ -286,7 +286,7 @@ Public Class GestureClass
                     ' release is forwarded, which gives a plain right-click. IsRbuttonHold is
                     ' still set, so the replayed press is forwarded rather than starting a new
                     ' gesture; the release then ends the hold.
-                    Case WM_RUTTONUP   ' 按下右键没有移动鼠标,同时快速弹起右键,发送按下右键事件
+                    Case WM_RBUTTONUP   ' 按下右键没有移动鼠标,同时快速弹起右键,发送按下右键事件
                         If Application.GetSystemVariable("SHORTCUTMENU") = 0 Then
                             SendMessage(hWnd, WM_RBUTTONDOWN, wParam, lParam)
 
