@@ -169,7 +169,7 @@ Public Class GestureClass
 
                 Com.TP.Rmenu.Close()
                 Try
-                    Dim ss As String = Hex(wParam.ToInt32()).ToString
+                    Dim ss As String = Hex(wParam.ToInt32())
 
                     ' The wheel delta is the signed high word of wParam, so the last four hex
                     ' digits (the key flags) are dropped and the rest is parsed as a Short. For
@@ -211,7 +211,7 @@ Public Class GestureClass
                             ' The list always holds the press point before gesturing starts, so
                             ' Count - 2 is valid here. Lines are drawn on the screen DC in screen
                             ' coordinates, the same as Control.MousePosition.
-                            DrawGC.DrawLine(New Pen(Color.FromArgb(100, 136, 255), 3), CType(MousePosList(MousePosList.Count - 1), Point), CType(MousePosList(MousePosList.Count - 2), Point))
+                            DrawGC.DrawLine(New Pen(Color.FromArgb(100, 136, 255), 3), MousePosList(MousePosList.Count - 1), MousePosList(MousePosList.Count - 2))
                         Catch ex As Exception
                         End Try
                         Return IntPtr.Zero
