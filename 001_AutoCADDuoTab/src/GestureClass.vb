@@ -141,12 +141,12 @@ Public Class GestureClass
     Public Shared Sub ChageGesture(ByVal Hwnd As IntPtr)
         Try
 
-            Dim HWnd1 As IntPtr = AfxIntptrTable(Hwnd)
-            Dim RC As IntPtr = If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(HWnd1, GWL_WNDPROC), Api.GetWindowLong(HWnd1, GWL_WNDPROC))
+            Dim hwndafx As IntPtr = AfxIntptrTable(Hwnd)
+            Dim wndProc As IntPtr = If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(hwndafx, GWL_WNDPROC), Api.GetWindowLong(hwndafx, GWL_WNDPROC))
 
             ' The hook is reinstalled only when the procedure has been reset to the saved
             ' original. Any other procedure installed since then is left in place.
-            If RC = OldWndProc(HWnd1) Then If IntPtr.Size = 8 Then Api.SetWindowLongPtr(HWnd1, GWL_WNDPROC, CallWndP) Else Api.SetWindowLong(HWnd1, GWL_WNDPROC, CallWndP)
+            If wndProc = OldWndProc(hwndafx) Then If IntPtr.Size = 8 Then Api.SetWindowLongPtr(hwndafx, GWL_WNDPROC, CallWndP) Else Api.SetWindowLong(hwndafx, GWL_WNDPROC, CallWndP)
 
         Catch ex As Exception
 
@@ -169,15 +169,15 @@ Public Class GestureClass
 
                 Com.TP.Rmenu.Close()
                 Try
-                    Dim ss As String = Hex(wParam.ToInt32())
+                    Dim wParamHex As String = Hex(wParam.ToInt32())
 
                     ' The wheel delta is the signed high word of wParam, so the last four hex
                     ' digits (the key flags) are dropped and the rest is parsed as a Short. For
                     ' example, &HFF880000 gives "FF88", which is -120, and -120 \ 5 moves the
                     ' strip 24 pixels right. Strings shorter than five digits throw and are
                     ' ignored by the Catch.
-                    ss = ss.Substring(0, ss.Length - 4)
-                    Dim needOffsetX As Short = Short.Parse(ss, System.Globalization.NumberStyles.AllowHexSpecifier)
+                    wParamHex = wParamHex.Substring(0, wParamHex.Length - 4)
+                    Dim needOffsetX As Short = Short.Parse(wParamHex, System.Globalization.NumberStyles.AllowHexSpecifier)
                     Com.TP.Panel2Left = Com.TP.Panel2.Left
                     Com.TP.Panel2Left -= needOffsetX \ 5
                     If Com.TP.Panel2Left > 0 Then Com.TP.Panel2Left = 0
@@ -443,22 +443,22 @@ Public Class GestureClass
 
                                     Dim swSkip As Boolean = False
 
-                                    Dim doc1 As Document = Application.DocumentManager.MdiActiveDocument
+                                    Dim doc As Document = Application.DocumentManager.MdiActiveDocument
 
                                     Dim acadDoc As Object = Application.DocumentManager.MdiActiveDocument.AcadDocument
-                                    Dim mbspacePapers As Object = acadDoc.layouts
+                                    Dim layouts As Object = acadDoc.layouts
                                     Dim myLayoutMan As Autodesk.AutoCAD.DatabaseServices.LayoutManager = Autodesk.AutoCAD.DatabaseServices.LayoutManager.Current
                                     Dim layoutIndex As Integer = acadDoc.ActiveLayout.TabOrder
-                                    Using documentLock1 As DocumentLock = doc1.LockDocument
+                                    Using docLock As DocumentLock = doc.LockDocument
                                         ' Tab order 0 is the first tab, so there is no previous
                                         ' layout and nothing changes.
                                         If layoutIndex = 0 Then
                                             GoTo exitSwithPrev
                                         End If
                                         layoutIndex = (layoutIndex - 1)
-                                        For Each mspace1 As Object In mbspacePapers
-                                            If (mspace1.TabOrder = layoutIndex) Then
-                                                myLayoutMan.CurrentLayout = mspace1.name
+                                        For Each layout As Object In layouts
+                                            If (layout.TabOrder = layoutIndex) Then
+                                                myLayoutMan.CurrentLayout = layout.name
                                                 ' GoTo lands inside the Using block, so the lock is
                                                 ' still released.
                                                 GoTo exitSwithPrev
@@ -491,20 +491,20 @@ exitSwithPrev:
                             Case VectorDirection.Down
                                 Try
                                     Dim swSkip As Boolean = False
-                                    Dim doc1 As Document = Application.DocumentManager.MdiActiveDocument
+                                    Dim doc As Document = Application.DocumentManager.MdiActiveDocument
                                     Dim acadDoc As Object = Application.DocumentManager.MdiActiveDocument.AcadDocument
-                                    Dim mbspacePapers As Object = acadDoc.layouts
+                                    Dim layouts As Object = acadDoc.layouts
                                     Dim myLayoutMan As Autodesk.AutoCAD.DatabaseServices.LayoutManager = Autodesk.AutoCAD.DatabaseServices.LayoutManager.Current
                                     Dim layoutIndex As Integer = acadDoc.ActiveLayout.TabOrder
-                                    Using documentLock1 As DocumentLock = doc1.LockDocument
+                                    Using docLock As DocumentLock = doc.LockDocument
 
                                         ' The last layout has no next one, so the gesture does
                                         ' nothing there.
                                         If layoutIndex <> myLayoutMan.LayoutCount - 1 Then
                                             layoutIndex = layoutIndex + 1
-                                            For Each mspace1 As Object In mbspacePapers
-                                                If (mspace1.TabOrder = layoutIndex) Then
-                                                    myLayoutMan.CurrentLayout = mspace1.name
+                                            For Each layout As Object In layouts
+                                                If (layout.TabOrder = layoutIndex) Then
+                                                    myLayoutMan.CurrentLayout = layout.name
                                                     GoTo exitSwithNext
                                                 End If
                                             Next
