@@ -50,9 +50,9 @@ Friend Class MagicHookSub
             value = CType(MykeyOnUser.GetValue(valuesnames(i)), String)
             ' Each value reads "Modifiers+Key|Style|Args", where Style is a number cast to
             ' MHStyle.
-            Dim arrItem() As String = value.Split(CType("|", Char))
+            Dim arrItem() As String = value.Split("|"c)
 
-            Dim mhstrKey() As String = arrItem(0).Split(CType("+", Char))
+            Dim mhstrKey() As String = arrItem(0).Split("+"c)
             Dim Args As String = ""
             ' Args is rejoined from every field after the style, so it may itself contain '|'.
             For j As Integer = 2 To arrItem.Length - 1
