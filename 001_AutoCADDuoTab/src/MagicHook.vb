@@ -27,7 +27,7 @@ Friend Class MagicHookSub
     Private Shared MH_Ctrl_Shift_Alt As New List(Of MagicHookStr)
     Private Shared MH_Shift As New List(Of MagicHookStr)
     Private Shared MH_Shift_Alt As New List(Of MagicHookStr)
-    Private Shared MH_ALt As New List(Of MagicHookStr)
+    Private Shared MH_Alt As New List(Of MagicHookStr)
 
     ''' <summary>
     ''' The lists are cleared before reading so a reload does not duplicate bindings. With no
@@ -40,7 +40,7 @@ Friend Class MagicHookSub
         MH_Ctrl_Shift_Alt.Clear()
         MH_Shift.Clear()
         MH_Shift_Alt.Clear()
-        MH_ALt.Clear()
+        MH_Alt.Clear()
         Dim MykeyOnUser As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\MagicHooks")
         If MykeyOnUser Is Nothing Then Exit Sub
         Dim valuesnames() As String = MykeyOnUser.GetValueNames()
@@ -71,7 +71,7 @@ Friend Class MagicHookSub
                     Case "Shift"
                         MH_Shift.Add(New MagicHookStr(mhstrKey(1), CType(arrItem(1), MHStyle), Args))
                     Case "Alt"
-                        MH_ALt.Add(New MagicHookStr(mhstrKey(1), CType(arrItem(1), MHStyle), Args))
+                        MH_Alt.Add(New MagicHookStr(mhstrKey(1), CType(arrItem(1), MHStyle), Args))
                 End Select
                 '有二修饰键
             ElseIf mhstrKey.Length = 3 Then
@@ -100,32 +100,32 @@ Friend Class MagicHookSub
     Public Shared Function CheckMagicHook(ByVal ModKey As Keys, ByVal Key As Keys, ByRef MagicHookStr As MagicHookStr) As Boolean
         Select Case ModKey
             Case Keys.Control
-                For Each i As MagicHookStr In MH_Ctrl
-                    If i.Key = Key.ToString.ToUpper Then MagicHookStr = i : Return True
+                For Each binding As MagicHookStr In MH_Ctrl
+                    If binding.Key = Key.ToString.ToUpper Then MagicHookStr = binding : Return True
                 Next
             Case Keys.Control Or Keys.Alt
-                For Each i As MagicHookStr In MH_Ctrl_Alt
-                    If i.Key = Key.ToString.ToUpper Then MagicHookStr = i : Return True
+                For Each binding As MagicHookStr In MH_Ctrl_Alt
+                    If binding.Key = Key.ToString.ToUpper Then MagicHookStr = binding : Return True
                 Next
             Case Keys.Alt
-                For Each i As MagicHookStr In MH_ALt
-                    If i.Key = Key.ToString.ToUpper Then MagicHookStr = i : Return True
+                For Each binding As MagicHookStr In MH_Alt
+                    If binding.Key = Key.ToString.ToUpper Then MagicHookStr = binding : Return True
                 Next
             Case Keys.Shift
-                For Each i As MagicHookStr In MH_Shift
-                    If i.Key = Key.ToString.ToUpper Then MagicHookStr = i : Return True
+                For Each binding As MagicHookStr In MH_Shift
+                    If binding.Key = Key.ToString.ToUpper Then MagicHookStr = binding : Return True
                 Next
             Case Keys.Shift Or Keys.Control
-                For Each i As MagicHookStr In MH_Ctrl_Shift
-                    If i.Key = Key.ToString.ToUpper Then MagicHookStr = i : Return True
+                For Each binding As MagicHookStr In MH_Ctrl_Shift
+                    If binding.Key = Key.ToString.ToUpper Then MagicHookStr = binding : Return True
                 Next
             Case Keys.Shift Or Keys.Alt
-                For Each i As MagicHookStr In MH_Shift_Alt
-                    If i.Key = Key.ToString.ToUpper Then MagicHookStr = i : Return True
+                For Each binding As MagicHookStr In MH_Shift_Alt
+                    If binding.Key = Key.ToString.ToUpper Then MagicHookStr = binding : Return True
                 Next
             Case Keys.Control Or Keys.Shift Or Keys.Alt
-                For Each i As MagicHookStr In MH_Ctrl_Shift_Alt
-                    If i.Key = Key.ToString.ToUpper Then MagicHookStr = i : Return True
+                For Each binding As MagicHookStr In MH_Ctrl_Shift_Alt
+                    If binding.Key = Key.ToString.ToUpper Then MagicHookStr = binding : Return True
                 Next
         End Select
 
