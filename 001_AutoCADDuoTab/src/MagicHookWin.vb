@@ -158,7 +158,7 @@ Public Class MagicHookWin
     End Sub
 
 
-    Private Sub CeListView1_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MGview.EnabledChanged
+    Private Sub MGview_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MGview.EnabledChanged
         ' The list is hidden whenever it is disabled.
         MGview.Visible = MGview.Enabled
     End Sub
@@ -307,7 +307,7 @@ Public Class MagicHookWin
     End Function
 
 
-    Private Sub CeButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FindFile.Click
+    Private Sub FindFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FindFile.Click
 
         If CMD_Kind.SelectedIndex = 1 Then
 
@@ -643,7 +643,7 @@ Public Class MagicHookWin
         ToolTip1.RemoveAll()
     End Sub
 
-    Private Sub CeButton1_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles CeButton1.Click
+    Private Sub CeButton1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CeButton1.Click
 
         Try
             
