@@ -31,13 +31,13 @@ Public Class MagicHookWin
     Private Function TranStyle(ByVal k As String) As Integer
         Select Case k
             Case "发送命令"
-                Return 0
+                Return CmdKind.keys
             Case "打开文件或程序"
-                Return 1
+                Return CmdKind.files
             Case "打开文件夹"
-                Return 2
+                Return CmdKind.dirs
             Case Else
-                Return 3
+                Return CmdKind.null
         End Select
     End Function
 
@@ -241,7 +241,7 @@ Public Class MagicHookWin
 
             theItem(0).Text = CMD_Kind.Text
             ' Index 3 is the block kind, which has no argument.
-            If CMD_Kind.SelectedIndex <> 3 Then 
+            If CMD_Kind.SelectedIndex <> CmdKind.null Then 
                 theItem(1).Text = CMD_args.Text
             Else
                 theItem(1).Text = ""
@@ -259,7 +259,7 @@ Public Class MagicHookWin
 
             scollection(0).Text = theKey
             scollection(1).Text = CMD_Kind.Text
-            If CMD_Kind.SelectedIndex <> 3 Then
+            If CMD_Kind.SelectedIndex <> CmdKind.null Then
                 scollection(2).Text = CMD_args.Text
             Else
                 scollection(2).Text = ""
@@ -309,7 +309,7 @@ Public Class MagicHookWin
 
     Private Sub FindFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FindFile.Click
 
-        If CMD_Kind.SelectedIndex = 1 Then
+        If CMD_Kind.SelectedIndex = CmdKind.files Then
 
             Dim fileDialog As New OpenFileDialog
             fileDialog.Title = "选择文件"
@@ -351,7 +351,7 @@ Public Class MagicHookWin
 
             End If
 
-        ElseIf CMD_Kind.SelectedIndex = 2 Then
+        ElseIf CMD_Kind.SelectedIndex = CmdKind.dirs Then
 
             Dim folderDialog As New FolderBrowserDialog
             folderDialog.Description = "选择文件夹"
@@ -502,10 +502,10 @@ Public Class MagicHookWin
     Private Sub CMD_Kind_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMD_Kind.SelectedIndexChanged
         ' Block (3) disables both the argument and browse controls. Command (0) allows typed text
         ' only. File (1) and folder (2) also enable browsing.
-        If CMD_Kind.SelectedIndex = 3 Then
+        If CMD_Kind.SelectedIndex = CmdKind.null Then
             CMD_args.Enabled = False
             FindFile.Enabled = False
-        ElseIf CMD_Kind.SelectedIndex = 0 Then
+        ElseIf CMD_Kind.SelectedIndex = CmdKind.keys Then
             CMD_args.Enabled = True
             FindFile.Enabled = False
         Else
