@@ -65,15 +65,15 @@ Public Class MagicHookWin
         ThisApp = ThisApp.CreateSubKey("MagicHooks", RegistryKeyPermissionCheck.ReadWriteSubTree)
 
         'List all MG to Reg
-        Dim str As String = String.Empty
+        Dim value As String = String.Empty
         For i As Integer = 0 To MGview.Items.Count - 1
 
             ' Each row is saved as "keys|kind|args" with the kind as its index (0 to 3), not its
             ' display text. Args may contain "|", so the loader rejoins every field after the
             ' second.
-            str = MGview.Items(i).SubItems(0).Text & "|" & TranStyle(MGview.Items(i).SubItems(1).Text) & "|" & MGview.Items(i).SubItems(2).Text
+            value = MGview.Items(i).SubItems(0).Text & "|" & TranStyle(MGview.Items(i).SubItems(1).Text) & "|" & MGview.Items(i).SubItems(2).Text
             ' Value names are "MH" plus a three-digit row index, so row 7 becomes "MH007".
-            ThisApp.SetValue(Format(i, "MH000"), str)
+            ThisApp.SetValue(Format(i, "MH000"), value)
 
         Next
 
@@ -97,14 +97,14 @@ Public Class MagicHookWin
 
             ' When MagicHooks is missing, MG is Nothing and this throws. The catch leaves the list
             ' empty.
-            Dim ss() As String = MG.GetValueNames
+            Dim valueNames() As String = MG.GetValueNames
 
-            For i As Integer = 0 To ss.Length - 1
+            For i As Integer = 0 To valueNames.Length - 1
 
                 Dim item(1) As ListViewItem.ListViewSubItem
-                Dim tempSS As String = MG.GetValue(ss(i))
-                Dim MGItem() As String = tempSS.Split("|")
-                Dim temp As ListViewItem = MGview.Items.Add(MGItem(0))
+                Dim value As String = MG.GetValue(valueNames(i))
+                Dim MGItem() As String = value.Split("|")
+                Dim row As ListViewItem = MGview.Items.Add(MGItem(0))
                 item(0) = New ListViewItem.ListViewSubItem()
                 item(1) = New ListViewItem.ListViewSubItem()
 
@@ -127,7 +127,7 @@ Public Class MagicHookWin
                 item(1).Text = Extdata
                 ' AddRange on the row's subitem collection attaches the kind and args columns to that
                 ' row.
-                Dim sitem As ListViewItem.ListViewSubItemCollection = temp.SubItems
+                Dim sitem As ListViewItem.ListViewSubItemCollection = row.SubItems
                 sitem.AddRange(item)
 
             Next
@@ -340,9 +340,9 @@ Public Class MagicHookWin
 
                     ' The icon name is the file name plus the current time with ":" and "/"
                     ' removed, so that it forms a valid file name.
-                    Dim icoDir As String = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab Icons\" & FileIO.FileSystem.GetName(fileDialog.FileName) & Now.ToString.Replace(":", "").Replace("/", "") & ".png"
+                    Dim icoPath As String = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab Icons\" & FileIO.FileSystem.GetName(fileDialog.FileName) & Now.ToString.Replace(":", "").Replace("/", "") & ".png"
 
-                    theIco.Save(icoDir)
+                    theIco.Save(icoPath)
 
 
                 Catch ex As Exception
@@ -453,8 +453,8 @@ Public Class MagicHookWin
             If ActiveKeys.Contains("Alt") Then Alt.Checked = True
 
             ' The main key is the part after the last "+". "Ctrl+Shift+F5" gives "F5".
-            Dim kk As String() = ActiveKeys.Split("+")
-            ActiveKeys = kk(kk.Length - 1)
+            Dim parts As String() = ActiveKeys.Split("+")
+            ActiveKeys = parts(parts.Length - 1)
 
             If ActiveKeys = Keys.Back.ToString.ToUpper Then
                 BackSpace.Checked = True
@@ -519,36 +519,36 @@ Public Class MagicHookWin
     Private Sub Output_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Output.Click
 
         If MGview.Items.Count = 0 Then MsgBox("没有MagicHook设置可供导出！", MsgBoxStyle.Information) : Exit Sub
-        Dim str As String = String.Empty
-        Dim fileDir As String = ""
+        Dim line As String = String.Empty
+        Dim filePath As String = ""
         Dim saveDialog As New SaveFileDialog
         saveDialog.Title = "选择要保存的位置"
         saveDialog.FileName = "导出的设置"
         saveDialog.Filter = "MagicHook文件|*.Dtmh"
         If saveDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
 
-            fileDir = saveDialog.FileName
+            filePath = saveDialog.FileName
 
-            Dim sw As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(fileDir, False)
+            Dim sw As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(filePath, False)
 
             For i As Integer = 0 To MGview.Items.Count - 1
 
                 Dim item As ListViewItem = MGview.Items(i)
                 ' Export writes the kind as display text, not as the index used in the registry.
                 ' Input_Click reads it back as text.
-                str = item.SubItems(0).Text & "|" & item.SubItems(1).Text & "|" & item.SubItems(2).Text
+                line = item.SubItems(0).Text & "|" & item.SubItems(1).Text & "|" & item.SubItems(2).Text
 
-                Dim strbyte() As Byte = Com.StringToByte(str)
-                str = ""
+                Dim strbyte() As Byte = Com.StringToByte(line)
+                line = ""
 
                 For byteIndex As Integer = 0 To strbyte.Length - 1
 
                     ' Each byte becomes exactly two hex digits. PadLeft makes byte 10 "0A", not
                     ' "A".
-                    str &= Hex(strbyte(byteIndex)).PadLeft(2, "0")
+                    line &= Hex(strbyte(byteIndex)).PadLeft(2, "0")
 
                 Next
-                sw.Write(str)
+                sw.Write(line)
                 ' One row per line. Input_Click stops at the first empty line.
                 sw.WriteLine()
 
@@ -563,8 +563,8 @@ Public Class MagicHookWin
 
         If MsgBox("导入操作将覆盖当前设置。确定继续？", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "确认导入") = MsgBoxResult.Yes Then
 
-            Dim str As String = String.Empty
-            Dim fileDir As String = ""
+            Dim line As String = String.Empty
+            Dim filePath As String = ""
             Dim openDialog As New OpenFileDialog
             openDialog.Title = "选择要导入的文件"
             openDialog.FileName = "导入MagicHook"
@@ -574,51 +574,51 @@ Public Class MagicHookWin
                 ' kept.
                 MGview.Items.Clear()
 
-                fileDir = openDialog.FileName
+                filePath = openDialog.FileName
 
                 Dim count As Integer = 0
 
-                Dim sr As StreamReader = My.Computer.FileSystem.OpenTextFileReader(fileDir)
-                Dim _str As String
+                Dim sr As StreamReader = My.Computer.FileSystem.OpenTextFileReader(filePath)
+                Dim hexPair As String
 
                 While True
-                    str = sr.ReadLine
+                    line = sr.ReadLine
                     ' At end of file ReadLine returns Nothing, which VB treats as equal to "", so
                     ' this also ends the loop.
-                    If str = "" Then Exit While
+                    If line = "" Then Exit While
                     ' The line must have an even length. "0A41" gives two bytes; an odd length
-                    ' makes str(i + 1) go out of range.
-                    Dim strByte(str.Length / 2 - 1) As Byte
-                    For i As Integer = 0 To str.Length - 1 Step 2
+                    ' makes line(i + 1) go out of range.
+                    Dim strByte(line.Length / 2 - 1) As Byte
+                    For i As Integer = 0 To line.Length - 1 Step 2
 
-                        _str = str(i) & str(i + 1)
+                        hexPair = line(i) & line(i + 1)
                         ' i is always even, so i / 2 is a whole number when used as the index.
-                        strByte(i / 2) = Int32.Parse(_str, Globalization.NumberStyles.AllowHexSpecifier)
+                        strByte(i / 2) = Int32.Parse(hexPair, Globalization.NumberStyles.AllowHexSpecifier)
 
                     Next
 
 
-                    str = Com.ByteToString(strByte)
-                    Dim sss() As String = str.Split("|")
+                    line = Com.ByteToString(strByte)
+                    Dim fields() As String = line.Split("|")
                     Dim item(1) As ListViewItem.ListViewSubItem
-                    Dim temp As ListViewItem = MGview.Items.Add(sss(0))
+                    Dim row As ListViewItem = MGview.Items.Add(fields(0))
                     item(0) = New ListViewItem.ListViewSubItem()
                     item(1) = New ListViewItem.ListViewSubItem()
 
                     item(0).Font = Font
                     item(1).Font = Font
 
-                    item(0).Text = sss(1)
+                    item(0).Text = fields(1)
 
                     Dim Extdata As String = ""
-                    For n As Integer = 2 To sss.Length - 1
+                    For n As Integer = 2 To fields.Length - 1
 
-                        Extdata &= sss(n) & "|"
+                        Extdata &= fields(n) & "|"
 
                     Next
                     Extdata = Extdata.Substring(0, Extdata.Length - 1)
                     item(1).Text = Extdata
-                    Dim sitem As ListViewItem.ListViewSubItemCollection = temp.SubItems
+                    Dim sitem As ListViewItem.ListViewSubItemCollection = row.SubItems
                     sitem.AddRange(item)
                     count += 1
 
