@@ -127,8 +127,7 @@ Public Class MagicHookWin
                 item(1).Text = Extdata
                 ' AddRange on the row's subitem collection attaches the kind and args columns to that
                 ' row.
-                Dim sitem As ListViewItem.ListViewSubItemCollection = row.SubItems
-                sitem.AddRange(item)
+                row.SubItems.AddRange(item)
 
             Next
         Catch ex As Exception
@@ -247,8 +246,7 @@ Public Class MagicHookWin
                 theItem(1).Text = ""
             End If
             
-            Dim scollection As ListViewItem.ListViewSubItemCollection = MG.SubItems
-            scollection.AddRange(theItem)
+            MG.SubItems.AddRange(theItem)
 
         ElseIf Commit.Tag = "edit" Then
             ' Edit mode is set only by MGview_SelectedIndexChanged when at least one row is
@@ -618,8 +616,7 @@ Public Class MagicHookWin
                     Next
                     Extdata = Extdata.Substring(0, Extdata.Length - 1)
                     item(1).Text = Extdata
-                    Dim sitem As ListViewItem.ListViewSubItemCollection = row.SubItems
-                    sitem.AddRange(item)
+                    row.SubItems.AddRange(item)
                     count += 1
 
                 End While
