@@ -94,7 +94,7 @@ Public Class ExtraEditerForm
         End If
         PNT = root.GetValueNames
         For EN As Integer = 0 To PNT.Length - 1
-            EC = CStr(root.GetValue(PNT(EN))).Split(CType("|", Char))
+            EC = CStr(root.GetValue(PNT(EN))).Split("|"c)
             If EC.Length = 5 Then
                 Try
                     EBI = New ExtraButtonInfo(EC(0), CShort(EC(1)), EC(2), EC(3), EC(4))
@@ -371,7 +371,7 @@ Public Class ExtraEditerForm
                 tempByte(i / 2) = Integer.Parse(tempHex, Globalization.NumberStyles.AllowHexSpecifier)
             Next i
             tempString = ByteToString(tempByte)
-            EC = tempString.Split(CType("|", Char))
+            EC = tempString.Split("|"c)
             If EC.Length = 5 Then
                 Try
                     EBI = New ExtraButtonInfo(EC(0), CShort(EC(1)), EC(2), EC(3), EC(4))
