@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 Imports Autodesk.AutoCAD.DatabaseServices
 Public Class ExtraEditerForm
-    Private NOwB As ToolStripButton
+    Private NowButton As ToolStripButton
     Private Sub ExtraEditerForm_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim EBI As ExtraButtonInfo
         Dim I As Integer
@@ -83,7 +83,7 @@ Public Class ExtraEditerForm
         End If
     End Sub
     Private Sub LoadExtraButton()
-        Dim PNT As String()
+        Dim valueNames As String()
         Dim CBT As ToolStripButton
         Dim EBI As ExtraButtonInfo
         Dim EC As String() '保存用数组
@@ -92,9 +92,9 @@ Public Class ExtraEditerForm
             My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey + "\Applications\AutoCAD Duotab.dll", True).CreateSubKey("ExtraB")
             Exit Sub
         End If
-        PNT = root.GetValueNames
-        For EN As Integer = 0 To PNT.Length - 1
-            EC = CStr(root.GetValue(PNT(EN))).Split("|"c)
+        valueNames = root.GetValueNames
+        For EN As Integer = 0 To valueNames.Length - 1
+            EC = CStr(root.GetValue(valueNames(EN))).Split("|"c)
             If EC.Length = 5 Then
                 Try
                     EBI = New ExtraButtonInfo(EC(0), CShort(EC(1)), EC(2), EC(3), EC(4))
@@ -121,12 +121,12 @@ Public Class ExtraEditerForm
     Private Sub ExtraButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim EBI As ExtraButtonInfo = DirectCast(sender.tag, ExtraButtonInfo)
         Try
-            NOwB.CheckState = CheckState.Unchecked
+            NowButton.CheckState = CheckState.Unchecked
         Catch ex As Exception
 
         End Try
         sender.checkstate = CheckState.Checked
-        NOwB = sender
+        NowButton = sender
         CeGroupBox1.Enabled = True
         CMD_name.Text = EBI.Name
         CMD_kind.SelectedItem = ConvertKindToString(EBI.Kind)
@@ -145,16 +145,16 @@ Public Class ExtraEditerForm
 
     Private Sub INFOSumit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles INFOSumit.Click
 
-        Dim EBI As ExtraButtonInfo = DirectCast(NOwB.Tag, ExtraButtonInfo)
+        Dim EBI As ExtraButtonInfo = DirectCast(NowButton.Tag, ExtraButtonInfo)
         EBI.Name = CMD_name.Text
         EBI.Kind = CShort(CMD_kind.SelectedIndex)
         EBI.Args = CMD_args.Text
         EBI.ICO = CMD_ICO.Text
         EBI.Tips = CMD_tips.Text
-        NOwB.Tag = EBI
-        NOwB.ToolTipText = CMD_tips.Text
+        NowButton.Tag = EBI
+        NowButton.ToolTipText = CMD_tips.Text
         Try
-            NOwB.Image = Image.FromFile(CMD_ICO.Text)
+            NowButton.Image = Image.FromFile(CMD_ICO.Text)
         Catch ex As Exception
         End Try
 
@@ -162,9 +162,9 @@ Public Class ExtraEditerForm
 
     Private Sub DELCMD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DELCMD.Click
         Try
-            Dim i As Integer = ToolStrip1.Items.IndexOf(NOwB)
-            NOwB.Dispose()
-            NOwB = Nothing
+            Dim i As Integer = ToolStrip1.Items.IndexOf(NowButton)
+            NowButton.Dispose()
+            NowButton = Nothing
             CeGroupBox1.Enabled = False
             If ToolStrip1.Items.Count - 1 >= i Then
                 ExtraButton_Click(ToolStrip1.Items(i), Nothing)
@@ -311,7 +311,7 @@ Public Class ExtraEditerForm
 
     Private Sub PutOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PutOut.Click
 
-        Dim ext As String = ""
+        Dim filePath As String = ""
         Dim EBI As ExtraButtonInfo
         Dim EC As String()
         If ToolStrip1.Items.Count = 0 Then MsgBox("没有命令可供导出！", MsgBoxStyle.Information) : Exit Sub
@@ -321,13 +321,13 @@ Public Class ExtraEditerForm
         SFD.FileName = "导出的命令"
         SFD.Filter = "Duotab命令文件|*.Dtc"
         If SFD.ShowDialog() = DialogResult.OK Then
-            ext = SFD.FileName
+            filePath = SFD.FileName
         Else
             Exit Sub
         End If
         '下面开始导出
         Dim output As System.IO.StreamWriter
-        output = My.Computer.FileSystem.OpenTextFileWriter(ext, False)
+        output = My.Computer.FileSystem.OpenTextFileWriter(filePath, False)
         For i As Integer = 0 To ToolStrip1.Items.Count - 1
             EBI = DirectCast(ToolStrip1.Items(i).Tag, ExtraButtonInfo)
             Dim tmp As String = (EBI.Name) & ("|") & (CStr(EBI.Kind)) & ("|") & (EBI.Args) & ("|") & (EBI.ICO) & ("|") & (EBI.Tips)
@@ -344,7 +344,7 @@ Public Class ExtraEditerForm
     End Sub
 
     Private Sub PutIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PutIn.Click
-        Dim ext As String = ""
+        Dim filePath As String = ""
         Dim tempHex As String
         Dim tempString As String
         Dim EBI As ExtraButtonInfo
@@ -354,16 +354,16 @@ Public Class ExtraEditerForm
         OFD.FileName = "导入命令"
         OFD.Filter = "Duotab命令文件|*.Dtc"
         If OFD.ShowDialog() = DialogResult.OK Then
-            ext = OFD.FileName
+            filePath = OFD.FileName
         Else
             Exit Sub
         End If
-        Dim num As Integer = 0
+        Dim count As Integer = 0
         '开始写入按钮
-        Dim InStr As System.IO.StreamReader
-        InStr = My.Computer.FileSystem.OpenTextFileReader(ext)
+        Dim reader As System.IO.StreamReader
+        reader = My.Computer.FileSystem.OpenTextFileReader(filePath)
         Do
-            tempString = InStr.ReadLine
+            tempString = reader.ReadLine
             If tempString = "" Then Exit Do
             Dim tempByte(tempString.Length / 2 - 1) As Byte
             For i As Integer = 0 To tempString.Length - 1 Step 2
@@ -387,13 +387,13 @@ Public Class ExtraEditerForm
                     CBT.Tag = EBI
                     AddHandler CBT.Click, AddressOf ExtraButton_Click
                     ToolStrip1.Items.Add(CBT)
-                    num += 1
+                    count += 1
                 Catch ex As Exception
                 End Try
             End If
         Loop
-        InStr.Close()
-        MsgBox("成功导入 " & num & " 个命令！", MsgBoxStyle.Information)
+        reader.Close()
+        MsgBox("成功导入 " & count & " 个命令！", MsgBoxStyle.Information)
     End Sub
 
     Private Sub chooseicon_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chooseicon.Click
@@ -459,7 +459,7 @@ Public Class ExtraEditerForm
 
     Private Sub CMD_ICO_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMD_ICO.TextChanged
         Try
-            NOwB.Image = Image.FromFile(CMD_ICO.Text)
+            NowButton.Image = Image.FromFile(CMD_ICO.Text)
         Catch ex As Exception
         End Try
     End Sub
