@@ -11,7 +11,7 @@ Public Class ExtraEditerForm
         root = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey + "\Applications\AutoCAD Duotab.dll\ExtraB", True) '打开注册表
         For CMD As Integer = 0 To ToolStrip1.Items.Count - 1
             EBI = DirectCast(ToolStrip1.Items(CMD).Tag, ExtraButtonInfo)
-            root.SetValue(("CMD") & Format$(CMD, "000"), EBI.Name & "|" & CStr(EBI.Kind) & "|" & EBI.Args & "|" & EBI.ICO & "|" & EBI.Tips)
+            root.SetValue("CMD" & Format$(CMD, "000"), EBI.Name & "|" & CStr(EBI.Kind) & "|" & EBI.Args & "|" & EBI.ICO & "|" & EBI.Tips)
         Next CMD
         If ToolStrip1.Items.Count <> 0 Then
             TP.ExtraCMD.Visible = True
@@ -198,7 +198,7 @@ Public Class ExtraEditerForm
             If OFD.ShowDialog() = DialogResult.OK Then
                 CMD_args.Text = OFD.FileName
                 CMD_name.Text = FileIO.FileSystem.GetName(OFD.FileName)
-                CMD_tips.Text = ("打开") & (FileIO.FileSystem.GetName(OFD.FileName))
+                CMD_tips.Text = "打开" & FileIO.FileSystem.GetName(OFD.FileName)
                 Try
                     Dim ft As String = LCase(FileIO.FileSystem.GetFileInfo(OFD.FileName).Extension)
                     Dim bmp As System.Drawing.Bitmap
@@ -207,7 +207,7 @@ Public Class ExtraEditerForm
                     Else
                         bmp = GetFileIconEx(ft)
                     End If
-                    Dim saveFileName As String = (My.Application.Info.DirectoryPath) & ("\AutoCAD DuoTab Icons\") & (FileIO.FileSystem.GetName(OFD.FileName)) & Now.ToString.Replace(":", "").Replace("/", "") & (".png")
+                    Dim saveFileName As String = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab Icons\" & FileIO.FileSystem.GetName(OFD.FileName) & Now.ToString.Replace(":", "").Replace("/", "") & ".png"
                     bmp.Save(saveFileName)
                     CMD_ICO.Text = saveFileName
                 Catch ex As Exception
@@ -215,18 +215,18 @@ Public Class ExtraEditerForm
             End If
         ElseIf CMD_kind.SelectedIndex = 2 Then
             Dim FBD As New System.Windows.Forms.FolderBrowserDialog
-            FBD.Description = ("选择文件夹")
+            FBD.Description = "选择文件夹"
             If FBD.ShowDialog() = DialogResult.OK Then
                 CMD_args.Text = FBD.SelectedPath
                 CMD_name.Text = FileIO.FileSystem.GetName(FBD.SelectedPath)
                 If CMD_name.Text = "" Then
                     CMD_name.Text = FBD.SelectedPath
                 End If
-                CMD_tips.Text = ("打开") & CMD_name.Text
+                CMD_tips.Text = "打开" & CMD_name.Text
                 Try
                     Dim bmp As System.Drawing.Bitmap
                     bmp = GetDirectoryIcon()
-                    Dim saveFileName As String = (My.Application.Info.DirectoryPath) & ("\AutoCAD DuoTab Icons\") & ("Directory.png")
+                    Dim saveFileName As String = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab Icons\" & "Directory.png"
                     If System.IO.File.Exists(saveFileName) = False Then
                         bmp.Save(saveFileName)
                     End If
@@ -330,7 +330,7 @@ Public Class ExtraEditerForm
         output = My.Computer.FileSystem.OpenTextFileWriter(filePath, False)
         For i As Integer = 0 To ToolStrip1.Items.Count - 1
             EBI = DirectCast(ToolStrip1.Items(i).Tag, ExtraButtonInfo)
-            Dim tmp As String = (EBI.Name) & ("|") & (CStr(EBI.Kind)) & ("|") & (EBI.Args) & ("|") & (EBI.ICO) & ("|") & (EBI.Tips)
+            Dim tmp As String = EBI.Name & "|" & CStr(EBI.Kind) & "|" & EBI.Args & "|" & EBI.ICO & "|" & EBI.Tips
             Dim byteTMP() As Byte = StringToByte(tmp)
             tmp = ""
             For j As Integer = 0 To byteTMP.Length - 1
@@ -399,7 +399,7 @@ Public Class ExtraEditerForm
     Private Sub chooseicon_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chooseicon.Click
         Dim OFD As New System.Windows.Forms.OpenFileDialog
         OFD.Filter = "所有图形文件|*.png;*.bmp;*.jpg;*.jpeg;*.gif"
-        OFD.Title = ("选择图标文件")
+        OFD.Title = "选择图标文件"
         OFD.Multiselect = False
         If OFD.ShowDialog() = DialogResult.OK Then
             CMD_ICO.Text = OFD.FileName
@@ -417,7 +417,7 @@ Public Class ExtraEditerForm
                 Else
                     bmp = GetFileIconEx(ft)
                 End If
-                Dim saveFileName As String = (My.Application.Info.DirectoryPath) & ("\AutoCAD DuoTab Icons\") & (FileIO.FileSystem.GetName(CMD_args.Text)) & Now.ToString.Replace(":", "").Replace("/", "") & (".png")
+                Dim saveFileName As String = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab Icons\" & FileIO.FileSystem.GetName(CMD_args.Text) & Now.ToString.Replace(":", "").Replace("/", "") & ".png"
                 bmp.Save(saveFileName)
                 CMD_ICO.Text = saveFileName
             Catch ex As Exception
@@ -426,7 +426,7 @@ Public Class ExtraEditerForm
             Try
                 Dim bmp As System.Drawing.Bitmap
                 bmp = GetDirectoryIcon()
-                Dim saveFileName As String = (My.Application.Info.DirectoryPath) & ("\AutoCAD DuoTab Icons\") & ("Directory.png")
+                Dim saveFileName As String = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab Icons\" & "Directory.png"
                 If System.IO.File.Exists(saveFileName) = False Then
                     bmp.Save(saveFileName)
                 End If
@@ -439,7 +439,7 @@ Public Class ExtraEditerForm
 
     Private Sub ClearIcon_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearIcon.Click
 
-        Dim FilePath As String = (My.Application.Info.DirectoryPath) & ("\AutoCAD DuoTab Icons")
+        Dim FilePath As String = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab Icons"
         If FileIO.FileSystem.DirectoryExists(FilePath) = True Then
             For Each File As String In FileIO.FileSystem.GetFiles(FilePath)
                 Try
