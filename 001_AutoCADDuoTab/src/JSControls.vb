@@ -7,7 +7,7 @@ Public Class JSControls
     ''' Next number to try for a new script's name. It only grows, so within a session a freed
     ''' number is not used again.
     ''' </summary>
-    Dim Nom As Integer = 1
+    Dim NextScrNumber As Integer = 1
 #Region "界面操作"
 
     Private Sub JSControls_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -31,9 +31,9 @@ Public Class JSControls
                 .BackColor = Color.FromKnownColor(KnownColor.Control)
             End With
             ' Script files are read with the system ANSI code page.
-            Dim MYsr As StreamReader = My.Computer.FileSystem.OpenTextFileReader(s, System.Text.Encoding.Default)
-            ScrE.Text = MYsr.ReadToEnd()
-            MYsr.Dispose()
+            Dim reader As StreamReader = My.Computer.FileSystem.OpenTextFileReader(s, System.Text.Encoding.Default)
+            ScrE.Text = reader.ReadToEnd()
+            reader.Dispose()
             ScrE.BringToFront()
             ' The node and its editor point to each other through Tag. AfterSelect and the save,
             ' run and delete handlers reach the editor through the node.
@@ -56,15 +56,15 @@ Public Class JSControls
 
 
     Private Sub NewScr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewScr.Click
-        ' For example, if Scr1 and Scr2 exist and Nom is 1, the loop stops at 3, Scr3 is created,
-        ' and Nom becomes 4.
-        Do Until Not File.Exists(My.Application.Info.DirectoryPath & "\AutoCAD DuoTab AutoScr\" & "Scr" & Nom & ".scr")
-            Nom = Nom + 1
+        ' For example, if Scr1 and Scr2 exist and NextScrNumber is 1, the loop stops at 3, Scr3 is created,
+        ' and NextScrNumber becomes 4.
+        Do Until Not File.Exists(My.Application.Info.DirectoryPath & "\AutoCAD DuoTab AutoScr\" & "Scr" & NextScrNumber & ".scr")
+            NextScrNumber = NextScrNumber + 1
         Loop
-        Dim ND As TreeNode = ScrTV.Nodes.Add("Scr" & Nom)
+        Dim ND As TreeNode = ScrTV.Nodes.Add("Scr" & NextScrNumber)
         ' The empty file is created at once so a rename in AfterLabelEdit has a file to rename.
         ' Dispose closes the handle File.Create returns.
-        File.Create(My.Application.Info.DirectoryPath & "\AutoCAD DuoTab AutoScr\" & "Scr" & Nom & ".scr").Dispose()
+        File.Create(My.Application.Info.DirectoryPath & "\AutoCAD DuoTab AutoScr\" & "Scr" & NextScrNumber & ".scr").Dispose()
 
         Dim ScrE As New ColorTextBox
         ScrE.Render = New CeMenuStripRenderer(True)
@@ -83,15 +83,15 @@ Public Class JSControls
         ND.Tag = ScrE
         ScrE.Tag = ND
         ScrTV.SelectedNode = ND
-        Nom = Nom + 1
+        NextScrNumber = NextScrNumber + 1
         ND.BeginEdit()
     End Sub
 
 
     Private Sub DelScr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelScr.Click
         If ScrTV.SelectedNode Is Nothing Then Exit Sub
-        Dim MB As MsgBoxResult = MsgBox("确定删除该脚本？删除后将不可恢复。", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "删除脚本")
-        If MB = MsgBoxResult.Yes Then   '删除文件和节点
+        Dim answer As MsgBoxResult = MsgBox("确定删除该脚本？删除后将不可恢复。", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "删除脚本")
+        If answer = MsgBoxResult.Yes Then   '删除文件和节点
             Try
                 My.Computer.FileSystem.DeleteFile(My.Application.Info.DirectoryPath & "\AutoCAD DuoTab AutoScr\" & ScrTV.SelectedNode.Text.Replace("*", "") & ".scr")
                 ' Disposing the editor removes it from the Editor box before its node is removed.
@@ -110,8 +110,8 @@ Public Class JSControls
         OFD.Filter = "AutoCAD 脚本|*.scr"
         If OFD.ShowDialog = DialogResult.OK Then
             Dim fn As String = Path.GetFileNameWithoutExtension(OFD.FileName)
-            For Each fb As TreeNode In ScrTV.Nodes
-                If LCase(fb.Text) = LCase(fn) Then
+            For Each node As TreeNode In ScrTV.Nodes
+                If LCase(node.Text) = LCase(fn) Then
                     MsgBox("不能导入相同名称的脚本文件！", MsgBoxStyle.Information, "警告")
                     Exit Sub
                 End If
@@ -128,9 +128,9 @@ Public Class JSControls
                 .BackColor = Color.FromKnownColor(KnownColor.Control)
             End With
 
-            Dim MYsr As StreamReader = My.Computer.FileSystem.OpenTextFileReader(OFD.FileName, System.Text.Encoding.Default)
-            ScrE.Text = MYsr.ReadToEnd()
-            MYsr.Dispose()
+            Dim reader As StreamReader = My.Computer.FileSystem.OpenTextFileReader(OFD.FileName, System.Text.Encoding.Default)
+            ScrE.Text = reader.ReadToEnd()
+            reader.Dispose()
             My.Computer.FileSystem.CopyFile(OFD.FileName, My.Application.Info.DirectoryPath & "\AutoCAD DuoTab AutoScr\" & Path.GetFileName(OFD.FileName))
             ScrE.BringToFront()
             Root.Tag = ScrE
@@ -143,8 +143,8 @@ Public Class JSControls
 
 
     Private Sub ScrTV_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles ScrTV.AfterLabelEdit
-        Dim passName As String
-        passName = e.Node.Text.Replace("*", "")
+        Dim oldName As String
+        oldName = e.Node.Text.Replace("*", "")
         ' e.Label is Nothing when the edit ends without a change, and VB compares Nothing equal to
         ' "", so that case also cancels and the old name is kept.
         Select Case e.Label
@@ -154,19 +154,19 @@ Public Class JSControls
             Case Else
                 ' Names are compared case-insensitively to match Windows file names. The selected
                 ' node is the one being renamed, so it is skipped.
-                For Each fb As TreeNode In ScrTV.Nodes
-                    If fb.IsSelected Then
-                    ElseIf LCase(fb.Text) = LCase(e.Label) Then
+                For Each node As TreeNode In ScrTV.Nodes
+                    If node.IsSelected Then
+                    ElseIf LCase(node.Text) = LCase(e.Label) Then
                         MsgBox("同名脚本已存在！", MsgBoxStyle.Information, "警告")
                         e.CancelEdit = True
                         Exit Sub
                     End If
                 Next
         End Select
-        If passName = e.Label Then Exit Sub
+        If oldName = e.Label Then Exit Sub
         Try
             ' RenameFile takes only the new file name, so the script stays in the library folder.
-            Microsoft.VisualBasic.FileIO.FileSystem.RenameFile(My.Application.Info.DirectoryPath + "\AutoCAD DuoTab AutoScr\" + passName + ".scr", e.Label + ".scr")
+            Microsoft.VisualBasic.FileIO.FileSystem.RenameFile(My.Application.Info.DirectoryPath + "\AutoCAD DuoTab AutoScr\" + oldName + ".scr", e.Label + ".scr")
         Catch ex As Exception
             MsgBox(ex.Message)
             e.CancelEdit = True
@@ -229,9 +229,9 @@ Public Class JSControls
         '从文件重新加载脚本，无论是否已修改
         Try
             Dim ScrE As ColorTextBox = ScrTV.SelectedNode.Tag
-            Dim MYsr As StreamReader = My.Computer.FileSystem.OpenTextFileReader(My.Application.Info.DirectoryPath & "\AutoCAD DuoTab AutoScr\" & ScrTV.SelectedNode.Text.Replace("*", "") & ".scr", System.Text.Encoding.Default)
-            ScrE.Text = MYsr.ReadToEnd()
-            MYsr.Dispose()
+            Dim reader As StreamReader = My.Computer.FileSystem.OpenTextFileReader(My.Application.Info.DirectoryPath & "\AutoCAD DuoTab AutoScr\" & ScrTV.SelectedNode.Text.Replace("*", "") & ".scr", System.Text.Encoding.Default)
+            ScrE.Text = reader.ReadToEnd()
+            reader.Dispose()
             ScrE.RefreshColor()
             ' Setting Text above raises TextChanged, which adds "*", so the mark is cleared only
             ' after the reload.
