@@ -123,11 +123,11 @@ NextFile:
         Dim bytes(5) As Byte
         dwgStream.Read(bytes, 0, 6)
         dwgStream.Dispose()
-        Dim tmp = ""
+        Dim versionText = ""
         For i As Integer = 0 To 5
-            tmp = tmp + Chr(bytes(i))
+            versionText = versionText + Chr(bytes(i))
         Next
-        Return Com.ConvertVersion(tmp)
+        Return Com.ConvertVersion(versionText)
     End Function
 
     Private Sub FileList_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles FileList.DragOver
@@ -269,9 +269,9 @@ NextFile:
         End Select
     End Function
 
-    Private Sub AddLisp(ByVal SS As String())
+    Private Sub AddLisp(ByVal Files As String())
         Try
-            For Each i As String In SS
+            For Each i As String In Files
                 LispList.Items.Add(IO.Path.GetFileName(i))
             Next
         Catch ex As Exception
@@ -451,13 +451,12 @@ NextFile:
             DeletPreset.Enabled = True
             SavePreset.Enabled = False
             LispRunList.Items.Clear()
-            LoadPreset2(PresetList.SelectedItem)
+            LoadPresetRoutines(PresetList.SelectedItem)
         End If
     End Sub
 
-    Private Sub LoadPreset2(ByVal Name As String)
+    Private Sub LoadPresetRoutines(ByVal Name As String)
         Dim AppPath As String = My.Application.Info.DirectoryPath & "\AutoCAD DuoTab BatchLisp\preset\"
-        Dim ft As Integer = 0
         Dim tstr As String
         Dim tstr2 As String
         Dim CurTs As Byte()
@@ -469,7 +468,7 @@ NextFile:
             If tstr = "" Then Exit Do
             ' Two hex digits per byte. A 10-character line gives 5 bytes, at indexes 0 to 4.
             ReDim CurTs(tstr.Length / 2 - 1)
-            For i As Integer = ft To tstr.Length - 1 Step 2
+            For i As Integer = 0 To tstr.Length - 1 Step 2
                 tstr2 = tstr.Chars(i) & tstr.Chars(i + 1)
                 CurTs(i / 2) = Integer.Parse(tstr2, Globalization.NumberStyles.AllowHexSpecifier)
             Next
@@ -513,7 +512,7 @@ NextFile:
                 Dim CurTs() As Byte = Com.StringToByte(I.Text)
                 For hi As Integer = 0 To CurTs.Length - 1
                     ' Hex drops leading zeros, so byte 10 gives "A", padded here to "0A". That
-                    ' keeps each byte at exactly two digits, as LoadPreset2 expects.
+                    ' keeps each byte at exactly two digits, as LoadPresetRoutines expects.
                     Ts += Hex(CurTs(hi)).PadLeft(2, "0")
                 Next
                 mt.Write(Ts)
@@ -623,9 +622,9 @@ NextFile:
 Start:
         ' FirstFile already points past the file that was last opened. Only a row still showing
         ' the processing text is marked done, so an error text set at open time stays.
-        Dim CC As Integer = FirstFile - 1
-        If CC >= 0 AndAlso CC <= FileList.Items.Count - 1 AndAlso FileList.Items(CC).Text = "*处理：文件正在被处理" Then
-            FileList.Items(CC).Text = "*完成：文件处理完成"
+        Dim PrevIndex As Integer = FirstFile - 1
+        If PrevIndex >= 0 AndAlso PrevIndex <= FileList.Items.Count - 1 AndAlso FileList.Items(PrevIndex).Text = "*处理：文件正在被处理" Then
+            FileList.Items(PrevIndex).Text = "*完成：文件处理完成"
         End If
 
         ' Cancel is checked only here, after the current drawing has closed. A file already handed
@@ -673,7 +672,7 @@ Start:
             Try
                 doc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.Open(FName, False, False)
                 CurWorkingDoc = doc
-                Dim cf As String = ""
+                Dim lispCommands As String = ""
                 lispText = ""
                 For i As Integer = 0 To LispRunList.Items.Count - 1
                     ' Each routine becomes one load call, run in LispRunList order. Backslashes
@@ -681,11 +680,11 @@ Start:
                     ' string. For example, folder C:\A\ and a.lsp give (load "C:/A/a.lsp") .
                     lispText = lispStart & AppPath & LispRunList.Items(i).Text & lispEnd
                     lispText = lispText.Replace("\", "/")
-                    cf += lispText
+                    lispCommands += lispText
                 Next
                 ' The trailing spaces end each input. "qsave close " saves and closes the drawing,
                 ' and that close is what lets the next tick proceed.
-                doc.SendStringToExecute(cf & "qsave close ", False, True, True)
+                doc.SendStringToExecute(lispCommands & "qsave close ", False, True, True)
             Catch ex As Exception
                 CurItem.Text = "*错误：" & ex.Message
                 ' No document is left to wait on, so the next tick continues at once.
