@@ -25,7 +25,7 @@ Public Class BuffDrawTips
     End Sub
 
     Private Sub BuffDrawTips_Popup(sender As Object, e As System.Windows.Forms.PopupEventArgs) Handles Me.Popup
-        Dim Row As String = BuffTipsClass.ShowText
+        Dim TipText As String = BuffTipsClass.ShowText
         Dim LinePen As Pen
         Dim TitleFont As Font
         Dim ContentFont As Font
@@ -38,7 +38,7 @@ Public Class BuffDrawTips
         Dim StringArr() As String = {vbLf}
         ' Blank lines are dropped. Every remaining line needs a '|', because column two is indexed
         ' directly.
-        Rows = Row.Split(StringArr, StringSplitOptions.RemoveEmptyEntries)
+        Rows = TipText.Split(StringArr, StringSplitOptions.RemoveEmptyEntries)
 
         TitleFont = New Drawing.Font(Com.TP.Font.FontFamily, 11, FontStyle.Bold)
         ContentFont = New Drawing.Font(Com.TP.Font.FontFamily, 9, FontStyle.Bold)
@@ -64,8 +64,8 @@ Public Class BuffDrawTips
         ' 3px below the title.
         YY = H - 10
         YYs.Add(YY)
-        For Each Str As String In Rows
-            Dim CRow() As String = Str.Split("|")
+        For Each RowText As String In Rows
+            Dim CRow() As String = RowText.Split("|")
 
             ' Widths are measured in a bold 9pt font, but rows are drawn in Com.TP.Font.
             MyMesuareString = G.MeasureString(CRow(0) & "正", ContentFont, 1000, Stri)
