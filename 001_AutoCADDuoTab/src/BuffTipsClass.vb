@@ -148,9 +148,9 @@ Partial Public Class BuffTipsClass
         Dim hwnd As IntPtr = Autodesk.AutoCAD.ApplicationServices.Application.MainWindow.Handle
         ' -4 is GWL_WNDPROC. The previous procedure is saved before the replacement so CallWndProc
         ' can forward every message to it. A 64-bit process needs the pointer-sized calls.
-        AutoCADOldProc = If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(hwnd, -4), PureSpace.Common.GetWindowLong(hwnd, -4))
+        AutoCADOldProc = If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(hwnd, GestureClass.GWL_WNDPROC), PureSpace.Common.GetWindowLong(hwnd, GestureClass.GWL_WNDPROC))
         AcadCallWProc = New BuffTipsClass.CallProc(AddressOf CallWndProc)
-        If IntPtr.Size = 8 Then SetWindowLongPtr(hwnd, -4, AcadCallWProc) Else SetWindowLong(hwnd, -4, AcadCallWProc)
+        If IntPtr.Size = 8 Then SetWindowLongPtr(hwnd, GestureClass.GWL_WNDPROC, AcadCallWProc) Else SetWindowLong(hwnd, GestureClass.GWL_WNDPROC, AcadCallWProc)
         Timers.Interval = 500
         AddHandler Timers.Tick, AddressOf Timers_tick
         LoadBuffTips()
@@ -225,14 +225,14 @@ Partial Public Class BuffTipsClass
     Public Shared Function GetPropeties(ByVal Type As System.Type, ByVal T() As System.Type) As String()
         Dim PAr As Reflection.PropertyInfo() = Type.GetProperties()
         Dim result As New List(Of String)
-        Dim Anone As Reflection.PropertyInfo
+        Dim Prop As Reflection.PropertyInfo
         Dim Dt As Type
-        For Each Anone In PAr
-            Dt = Anone.PropertyType
+        For Each Prop In PAr
+            Dt = Prop.PropertyType
             ' Only properties whose type exactly equals one of the listed types are kept; derived
             ' types do not match.
             If Array.IndexOf(T, Dt) >= 0 Then
-                result.Add(Anone.Name)
+                result.Add(Prop.Name)
             End If
         Next
         ' "属性" is a pseudo-property; GetValueByPropetyName maps it to the block attributes, not to
@@ -364,37 +364,37 @@ Partial Public Class BuffTipsClass
         End If
     End Function
 
-    Public Shared Sub GetBuffTitleAndString(ByVal T As DBObject, ByRef Title As String, ByRef Text As String)
+    Public Shared Sub GetBuffTitleAndString(ByVal Ob As DBObject, ByRef Title As String, ByRef Text As String)
         ' The first entry whose short type name matches wins; the namespace is not compared.
-        For Each TT As TypeWithPropeties In BuffTips
-            If T.GetType().Name = TT.EntityName Then
+        For Each twp As TypeWithPropeties In BuffTips
+            If Ob.GetType().Name = twp.EntityName Then
                 Dim l1 As New List(Of String)
                 ' For configured types Show3_2 suppresses the color, layer and linetype lines,
                 ' while unconfigured types depend on Show3 alone.
                 If Show3 AndAlso Show3_2 = False Then
                     ' Each line has its own Try so that one failing property drops only that line.
-                    Try : l1.Add("颜色|" & GetValueByPropetyName(T, "ColorIndex")) : Catch ex As Exception : End Try
-                    Try : l1.Add("图层|" & GetValueByPropetyName(T, "Layer")) : Catch ex As Exception : End Try
-                    Try : l1.Add("线形|" & GetValueByPropetyName(T, "Linetype")) : Catch ex As Exception : End Try
+                    Try : l1.Add("颜色|" & GetValueByPropetyName(Ob, "ColorIndex")) : Catch ex As Exception : End Try
+                    Try : l1.Add("图层|" & GetValueByPropetyName(Ob, "Layer")) : Catch ex As Exception : End Try
+                    Try : l1.Add("线形|" & GetValueByPropetyName(Ob, "Linetype")) : Catch ex As Exception : End Try
                 End If
-                For Each c As ShowPros In TT.ShowProperties
+                For Each c As ShowPros In twp.ShowProperties
                     ' Attribute lines carry no title prefix because each one already reads
                     ' tag|text.
-                    Try : l1.Add(IIf(c.Pro = "属性", "", c.Title & "|") & GetValueByPropetyName(T, c.Pro)) : Catch ex As Exception : End Try
+                    Try : l1.Add(IIf(c.Pro = "属性", "", c.Title & "|") & GetValueByPropetyName(Ob, c.Pro)) : Catch ex As Exception : End Try
                 Next
                 Text = String.Join(vbLf, l1.ToArray)
-                Title = TT.Title
+                Title = twp.Title
                 Exit Sub
             End If
         Next
         Dim l As New List(Of String)
         If Show3 Then
-            Try : l.Add("颜色|" & GetValueByPropetyName(T, "ColorIndex")) : Catch ex As Exception : End Try
-            Try : l.Add("图层|" & GetValueByPropetyName(T, "Layer")) : Catch ex As Exception : End Try
-            Try : l.Add("线形|" & GetValueByPropetyName(T, "Linetype")) : Catch ex As Exception : End Try
+            Try : l.Add("颜色|" & GetValueByPropetyName(Ob, "ColorIndex")) : Catch ex As Exception : End Try
+            Try : l.Add("图层|" & GetValueByPropetyName(Ob, "Layer")) : Catch ex As Exception : End Try
+            Try : l.Add("线形|" & GetValueByPropetyName(Ob, "Linetype")) : Catch ex As Exception : End Try
         End If
         Text = String.Join(vbLf, l.ToArray)
-        Title = T.GetType.Name
+        Title = Ob.GetType.Name
     End Sub
 
     Private Shared LastOB As Object = Nothing
@@ -414,8 +414,7 @@ Partial Public Class BuffTipsClass
 
         Try
             Dim CurDb As Database = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Database
-            Dim Context As Autodesk.AutoCAD.EditorInput.InputPointContext = e.Context
-            Dim SubEnts() As Autodesk.AutoCAD.DatabaseServices.FullSubentityPath = Context.GetPickedEntities()
+            Dim SubEnts() As Autodesk.AutoCAD.DatabaseServices.FullSubentityPath = e.Context.GetPickedEntities()
             If SubEnts.Length > 0 Then
                 Dim SubEnt As Autodesk.AutoCAD.DatabaseServices.FullSubentityPath = SubEnts(0)
                 Using mytrans As Transaction = CurDb.TransactionManager.StartTransaction()
