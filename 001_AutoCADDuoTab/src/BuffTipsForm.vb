@@ -37,13 +37,13 @@ Class BuffTipsForm
             regKey.DeleteSubKeyTree(ty)
         Next
 
-        For Each tp As TypeWithPropeties In EntityList.Items
-            Dim reG As Microsoft.Win32.RegistryKey = regKey.CreateSubKey(tp.EntityName)
+        For Each twp As TypeWithPropeties In EntityList.Items
+            Dim reG As Microsoft.Win32.RegistryKey = regKey.CreateSubKey(twp.EntityName)
             ' The key's default value holds the title. GetValueNames on load also returns it. It
             ' has no "|" because TitleText strips them, so it fails the split and is skipped.
-            reG.SetValue("", tp.Title)
-            For i As Integer = 0 To tp.ShowProperties.Count - 1
-                Dim sh As ShowPros = tp.ShowProperties(i)
+            reG.SetValue("", twp.Title)
+            For i As Integer = 0 To twp.ShowProperties.Count - 1
+                Dim sh As ShowPros = twp.ShowProperties(i)
                 ' Names run TP000, TP001 and so on. Each value is "title|property", split on the
                 ' first "|" when read back.
                 reG.SetValue(Format(i, "TP000"), sh.Title & "|" & sh.Pro)
@@ -85,8 +85,7 @@ Class BuffTipsForm
                 Try
                     ' AssemblyQualifiedName is a template with "{0}" replaced by the type name. A
                     ' name that does not resolve throws, and that subkey is skipped.
-                    Dim nt As Type = Type.GetType(AssemblyQualifiedName.Replace("{0}", ty), True, True)
-                    Dim new_twp As New TypeWithPropeties(nt)
+                    Dim new_twp As New TypeWithPropeties(Type.GetType(AssemblyQualifiedName.Replace("{0}", ty), True, True))
                     Dim reG As Microsoft.Win32.RegistryKey = regKey.OpenSubKey(ty)
                     new_twp.Title = reG.GetValue("", new_twp.Title)
                     For Each ts As String In reG.GetValueNames()
@@ -122,7 +121,6 @@ Class BuffTipsForm
         Dim db As Database = doc.Database
 
         Using transaction As Transaction = db.TransactionManager.StartTransaction()
-            Dim edt As Editor = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
             Dim en As PromptEntityResult = doc.Editor.GetEntity(vbLf & "选择一个CAD对象")
             If en.Status <> PromptStatus.OK Then
                 transaction.Commit()
@@ -295,7 +293,6 @@ Class BuffTipsForm
 
         Dim db As Database = doc.Database
         Using transaction As Transaction = db.TransactionManager.StartTransaction()
-            Dim edt As Editor = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
             ' ChooseCom is enabled only while an item is selected, so SelectedItem is set here.
             Dim typeS As String = CType(EntityList.SelectedItem, TypeWithPropeties).EntityName
             Dim enp As New PromptEntityOptions(vbLf & "选择一个 " & typeS & " 对象")
@@ -410,10 +407,10 @@ Class BuffTipsForm
             ComProList.Items.Clear()
             FlowLayoutPanel1.Controls.Clear()
             TitleText.Clear()
-            Dim cot As Integer = 0
+            Dim imported As Integer = 0
             Dim f As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(readp)
             Dim b As Byte()
-            Dim reg As String
+            Dim hexPair As String
             Dim s As String
             Do
                 s = f.ReadLine
@@ -423,9 +420,9 @@ Class BuffTipsForm
                 ' The byte count is half the hex length, e.g. "0A41" gives b(0 To 1).
                 ReDim b(s.Length / 2 - 1)
                 For i As Integer = 0 To s.Length - 1 Step 2
-                    reg = CStr(s(i)) & CStr(s(i + 1))
+                    hexPair = s(i) & s(i + 1)
                     ' i is always even, so i / 2 is a whole index.
-                    b(i / 2) = Integer.Parse(reg, System.Globalization.NumberStyles.AllowHexSpecifier)
+                    b(i / 2) = Integer.Parse(hexPair, System.Globalization.NumberStyles.AllowHexSpecifier)
                 Next
                 s = ByteToString(b)
                 Try
@@ -440,14 +437,14 @@ Class BuffTipsForm
                     Next
                     twp.ShowProperties = sps
                     EntityList.Items.Add(twp)
-                    cot += 1
+                    imported += 1
                 Catch ex As Exception
 
                 End Try
             Loop
             f.Close()
-            ' cot counts only lines that parsed and resolved to a type.
-            MsgBox("成功导入 " & cot & " 个设置！", MsgBoxStyle.Information, "对象信息显示")
+            ' imported counts only lines that parsed and resolved to a type.
+            MsgBox("成功导入 " & imported & " 个设置！", MsgBoxStyle.Information, "对象信息显示")
         End If
     End Sub
 End Class
