@@ -39,31 +39,31 @@ Public Class ShowTips
         e.Graphics.DrawString(Text1, Me.Font, New SolidBrush(Me.ForeColor), 2, 2)
     End Sub
     Friend Sub Debug()
-        ' Restarts any blink already running. On the first call T is Nothing, and the Catch
+        ' Restarts any blink already running. On the first call BlinkTimer is Nothing, and the Catch
         ' absorbs that.
         Try
-            T.Stop()
-            T.Dispose()
+            BlinkTimer.Stop()
+            BlinkTimer.Dispose()
         Catch ex As Exception
         End Try
-        T = New Timer
-        T.Interval = ShowInteval1
-        X = 0
-        AddHandler T.Tick, AddressOf T_Tick
+        BlinkTimer = New Timer
+        BlinkTimer.Interval = ShowInteval1
+        Ticks = 0
+        AddHandler BlinkTimer.Tick, AddressOf BlinkTimer_Tick
         Me.Visible = True
-        T.Start()
+        BlinkTimer.Start()
     End Sub
 
-    Dim X As Integer = 0
-    Private T As Timer
-    Private Sub T_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
-        If X = ShowTimes1 Then
-            T.Stop()
+    Dim Ticks As Integer = 0
+    Private BlinkTimer As Timer
+    Private Sub BlinkTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+        If Ticks = ShowTimes1 Then
+            BlinkTimer.Stop()
             Me.Visible = False
 
         Else
             Me.Visible = Not Me.Visible
-            X += 1
+            Ticks += 1
         End If
 
     End Sub
