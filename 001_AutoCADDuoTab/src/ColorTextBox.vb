@@ -160,23 +160,21 @@ Public Class ColorTextBox : Inherits RichTextBox
         ' from line to line.
         Dim ColorP As Color = IIf(CurLine Mod 2 = 0, Color.FromArgb(198, 198, 198), Color.FromArgb(222, 222, 222))
         Dim LenSum As Long
-        Dim Len As Integer = Te.Lines(CurLine).Length
+        Dim LineLen As Integer = Te.Lines(CurLine).Length
         Dim StartLen As Integer = Te.GetFirstCharIndexFromLine(CurLine)
         Try
-            LenSum = Len + StartLen
+            LenSum = LineLen + StartLen
         Catch ex As Exception
             LenSum = StartLen
-            Len = 0
+            LineLen = 0
         End Try
         If NeedSe = False Then S = LenSum
         Dim StrV As String = Te.Text
-        Dim L As Integer
-        Dim X As Integer = StartLen
         Try
             ' A line starting with ";" is entirely green and gets no other colouring. If Substring
             ' throws, normal colouring runs instead.
-            If StrV.Substring(StartLen, Len).StartsWith(";") Then
-                Te.Select(StartLen, Len)
+            If StrV.Substring(StartLen, LineLen).StartsWith(";") Then
+                Te.Select(StartLen, LineLen)
                 Te.SelectionColor = Color.FromArgb(0, 128, 0)
                 Te.SelectionFont = Me.Font
                 Te.SelectionBackColor = Te.BackColor
@@ -188,13 +186,13 @@ Public Class ColorTextBox : Inherits RichTextBox
 
         End Try
         Dim SepC() As String = {"DELAY", "GRAPHSCR", "RESUME", "RSCRIPT", "TEXTSCR", "SCRIPT", "VSLIDE"}
-        Te.Select(StartLen, Len)
+        Te.Select(StartLen, LineLen)
         Te.SelectionColor = Color.Black
         Te.SelectionFont = Me.Font
         Te.Select(S, 0)
         Te.SelectionColor = Color.Black
         ' Upper-cased so keywords match in any case. From here on StrV holds only this line.
-        StrV = UCase(StrV.Substring(StartLen, Len))
+        StrV = UCase(StrV.Substring(StartLen, LineLen))
         ' Empty entries are kept, so each extra space still advances StartLen by one.
         For Each t As String In StrV.Split(New String() {" "}, StringSplitOptions.None)
             ' Only the single character after the word gets the background; the colour then
@@ -237,19 +235,19 @@ Public Class ColorTextBox : Inherits RichTextBox
 
         ' Odd-indexed pieces are quoted text. For A "bc" d the start is lineStart+3, and the
         ' selection from lineStart+2 with length 4 covers "bc" including both quotes.
-        Dim str() As String = StrV.Split(New String() {""""}, StringSplitOptions.None)
-        StartLen = Te.GetFirstCharIndexFromLine(CurLine) + str(0).Length + 1
+        Dim pieces() As String = StrV.Split(New String() {""""}, StringSplitOptions.None)
+        StartLen = Te.GetFirstCharIndexFromLine(CurLine) + pieces(0).Length + 1
         ' Stopping at Length-2 leaves an unclosed final quote uncoloured.
-        For i As Integer = 1 To str.Length - 2 Step 2
-            Te.Select(StartLen - 1, str(i).Length + 2)
+        For i As Integer = 1 To pieces.Length - 2 Step 2
+            Te.Select(StartLen - 1, pieces(i).Length + 2)
 
             Te.SelectionColor = Color.FromArgb(163, 21, 21)
             Te.SelectionLength = 0
             Te.SelectionColor = Color.Black
             Te.SelectionBackColor = Te.BackColor
-            StartLen += (str(i).Length + 1)
+            StartLen += (pieces(i).Length + 1)
             Try
-                StartLen += (str(i + 1).Length + 1)
+                StartLen += (pieces(i + 1).Length + 1)
             Catch ex As Exception
 
             End Try
@@ -307,13 +305,13 @@ Public Class ColorTextBox : Inherits RichTextBox
     Private Sub PasteCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasteCode.Click
         BeginUpdate()
         Dim Si As Long = SelectionStart
-        Dim Count As Long = GetLineFromCharIndex(Si)
+        Dim StartLine As Long = GetLineFromCharIndex(Si)
         Paste()
         Dim si2 As Integer = SelectionStart
 
         ColoredLine(GetLineFromCharIndex(si2) + 1, si2, False)
-        ' Count - 1 may be -1; ColoredLine rejects it.
-        For i As Long = Count - 1 To GetLineFromCharIndex(si2)
+        ' StartLine - 1 may be -1; ColoredLine rejects it.
+        For i As Long = StartLine - 1 To GetLineFromCharIndex(si2)
             ColoredLine(i, si2, False)
 
         Next
