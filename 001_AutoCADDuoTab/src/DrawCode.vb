@@ -31,11 +31,11 @@ Public Function ReleaseDC(ByVal Wnd As IntPtr, ByVal DCHwnd As IntPtr) As Intege
             ' SETFOCUS. All other messages pass through unchanged.
             If Com.TP.DocsPanels.Items.Count = 0 Then
                 Select Case msg
-                    Case &H8
-                    Case &H5
-                    Case &H20
-                    Case &HF
-                    Case &H7
+                    Case WM_KILLFOCUS
+                    Case WM_SIZE
+                    Case WM_SETCURSOR
+                    Case WM_PAINT
+                    Case WM_SETFOCUS
                     Case Else
                         Return PureSpace.Common.CallWindowProc(Code_OldP, hWnd, msg, wParam, lParam)
                 End Select
