@@ -115,14 +115,14 @@ Public Class ClipBoardContent
                 ElseIf nextClipboardViewer <> IntPtr.Zero Then
                     SendMessage(nextClipboardViewer, m.Msg, m.WParam, m.LParam)
                 End If
-            ElseIf m.Msg = &H308 AndAlso nextClipboardViewer <> IntPtr.Zero Then
+            ElseIf m.Msg = WM_DRAWCLIPBOARD AndAlso nextClipboardViewer <> IntPtr.Zero Then
                 SendMessage(nextClipboardViewer, m.Msg, m.WParam, m.LParam)
             End If
         End If
         If Not Unistalled Then
             If OSVersion >= 6 Then
                 ' 0x31D is WM_CLIPBOARDUPDATE, which is sent to format listeners.
-                If m.Msg = &H31D Then
+                If m.Msg = WM_CLIPBOARDUPDATE Then
 
                     Dim FormatTypes As String()
                     ' OneEyeMode 1 means capture only while the panel is visible.
@@ -199,7 +199,7 @@ Public Class ClipBoardContent
             Else
                 ' 0x308 is WM_DRAWCLIPBOARD, which is sent along the viewer chain. The handling
                 ' matches the branch above, so keep the two in step.
-                If m.Msg = &H308 Then
+                If m.Msg = WM_DRAWCLIPBOARD Then
 
                     Dim FormatTypes As String()
                     If (Not ClipBoardPanel.Visible) AndAlso OneEyeMode = 1 Then Exit Sub
