@@ -19,11 +19,11 @@ Public Class ClipBoardContent
         OtherOle = 3
     End Enum
 
-    Private Sub Form1_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.HandleDestroyed
+    Private Sub ClipBoardContent_HandleDestroyed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.HandleDestroyed
         Try
             '解绑定
             If OSVersion >= 6 Then
-                ' This must undo whichever registration Form1_Load made, while the handle still
+                ' This must undo whichever registration ClipBoardContent_Load made, while the handle still
                 ' exists (Disposed comes after it is gone). Failures during teardown are swallowed.
                 RemoveClipboardFormatListener(Me.Handle)
             Else
@@ -77,7 +77,7 @@ Public Class ClipBoardContent
     ''' chain when the handle is destroyed.
     ''' </summary>
     Dim nextClipboardViewer As IntPtr
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ClipBoardContent_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This is the fallback for the registry read below. With the designer height of 425 it
         ' gives 326.
         ClipBoardHeight = TableLayoutPanel1.Height - 99
@@ -310,7 +310,7 @@ Public Class ClipBoardContent
 
     End Sub
 
-    Private Sub RecButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearAllClip.Click
+    Private Sub ClearAllClip_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearAllClip.Click
         ' Only the panel's list is cleared; the system clipboard is left as it is.
         FlowLayoutPanel1.Controls.Clear()
 
@@ -384,7 +384,7 @@ Public Class ClipBoardContent
         Tips.Show("切换双击动作" & Chr(10) & "复制到系统剪贴板 或 发送粘贴命令", sender, 0, sender.height + 5)
     End Sub
 
-    Private Sub MuiltClip_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles OnEye.MouseEnter
+    Private Sub OnEye_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles OnEye.MouseEnter
         Tips.Show("切换捕捉模式(临时)" & Chr(10) & "仅面板可见时捕捉 或 总是捕捉", sender, 0, sender.height + 5)
     End Sub
 
