@@ -34,8 +34,8 @@ Public Class ClipBoardContent
         End Try
     End Sub
 
-    Private Sub ChangeOnEyeMode(ByVal DBMode As Integer)
-        If DBMode = 1 Then
+    Private Sub ChangeOnEyeMode(ByVal EyeMode As Integer)
+        If EyeMode = 1 Then
             OnEye.BackgroundImage = My.Resources.OneEye
             OnEye.ImgNomal = My.Resources.OneEye
             OnEye.ImgDown = My.Resources.OneEyeDown
@@ -172,23 +172,23 @@ Public Class ClipBoardContent
                         Else
                             ' Text is considered only when no image is present. Whitespace-only
                             ' text is ignored, and text equal to the newest text entry is skipped.
-                            Dim CopyText2 As String = Clipboard.GetText()
-                            If CopyText2.Trim <> String.Empty Then
+                            Dim CopyText As String = Clipboard.GetText()
+                            If CopyText.Trim <> String.Empty Then
                                 If FlowLayoutPanel1.Controls.Count Then
                                     Dim lb As ClipLabel = FlowLayoutPanel1.Controls.Item(0)
                                     If lb.ClipS = ClipStyle.Text Then
-                                        If CopyText2 <> lb.Text Then
+                                        If CopyText <> lb.Text Then
                                             ' CopySnapShot is Nothing here, so text entries carry
                                             ' no snapshot.
-                                            AddClip(Nothing, CopyText2, CopySnapShot, ClipStyle.Text)
+                                            AddClip(Nothing, CopyText, CopySnapShot, ClipStyle.Text)
                                         End If
                                     ElseIf lb.ClipS <> ClipStyle.Text Then
-                                        AddClip(Nothing, CopyText2, CopySnapShot, ClipStyle.Text)
+                                        AddClip(Nothing, CopyText, CopySnapShot, ClipStyle.Text)
                                     End If
 
 
                                 Else
-                                    AddClip(Nothing, CopyText2, CopySnapShot, ClipStyle.Text)
+                                    AddClip(Nothing, CopyText, CopySnapShot, ClipStyle.Text)
                                 End If
                             End If
 
@@ -239,21 +239,21 @@ Public Class ClipBoardContent
                                 AddClip(Nothing, "图像", CopySnapShot, ClipStyle.Image)
                             End If
                         Else
-                            Dim CopyText2 As String = Clipboard.GetText()
-                            If CopyText2.Trim <> String.Empty Then
+                            Dim CopyText As String = Clipboard.GetText()
+                            If CopyText.Trim <> String.Empty Then
                                 If FlowLayoutPanel1.Controls.Count Then
                                     Dim lb As ClipLabel = FlowLayoutPanel1.Controls.Item(0)
                                     If lb.ClipS = ClipStyle.Text Then
-                                        If CopyText2 <> lb.Text Then
-                                            AddClip(Nothing, CopyText2, CopySnapShot, ClipStyle.Text)
+                                        If CopyText <> lb.Text Then
+                                            AddClip(Nothing, CopyText, CopySnapShot, ClipStyle.Text)
                                         End If
                                     ElseIf lb.ClipS <> ClipStyle.Text Then
-                                        AddClip(Nothing, CopyText2, CopySnapShot, ClipStyle.Text)
+                                        AddClip(Nothing, CopyText, CopySnapShot, ClipStyle.Text)
                                     End If
 
 
                                 Else
-                                    AddClip(Nothing, CopyText2, CopySnapShot, ClipStyle.Text)
+                                    AddClip(Nothing, CopyText, CopySnapShot, ClipStyle.Text)
                                 End If
                             End If
 
@@ -404,7 +404,6 @@ Public Class ClipBoardContent
     ''' Returns True when the two BMP encodings are the same, byte for byte.
     ''' </summary>
     Private Function MatchImage(ByVal Image1 As Bitmap, ByVal Image2 As Bitmap) As Boolean
-        Dim returnV As Boolean = True
         Dim ImgMem1, ImgMem2 As New IO.MemoryStream
         Dim ImgBytes1(), ImgBytes2() As Byte
         Image1.Save(ImgMem1, Imaging.ImageFormat.Bmp)
@@ -414,7 +413,7 @@ Public Class ClipBoardContent
 
         If ImgBytes1.Length <> ImgBytes2.Length Then Return False
         If Not ImgBytes1.SequenceEqual(ImgBytes2) Then Return False
-        Return returnV
+        Return True
 
     End Function
     Private OldY As Integer
