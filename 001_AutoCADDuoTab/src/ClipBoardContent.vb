@@ -160,7 +160,7 @@ Public Class ClipBoardContent
                             If FlowLayoutPanel1.Controls.Count Then
                                 Dim lb As ClipLabel = FlowLayoutPanel1.Controls.Item(0)
                                 If lb.ClipS = ClipStyle.Image Then
-                                    If Not MatchImage(CopySnapShot, lb.Image0) Then
+                                    If Not MatchImage(CopySnapShot, lb.ClipImage) Then
                                         AddClip(Nothing, "图像", CopySnapShot, ClipStyle.Image)
                                     End If
                                 ElseIf lb.ClipS <> ClipStyle.Image Then
@@ -229,7 +229,7 @@ Public Class ClipBoardContent
                             If FlowLayoutPanel1.Controls.Count Then
                                 Dim lb As ClipLabel = FlowLayoutPanel1.Controls.Item(0)
                                 If lb.ClipS = ClipStyle.Image Then
-                                    If Not MatchImage(CopySnapShot, lb.Image0) Then
+                                    If Not MatchImage(CopySnapShot, lb.ClipImage) Then
                                         AddClip(Nothing, "图像", CopySnapShot, ClipStyle.Image)
                                     End If
                                 ElseIf lb.ClipS <> ClipStyle.Image Then

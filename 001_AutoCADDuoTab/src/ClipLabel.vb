@@ -14,7 +14,7 @@ Imports acApp = Autodesk.AutoCAD.ApplicationServices.Application
 ''' </summary>
 Public Class ClipLabel
     Inherits Button
-    Friend Image0 As Bitmap
+    Friend ClipImage As Bitmap
     Private InClearAct As Boolean = False
     Friend ClipS As ClipBoardContent.ClipStyle '标记该项类型
     Private MS As MouseState = MouseState.MouseNone
@@ -48,7 +48,7 @@ Public Class ClipLabel
         ClipS = Style
         Select Case Style
             Case ClipBoardContent.ClipStyle.Image
-                Image0 = Img
+                ClipImage = Img
                 MySnapShot = StrechImg(Img, True)
             Case ClipBoardContent.ClipStyle.AutoCADData
                 If Not Img Is Nothing Then
@@ -212,7 +212,7 @@ Public Class ClipLabel
     ''' </summary>
     Public Sub getViewImg(ByVal Ob() As Object)
         Dim Img As Bitmap = Ob(0)
-        Dim image1 As Bitmap, image3 As Bitmap
+        Dim ContentImg As Bitmap, TrimmedImg As Bitmap
         Dim TransColor As Color = GetBackColor(Img)
         Img.MakeTransparent(TransColor) '将背景设置为透明
 
@@ -223,23 +223,22 @@ Public Class ClipLabel
         ImgW = Math.Round(Img.Width / StrechL)
         ImgH = Math.Round(Img.Height / StrechL)
 
-        Dim image2 As Bitmap = Img.GetThumbnailImage(ImgW, ImgH, Nothing, Nothing)
+        Dim ThumbImg As Bitmap = Img.GetThumbnailImage(ImgW, ImgH, Nothing, Nothing)
 
         '获取图片实际的四个边缘
         Dim p1, p2 As Point
-        p1.X = GetLeft(image2) * StrechL
-        p1.Y = GetUp(image2) * StrechL
-        p2.X = GetRight(image2) * StrechL
-        p2.Y = GetBottom(image2) * StrechL
+        p1.X = GetLeft(ThumbImg) * StrechL
+        p1.Y = GetUp(ThumbImg) * StrechL
+        p2.X = GetRight(ThumbImg) * StrechL
+        p2.Y = GetBottom(ThumbImg) * StrechL
         ' Right and bottom are one past the last visible pixel, so these differences are the
         ' content size, accurate to about StrechL pixels.
         Dim width As Integer = p2.X - p1.X
         Dim height As Integer = p2.Y - p1.Y
-        image1 = New Bitmap(width, height)
+        ContentImg = New Bitmap(width, height)
         Dim rect As New Rectangle(p1.X, p1.Y, width, height)
-        Dim format As Imaging.PixelFormat = Img.PixelFormat
-        image3 = Img.Clone(rect, format)
-        MySnapShot = StrechImg(image3, True)
+        TrimmedImg = Img.Clone(rect, Img.PixelFormat)
+        MySnapShot = StrechImg(TrimmedImg, True)
         Me.Refresh()
     End Sub
 
@@ -337,9 +336,9 @@ Public Class ClipLabel
         Dim IW As Integer = img.Width
         Dim IH As Integer = img.Height
 
-        Dim Where As Integer = 90 '图片处理完毕后的大小
+        Dim TargetSize As Integer = 90 '图片处理完毕后的大小
 
-        Dim ResoultImg As New Bitmap(Where, Where)
+        Dim ResoultImg As New Bitmap(TargetSize, TargetSize)
         Dim NewImg As Bitmap = Nothing
         Dim g As Graphics = Graphics.FromImage(ResoultImg)
 
@@ -352,25 +351,25 @@ Public Class ClipLabel
         Dim StrechL As Double = 1
 
         ' Images no larger than 90×90 keep their size. Example: 40×60 is drawn at (25, 15).
-        If IW <= Where AndAlso IH <= Where Then
+        If IW <= TargetSize AndAlso IH <= TargetSize Then
             '图片和目标大小都比目标设定大小小,直接绘制在中间
-            g.DrawImage(img, CInt(Math.Ceiling((Where - IW) / 2)), CInt(Math.Ceiling((Where - IH) / 2)), IW, IH)
+            g.DrawImage(img, CInt(Math.Ceiling((TargetSize - IW) / 2)), CInt(Math.Ceiling((TargetSize - IH) / 2)), IW, IH)
         ElseIf IW >= IH Then
             '图片的宽比高要大
-            StrechL = Where / IW
+            StrechL = TargetSize / IW
             Dim newh As Integer = Math.Ceiling(IH * StrechL)
-            Dim BeginH As Integer = Math.Ceiling((Where - IH * StrechL) / 2)
+            Dim BeginH As Integer = Math.Ceiling((TargetSize - IH * StrechL) / 2)
 
-            For i As Double = 0 To IW / Where
-                g.DrawImage(img, 1, BeginH + 1, Where - 2, newh - 2)
+            For i As Double = 0 To IW / TargetSize
+                g.DrawImage(img, 1, BeginH + 1, TargetSize - 2, newh - 2)
             Next
         ElseIf IW < IH Then
             '图片的宽比高小
-            StrechL = Where / IH
+            StrechL = TargetSize / IH
             Dim neww As Integer = Math.Ceiling(IW * StrechL)
-            Dim BeginW As Integer = Math.Ceiling((Where - IW * StrechL) / 2)
-            For i As Double = 0 To IH / Where
-                g.DrawImage(img, BeginW + 1, 1, neww - 2, Where - 2)
+            Dim BeginW As Integer = Math.Ceiling((TargetSize - IW * StrechL) / 2)
+            For i As Double = 0 To IH / TargetSize
+                g.DrawImage(img, BeginW + 1, 1, neww - 2, TargetSize - 2)
 
             Next
         End If
@@ -386,7 +385,7 @@ Public Class ClipLabel
                     ' Each style restores its own payload; text entries restore the label's Text.
                     Clipboard.SetDataObject(ClipData)
                 Case ClipBoardContent.ClipStyle.Image
-                    Clipboard.SetDataObject(Me.Image0)
+                    Clipboard.SetDataObject(Me.ClipImage)
                 Case ClipBoardContent.ClipStyle.Text
                     Clipboard.SetDataObject(Me.Text)
             End Select
