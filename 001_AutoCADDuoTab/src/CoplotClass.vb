@@ -198,7 +198,7 @@ Public Class CoplotClass
 
         '初始化实体ID列表和实体范围树
         Dim IDList As New List(Of ObjectId)(OBids)
-        Dim SScT As New TreeNode
+        Dim RootNode As New TreeNode
 
         ' Each pass starts one new group. ExtentNode always removes the root's id, so the list
         ' shrinks and the loop ends.
@@ -208,13 +208,13 @@ Public Class CoplotClass
             Dim firstNode As New TreeNode
 
             firstNode.Tag = New IDsExtent(IDList(0), GetBounds(Trans, IDList(0)))
-            SScT.Nodes.Add(firstNode)
+            RootNode.Nodes.Add(firstNode)
 
             ExtentNode(Trans, firstNode, IDList)
 
         End While
 
-        Return SScT
+        Return RootNode
 
     End Function
 
@@ -411,8 +411,8 @@ Public Class CoplotClass
         ' ObID must hold at least one id, or this line throws.
         Dim Extent As Extents3d = GetBounds(Trans, ObID(0))
 
-        For Ture = 1 To ObID.Length - 1
-            Extent = CombineExtent3d(Extent, GetBounds(Trans, ObID(Ture)))
+        For i = 1 To ObID.Length - 1
+            Extent = CombineExtent3d(Extent, GetBounds(Trans, ObID(i)))
         Next
 
         Return Extent
@@ -425,7 +425,7 @@ Public Class CoplotClass
     Public Shared Function GetBounds(ByVal Trans As Transaction, ByVal Id As ObjectId) As Extents3d
         ' Bounds come from the late-bound ActiveX object, whose GetBoundingBox returns the
         ' lower-left and upper-right corners as three-double arrays.
-        Dim o1 As Object = Trans.GetObject(Id, OpenMode.ForRead).AcadObject
+        Dim AcadObj As Object = Trans.GetObject(Id, OpenMode.ForRead).AcadObject
         Dim ext As Extents3d
         Dim scPoint As Point3d
         Dim ecPoint As Point3d
@@ -433,7 +433,7 @@ Public Class CoplotClass
         Dim scPointObj As Object = Nothing
         Dim ecPointObj As Object = Nothing
 
-        o1.GetBoundingBox(scPointObj, ecPointObj)
+        AcadObj.GetBoundingBox(scPointObj, ecPointObj)
         scPoint = New Point3d(CType(scPointObj, Double()))
         ecPoint = New Point3d(CType(ecPointObj, Double()))
 
