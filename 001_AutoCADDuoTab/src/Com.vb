@@ -75,8 +75,8 @@ End Function
 Public Sub GetFileIcon(ByVal FileType As String)
     Try
         '判断文件类型，为不同文件类型加载不同图标
-        Dim Suffix As String = My.Computer.Registry.GetValue("Hkey_classes_root\" & FileType, Nothing, Nothing)
-        Dim IconDir As String = My.Computer.Registry.GetValue("Hkey_classes_root\" & Suffix & "\DefaultIcon", Nothing, Nothing)
+        Dim ProgId As String = My.Computer.Registry.GetValue("Hkey_classes_root\" & FileType, Nothing, Nothing)
+        Dim IconDir As String = My.Computer.Registry.GetValue("Hkey_classes_root\" & ProgId & "\DefaultIcon", Nothing, Nothing)
         ' DefaultIcon holds "path,index". With no comma, ReDim adds a Nothing element, which
         ' Convert.ToInt32 turns into index 0. A negative index is passed on, and ExtractIconEx
         ' reads it as a resource ID.
@@ -104,8 +104,8 @@ Public Function GetExeIcon(ByVal Exe As String) As Bitmap
     Return TiCon.ToBitmap()
 End Function
 Public Function GetFileIconEx(ByVal FileType As String) As Bitmap
-    Dim Suffix As String = My.Computer.Registry.GetValue("Hkey_classes_root\" & FileType, Nothing, Nothing)
-    Dim IconDir As String = My.Computer.Registry.GetValue("Hkey_classes_root\" & Suffix & "\DefaultIcon", Nothing, Nothing)
+    Dim ProgId As String = My.Computer.Registry.GetValue("Hkey_classes_root\" & FileType, Nothing, Nothing)
+    Dim IconDir As String = My.Computer.Registry.GetValue("Hkey_classes_root\" & ProgId & "\DefaultIcon", Nothing, Nothing)
     Dim IconDirSpt As String() = IconDir.Split(",")
     IconDir = IconDirSpt(0)
     If IconDirSpt.Length = 1 Then ReDim Preserve IconDirSpt(1)
@@ -117,7 +117,7 @@ Public Function GetFileIconEx(ByVal FileType As String) As Bitmap
     Return TiCon.ToBitmap()
 End Function
 Public Function GetDirectoryIcon() As Bitmap
-    Dim Suffix As String = My.Computer.Registry.GetValue("Hkey_classes_root\" & "Directory", Nothing, Nothing)
+    Dim ProgId As String = My.Computer.Registry.GetValue("Hkey_classes_root\" & "Directory", Nothing, Nothing)
     Dim IconDir As String = My.Computer.Registry.GetValue("Hkey_classes_root\" & "Directory\DefaultIcon", Nothing, Nothing)
     Dim IconDirSpt As String() = IconDir.Split(",")
     IconDir = IconDirSpt(0)
@@ -169,8 +169,8 @@ Public Enum HookType
     ''' Value 2 is the Win32 thread-level keyboard hook. SetHook uses it with the current thread ID,
     ''' so the callback gets a virtual-key code in wParam and keystroke flags in lParam.
     ''' </summary>
-    WH_KEYBOARD_LL = 2
-    WH_KEYBOARD_PRESS = 13
+    WH_KEYBOARD = 2
+    WH_KEYBOARD_LL = 13
     WH_MOUSE_LL = 14
 End Enum
 Public Function Point2Point(ByVal A As Point, ByVal B As Point) As Double
@@ -179,27 +179,25 @@ End Function
 Public Delegate Function CallBack(ByVal nCode As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 Public ASFiles As String() = {}
 Public Function StringToByte(ByVal s As String) As Byte()
-    Dim StrByte As Byte() = System.Text.Encoding.UTF8.GetBytes(s)
-    Return StrByte
+    Return System.Text.Encoding.UTF8.GetBytes(s)
 End Function
 Public Function ByteToString(ByVal b As Byte()) As String
-    Dim ByteStr As String = New String(System.Text.Encoding.UTF8.GetChars(b))
-    Return ByteStr
+    Return New String(System.Text.Encoding.UTF8.GetChars(b))
 End Function
 Public Function BtoGB(ByVal B As Long) As String
     ' Values of 1 TB or more match no branch and return "0". For example, 1536 gives "1.50 KB" and
     ' 1048576 gives "1.00 MB".
-    Dim Str As String = 0
+    Dim SizeText As String = 0
     If B < 1024 Then
-        Str = B & " B"
+        SizeText = B & " B"
     ElseIf B >= 1024 And B < 1048576 Then
-        Str = Format(B / 1024, "#0.00 KB")
+        SizeText = Format(B / 1024, "#0.00 KB")
     ElseIf B >= 1048576 And B < 1073741824 Then
-        Str = Format(B / 1024 / 1024, "#0.00 MB")
+        SizeText = Format(B / 1024 / 1024, "#0.00 MB")
     ElseIf B >= 1073741824 And B < 1099511627776.0R Then
-        Str = Format(B / 1024 / 1024 / 1024, "#0.00 GB")
+        SizeText = Format(B / 1024 / 1024 / 1024, "#0.00 GB")
     End If
-    Return Str
+    Return SizeText
 End Function
 Public hnexthookproc As Integer
 Public HookProc As CallBack
@@ -224,7 +222,7 @@ Public Sub SetHook()
     ' The delegate is kept in a module field so the garbage collector cannot free it while Windows
     ' still calls through the hook.
     HookProc = New CallBack(AddressOf MyKeyboardProc)
-    hnexthookproc = SetWindowsHookEx(HookType.WH_KEYBOARD_LL, HookProc, IntPtr.Zero, GetCurrentThreadId())
+    hnexthookproc = SetWindowsHookEx(HookType.WH_KEYBOARD, HookProc, IntPtr.Zero, GetCurrentThreadId())
 End Sub
 ''' <summary>
 ''' Returning 1 keeps the keystroke from reaching AutoCAD. A negative nCode is handed to
@@ -267,19 +265,19 @@ Public Function MyKeyboardProc(ByVal nCode As Integer, ByVal wParam As Integer, 
                         Case Keys.Oemtilde
                             ' HideMenu is written to the plug-in's registry key so the setting
                             ' holds after a restart.
-                            Dim a As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll", True)
+                            Dim AppKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll", True)
                             If TP.HideMenu Then
-                                a.SetValue("HideMenu", 0)
+                                AppKey.SetValue("HideMenu", 0)
                                 TP.HideMenu = False
                                 TP.MenuBa.Visible = True
                                 TP.ExtraCMD.Visible = True
                             Else
-                                a.SetValue("HideMenu", 1)
+                                AppKey.SetValue("HideMenu", 1)
                                 TP.HideMenu = True
                                 TP.MenuBa.Visible = False
                                 TP.ExtraCMD.Visible = False
                             End If
-                            a.Close()
+                            AppKey.Close()
                             Return 1
                         Case Keys.Tab
                             If TP.DocsPanels.Items.Count > 0 Then
@@ -350,7 +348,7 @@ Public Function MyKeyboardProc(ByVal nCode As Integer, ByVal wParam As Integer, 
                             Try
                                 ' Keys.D1 is &H31, so Alt+1 selects tab 0 and Alt+9 selects tab 8,
                                 ' while Alt+0 selects tab 9. A missing tab throws and is ignored.
-                                Application.DocumentManager.MdiActiveDocument() = TP.DocsPanels.Items(wParam - &H31).Tag.doc
+                                Application.DocumentManager.MdiActiveDocument() = TP.DocsPanels.Items(wParam - Keys.D1).Tag.doc
                             Catch ex As System.Exception
                             End Try
                             Return 1
@@ -430,7 +428,7 @@ Public Function MyKeyboardProc(ByVal nCode As Integer, ByVal wParam As Integer, 
         ' A negative lParam means a key release. wParam 18 is the Alt key, and refreshing both
         ' strips paints over the number badges drawn while Alt was down.
         If lParam < 0 Then
-            If wParam = 18 Then
+            If wParam = Keys.Menu Then
                 TP.DocsPanels.Refresh() : TP.MenuBa.Refresh()
             End If
         End If
@@ -478,11 +476,11 @@ Public Sub SetFileCountIcon()
     If Num < 10 Then
         g.DrawImage(My.Resources.filecount, New Point() {New Point(6, 0), New Point(11, 0), New Point(6, 16)}, New Rectangle(Num * 5, 0, 5, 16), GraphicsUnit.Pixel)
     Else
-        ' Only the last two digits are shown, so 123 open files show "23". For 27, a = 2 reads
-        ' source x 10 and b = 7 reads source x 35.
-        Num = Num Mod 100 : Dim a = Num \ 10, b = Num Mod 10
-        g.DrawImage(My.Resources.filecount, New Point() {New Point(4, 0), New Point(9, 0), New Point(4, 16)}, New Rectangle(a * 5, 0, 5, 16), GraphicsUnit.Pixel)
-        g.DrawImage(My.Resources.filecount, New Point() {New Point(9, 0), New Point(14, 0), New Point(9, 16)}, New Rectangle(b * 5, 0, 5, 16), GraphicsUnit.Pixel)
+        ' Only the last two digits are shown, so 123 open files show "23". For 27, Tens = 2 reads
+        ' source x 10 and Units = 7 reads source x 35.
+        Num = Num Mod 100 : Dim Tens = Num \ 10, Units = Num Mod 10
+        g.DrawImage(My.Resources.filecount, New Point() {New Point(4, 0), New Point(9, 0), New Point(4, 16)}, New Rectangle(Tens * 5, 0, 5, 16), GraphicsUnit.Pixel)
+        g.DrawImage(My.Resources.filecount, New Point() {New Point(9, 0), New Point(14, 0), New Point(9, 16)}, New Rectangle(Units * 5, 0, 5, 16), GraphicsUnit.Pixel)
     End If
     g.Dispose()
     ChangeShow.Icon = System.Drawing.Icon.FromHandle(AddIcon.GetHicon)
