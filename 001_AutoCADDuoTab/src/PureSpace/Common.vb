@@ -120,13 +120,13 @@ Friend Class Common
     Public Shared Sub AddPureN()
         ' -4 is GWL_WNDPROC. The old procedure is read before it is replaced so that messages can
         ' be forwarded. A 64-bit process needs the pointer-sized calls.
-        acOldWPro = If(IntPtr.Size = 8, GetWindowLongPtr(AcadApp.MainWindow.Handle, -4), GetWindowLong(AcadApp.MainWindow.Handle, -4))
+        acOldWPro = If(IntPtr.Size = 8, GetWindowLongPtr(AcadApp.MainWindow.Handle, GestureClass.GWL_WNDPROC), GetWindowLong(AcadApp.MainWindow.Handle, GestureClass.GWL_WNDPROC))
         acCallWProc = AddressOf acCallWndProc
-        If IntPtr.Size = 8 Then SetWindowLongPtr(AcadApp.MainWindow.Handle, -4, acCallWProc) Else SetWindowLong(AcadApp.MainWindow.Handle, -4, acCallWProc)
+        If IntPtr.Size = 8 Then SetWindowLongPtr(AcadApp.MainWindow.Handle, GestureClass.GWL_WNDPROC, acCallWProc) Else SetWindowLong(AcadApp.MainWindow.Handle, GestureClass.GWL_WNDPROC, acCallWProc)
 
-        ctOldWPro = If(IntPtr.Size = 8, GetWindowLongPtr(acClientHwnd, -4), GetWindowLong(acClientHwnd, -4))
+        ctOldWPro = If(IntPtr.Size = 8, GetWindowLongPtr(acClientHwnd, GestureClass.GWL_WNDPROC), GetWindowLong(acClientHwnd, GestureClass.GWL_WNDPROC))
         ctCallWProc = AddressOf ctCallWndProc
-        If IntPtr.Size = 8 Then SetWindowLongPtr(acClientHwnd, -4, ctCallWProc) Else SetWindowLong(acClientHwnd, -4, ctCallWProc)
+        If IntPtr.Size = 8 Then SetWindowLongPtr(acClientHwnd, GestureClass.GWL_WNDPROC, ctCallWProc) Else SetWindowLong(acClientHwnd, GestureClass.GWL_WNDPROC, ctCallWProc)
 
         ' &H23 is SWP_NOSIZE | SWP_NOMOVE | SWP_FRAMECHANGED. It makes the drawing area send
         ' WM_NCCALCSIZE through the new hook so the space is reserved at once. This only works
