@@ -43,9 +43,9 @@ Public Class CheckAcadCom
 
         End If
 
-        Dim Str(0) As String
-        Str(0) = ""
-        Return Str
+        Dim NoNames(0) As String
+        NoNames(0) = ""
+        Return NoNames
     End Function
 
     Public Shared Function GetFuncs(ByVal typeInfo As System.Runtime.InteropServices.ComTypes.ITypeInfo) As String()
@@ -71,18 +71,16 @@ Public Class CheckAcadCom
             Dim funcDesc As System.Runtime.InteropServices.ComTypes.FUNCDESC = _
                 System.Runtime.InteropServices.Marshal.PtrToStructure(funcDescPtr, _
                 GetType(System.Runtime.InteropServices.ComTypes.FUNCDESC))
-            Dim funcName As String()
-            Dim FileArr As String() = {""}
-            funcName = FileArr
+            Dim funcName As String() = {""}
             ' cMaxNames 1 fetches only the member name, not parameter names, so the array needs
             ' one slot.
             typeInfo.GetNames(funcDesc.memid, funcName, 1, 0)
 
             ' By-reference types come back prefixed "Ref ", so they never pass this filter, e.g.
             ' "Ref IAcadEntity".
-            Dim fundetl As String = DumpTypeDesc(funcDesc.elemdescFunc.tdesc, typeInfo)
+            Dim returnType As String = DumpTypeDesc(funcDesc.elemdescFunc.tdesc, typeInfo)
             'Acad* 开头的， VT_BSTR，VT_VARIANT，VT_BOOL，VT_R8
-            If fundetl.ToUpper.StartsWith("ACAD_") OrElse Array.IndexOf(TypeArr, fundetl.ToUpper) >= 0 Then
+            If returnType.ToUpper.StartsWith("ACAD_") OrElse Array.IndexOf(TypeArr, returnType.ToUpper) >= 0 Then
                 lst.Add(funcName(0))
             End If
 
@@ -170,9 +168,7 @@ Public Class CheckAcadCom
                 Dim funcDesc As System.Runtime.InteropServices.ComTypes.FUNCDESC = _
                     System.Runtime.InteropServices.Marshal.PtrToStructure(funcDescPtr, _
                     GetType(System.Runtime.InteropServices.ComTypes.FUNCDESC))
-                Dim nameArr As String()
-                Dim FileArr As String() = {""}
-                nameArr = FileArr
+                Dim nameArr As String() = {""}
                 TypeInfo.GetNames(funcDesc.memid, nameArr, 1, 0)
                 If nameArr(0).ToUpper = FuncName.ToUpper Then
                     Dim result As New [VARIANT]
