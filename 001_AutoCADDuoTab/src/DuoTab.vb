@@ -71,8 +71,7 @@ Public Class DuoTab
         ' The array is sized to the current document count so CopyTo fills it exactly, with index
         ' 0 as the first document.
         ReDim DocCol(Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.Count - 1)
-        Dim dclp As DocumentCollection = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager
-        dclp.CopyTo(DocCol, 0)
+        Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.CopyTo(DocCol, 0)
 
 
         '生成窗口
@@ -81,9 +80,9 @@ Public Class DuoTab
         Com.ASHStyle = AutoSweeperClass.GetASStyle
         ' Files are swept next to the active drawing before the tabs appear; element 1 lists files
         ' that could not be handled and is shown first, element 0 lists handled files.
-        Dim msgg As String() = AutoSweeperClass.FindFileAndTryDel(Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Name, Com.ASFiles)
-        If msgg(1) <> "" Then MsgBox(msgg(1) + "这些文件无法自动处理，请手动处理这些文件后点""确定""继续打开文件," & vbLf & "若无法处理，建议你从任务管理其强制关闭cad进程，避免中毒", MsgBoxStyle.Information, "AutoSweeper警告")
-        If msgg(0) <> "" Then MsgBox(msgg(0) + "这些文件被自动处理", MsgBoxStyle.Information, "AutoSweeper确认")
+        Dim ASResult As String() = AutoSweeperClass.FindFileAndTryDel(Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Name, Com.ASFiles)
+        If ASResult(1) <> "" Then MsgBox(ASResult(1) + "这些文件无法自动处理，请手动处理这些文件后点""确定""继续打开文件," & vbLf & "若无法处理，建议你从任务管理其强制关闭cad进程，避免中毒", MsgBoxStyle.Information, "AutoSweeper警告")
+        If ASResult(0) <> "" Then MsgBox(ASResult(0) + "这些文件被自动处理", MsgBoxStyle.Information, "AutoSweeper确认")
         ' Registry key names ignore case, so "Duotab" here opens the same key as "DuoTab" above.
         Regs = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll", True)
         Com.IsBase = True
@@ -126,25 +125,25 @@ Public Class DuoTab
         If Com.UseHotKey Then Com.UnHook()
         If Com.Unistalled Then
             If Com.HoldInis Then
-                Dim Regs2 As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD DuoTab.dll", True)
-                Regs2.SetValue("LOADER", "", RegistryValueKind.String) '软件的位置
-                Regs2.Close()
+                Dim AppKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD DuoTab.dll", True)
+                AppKey.SetValue("LOADER", "", RegistryValueKind.String) '软件的位置
+                AppKey.Close()
             Else
-                Dim Regs3 As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications", True)
-                Regs3.DeleteSubKeyTree("AutoCAD DuoTab.dll")
-                Regs3.Close()
+                Dim Regs As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications", True)
+                Regs.DeleteSubKeyTree("AutoCAD DuoTab.dll")
+                Regs.Close()
             End If
         Else
             ' On a normal quit every value under CrashDeal is cleared.
-            Dim Regs2 As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll")
-            If Regs2 IsNot Nothing Then
-                Dim A As RegistryKey = Regs2.OpenSubKey("CrashDeal", True)
-                If A IsNot Nothing Then
+            Dim AppKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll")
+            If AppKey IsNot Nothing Then
+                Dim CrashKey As RegistryKey = AppKey.OpenSubKey("CrashDeal", True)
+                If CrashKey IsNot Nothing Then
                     Try
-                        Dim CrashArr() As String = A.GetValueNames()
+                        Dim CrashArr() As String = CrashKey.GetValueNames()
                         Dim i As Short
                         For i = 0 To CrashArr.Length - 1
-                            A.DeleteValue(CrashArr(i))
+                            CrashKey.DeleteValue(CrashArr(i))
                         Next
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
@@ -189,14 +188,14 @@ Public Class DuoTab
         ByVal e As Autodesk.AutoCAD.Windows.StatusBarMouseDownEventArgs)
         ' TP is Nothing when the panel setup returned early, and then only the profile dialog can
         ' be opened.
-        If CType(Com.TP, Object) Is Nothing Then
+        If Com.TP Is Nothing Then
             Dim ProfilesStart As New ProFileSet
             ProfilesStart.ShowDialog()
         Else
             ' With the tool menu hidden, this button is the way to reach the About dialog.
             If Com.TP.HideMenu Then  '隐藏工具栏的时候
-                Dim SelfMsg As New AboutTab
-                SelfMsg.ShowDialog()
+                Dim AboutDialog As New AboutTab
+                AboutDialog.ShowDialog()
             Else
                 Dim ProfilesStart As New ProFileSet
                 ProfilesStart.ShowDialog()
@@ -207,15 +206,14 @@ Public Class DuoTab
         Dim Regs As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD DuoTab.dll", True)
         Regs = Regs.CreateSubKey("ProFiles")
 
-        Dim VCP() As String = Regs.GetValueNames
-        For i As Integer = 0 To VCP.Length - 1
-            VCP(i) = Regs.GetValue(VCP(i))
+        Dim Profiles() As String = Regs.GetValueNames
+        For i As Integer = 0 To Profiles.Length - 1
+            Profiles(i) = Regs.GetValue(Profiles(i))
         Next
         Regs.Close()
         ' Profile names are matched against the values under ProFiles, not against the value
         ' names.
-        Dim Inofstr As Integer = Array.IndexOf(Of String)(VCP, s)
-        If Inofstr >= 0 Then
+        If Array.IndexOf(Of String)(Profiles, s) >= 0 Then
             Return False '无法加载
         End If
         Return True
@@ -230,8 +228,8 @@ Public Class DuoTab
             CommonUse.ClipBoardC = New ClipBoardContent()
             CommonUse.ClipBoardPanel.Add("End-All", CommonUse.ClipBoardC)
             CommonUse.ClipBoardPanel.MinimumSize = New System.Drawing.Size(200, 20)
-            AddHandler Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.DocumentCreated, New DocumentCollectionEventHandler(AddressOf docColDocAct)
-            AddHandler Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.DocumentDestroyed, New DocumentDestroyedEventHandler(AddressOf docColDocAct2)
+            AddHandler Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.DocumentCreated, New DocumentCollectionEventHandler(AddressOf ClipBoardDocCreated)
+            AddHandler Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.DocumentDestroyed, New DocumentDestroyedEventHandler(AddressOf ClipBoardDocDestroyed)
             CommonUse.ClipBoardPanel.Visible = True
         Else
             CommonUse.ClipBoardPanel.Visible = Not CommonUse.ClipBoardPanel.Visible
@@ -239,14 +237,14 @@ Public Class DuoTab
 
     End Sub
 
-    Public Sub docColDocAct(ByVal senderObj As Object, ByVal docColDocActEvtArgs As Autodesk.AutoCAD.ApplicationServices.DocumentCollectionEventArgs)
+    Public Sub ClipBoardDocCreated(ByVal senderObj As Object, ByVal e As Autodesk.AutoCAD.ApplicationServices.DocumentCollectionEventArgs)
         ' When documents come back to one, the palette visibility saved at close is restored.
         If Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.Count = 1 Then
             CommonUse.ClipBoardPanel.Visible = CommonUse.PreVi
             CommonUse.PreVi = CommonUse.ClipBoardPanel.Visible
         End If
     End Sub
-    Public Sub docColDocAct2(ByVal senderObj As Object, ByVal docColDocActEvtArgs As Autodesk.AutoCAD.ApplicationServices.DocumentDestroyedEventArgs)
+    Public Sub ClipBoardDocDestroyed(ByVal senderObj As Object, ByVal e As Autodesk.AutoCAD.ApplicationServices.DocumentDestroyedEventArgs)
         ' When the document count drops to one, the palette visibility is saved and the palette is
         ' hidden.
         If Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.Count = 1 Then
@@ -262,7 +260,7 @@ Public Class DuoTab
         If Global.AutoCAD_DuoTab.UDP.EggOn() = False Then
             ' With no tab panel (profile excluded) there are no menu items to reveal; a panel made
             ' later shows them once EGG is set.
-            If CType(Com.TP, Object) IsNot Nothing Then
+            If Com.TP IsNot Nothing Then
                 Com.TP.ToolStripSeparator6.Visible = True
                 Com.TP.LocalMsg.Visible = True
             End If
@@ -277,16 +275,16 @@ Public Class DuoTab
             ' Messages go to the address in SendTo, the broadcast address unless it is set.
             Dim SendTo As System.Net.IPAddress = Global.AutoCAD_DuoTab.UDP.SendToAddress()
             Dim ed As Editor = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim pr2 As PromptResult
+            Dim pr As PromptResult
             Dim pso As New PromptStringOptions("发送内容 或 指令")
             pso.AllowSpaces = True
-            pr2 = ed.GetString(pso)
-            If pr2.Status = PromptStatus.OK Then
-                Dim msg As String = pr2.StringResult
+            pr = ed.GetString(pso)
+            If pr.Status = PromptStatus.OK Then
+                Dim msg As String = pr.StringResult
                 ' "@LIST" is sent with the Online flag as a broadcast request, and the replies
                 ' arrive separately.
                 If msg = "@LIST" Then
-                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(SendTo, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr2.StringResult, MessageClass.MsgFlags.Online, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).CovertToString) Then
+                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(SendTo, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr.StringResult, MessageClass.MsgFlags.Online, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).CovertToString) Then
                         ed.WriteMessage("等待在线信息反馈√" & vbLf)
                     Else
                         ed.WriteMessage("指令没有发送成功×" & vbLf)
@@ -294,7 +292,7 @@ Public Class DuoTab
                 Else
                     ' "|" is replaced with a space, so ordinary messages never contain that
                     ' character.
-                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(SendTo, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr2.StringResult.Replace("|", " "), MessageClass.MsgFlags.Message, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).CovertToString) Then
+                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(SendTo, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr.StringResult.Replace("|", " "), MessageClass.MsgFlags.Message, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).CovertToString) Then
                         ed.WriteMessage("√" & vbLf)
                     Else
                         ed.WriteMessage("×" & vbLf)
