@@ -219,15 +219,15 @@ Friend Module UDP
         End Select
         ReceiveMsg()
     End Sub
-    Private Sub MessageArrival(ByVal msg As MessageClass, ByVal IPa As IPAddress)
+    Private Sub MessageArrival(ByVal msg As MessageClass, ByVal senderIp As IPAddress)
         ' Broadcasts also reach this machine, so its own messages come back here. ▲ marks
         ' those, and ▼ marks messages from other hosts.
-        If IPa.ToString = Ip.ToString Then
+        If senderIp.ToString = Ip.ToString Then
             msg.SenderName = "▲ " & msg.SenderName
         Else
             msg.SenderName = "▼ " & msg.SenderName
         End If
-        msg.SenderIp = IPa
+        msg.SenderIp = senderIp
         TP.ShowLocalMsg(msg)
     End Sub
     Private Sub RespondArrival(ByVal msg As MessageClass, ByVal senderIp As IPAddress)
@@ -248,10 +248,10 @@ Friend Module UDP
 
     Public Function ConvertToMessageClass(ByVal Msg As String) As MessageClass
         Try
-            Dim _msg() As String = Msg.Split("|"c)
+            Dim fields() As String = Msg.Split("|"c)
             ' Fewer than seven fields or a non-numeric flag throws, and the empty fallback
             ' below is returned instead.
-            Return New MessageClass(_msg(0), CType(_msg(1), MessageClass.MsgFlags), _msg(2), _msg(3), _msg(4), _msg(5), _msg(6))
+            Return New MessageClass(fields(0), CType(fields(1), MessageClass.MsgFlags), fields(2), fields(3), fields(4), fields(5), fields(6))
         Catch ex As System.Exception
             Return New MessageClass("", MessageClass.MsgFlags.Message, "", "", "", "", "")
         End Try
@@ -315,17 +315,17 @@ Friend Module UDP
         End Try
         Return False
     End Function
-    Public Sub broadcastSendThread(ByVal msg As String)
-        Dim ipsp() As String = Ip.ToString.Split(CChar("."))
+    Public Sub BroadcastSend(ByVal msg As String)
+        Dim ipParts() As String = Ip.ToString.Split("."c)
         ' The broadcast address sets the host bits of the chosen adapter's subnet mask.
         Dim mask() As Byte = NetworkInterface.GetAllNetworkInterfaces().First(Function(a) a.Id = LastID).GetIPProperties().UnicastAddresses.First(Function(u) u.Address.Equals(Ip)).IPv4Mask.GetAddressBytes()
         Dim ipText As String = ""
         Dim i As Integer = 0
         Do
-            ipText = ipText & (CInt(ipsp(i)) Or (255 - mask(i))) & "."
+            ipText = ipText & (CInt(ipParts(i)) Or (255 - mask(i))) & "."
             i = i + 1
         Loop Until i > 2
-        ipText = ipText & (CInt(ipsp(3)) Or (255 - mask(3)))
+        ipText = ipText & (CInt(ipParts(3)) Or (255 - mask(3)))
         Send(New IPEndPoint(IPAddress.Parse(ipText), UsePort), New MessageClass(msg, MessageClass.MsgFlags.Message, WorkName, Nothing).CovertToString)
     End Sub
 
