@@ -60,7 +60,7 @@ Public Class LocalMsgForm
         Me.Region = New Region(GraphPath)
     End Sub
 
-    Private Sub Form1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub LocalMsgForm_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         '声明一个Graphics
         Dim g As Graphics = e.Graphics
         Dim BorderPen As New Pen(BorderClr)
