@@ -65,11 +65,11 @@ Public Class TitleLabel
         MyBase.OnPaint(e)
         Dim g As Graphics = e.Graphics
 
-        Dim length As Double = g.MeasureString(MyText1, Me.Font).Height
+        Dim TextHeight As Double = g.MeasureString(MyText1, Me.Font).Height
 
         ' Centres the text vertically. Example: height 22 and text height 17 give (22 - 17) \ 2 =
         ' 2.
-        g.DrawString(MyText1, Me.Font, Brushes.Black, 3, (Me.Height - length) \ 2)
+        g.DrawString(MyText1, Me.Font, Brushes.Black, 3, (Me.Height - TextHeight) \ 2)
 
     End Sub
 
