@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.ApplicationServices
 ''' </summary>
 Module CommonUse
 
-    Public PreVi As Boolean
+    Public ClipBoardWasVisible As Boolean
     Public ClipShows As Boolean = True
     Public OneEyeMode As Integer = 1
     Public DbMode As Integer = 1

@@ -240,15 +240,15 @@ Public Class DuoTab
     Public Sub ClipBoardDocCreated(ByVal senderObj As Object, ByVal e As Autodesk.AutoCAD.ApplicationServices.DocumentCollectionEventArgs)
         ' When documents come back to one, the palette visibility saved at close is restored.
         If Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.Count = 1 Then
-            CommonUse.ClipBoardPanel.Visible = CommonUse.PreVi
-            CommonUse.PreVi = CommonUse.ClipBoardPanel.Visible
+            CommonUse.ClipBoardPanel.Visible = CommonUse.ClipBoardWasVisible
+            CommonUse.ClipBoardWasVisible = CommonUse.ClipBoardPanel.Visible
         End If
     End Sub
     Public Sub ClipBoardDocDestroyed(ByVal senderObj As Object, ByVal e As Autodesk.AutoCAD.ApplicationServices.DocumentDestroyedEventArgs)
         ' When the document count drops to one, the palette visibility is saved and the palette is
         ' hidden.
         If Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.Count = 1 Then
-            CommonUse.PreVi = CommonUse.ClipBoardPanel.Visible
+            CommonUse.ClipBoardWasVisible = CommonUse.ClipBoardPanel.Visible
             CommonUse.ClipBoardPanel.Visible = False
         End If
     End Sub
