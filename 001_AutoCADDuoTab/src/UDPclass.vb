@@ -158,12 +158,12 @@ Friend Module UDP
             Select Case er.ErrorCode
                 ' 10049 is the Winsock code for an address not available on this machine, and
                 ' 10048 is the code for an address and port already in use.
-                Case 10049
+                Case SocketError.AddressNotAvailable
                     Try
                         Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf & "网络已经断开或上次应用的网络连接发生变化，你需要重新设置有效的连接。")
                     Catch ex As Exception
                     End Try
-                Case 10048
+                Case SocketError.AddressAlreadyInUse
                     Try
                         Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf & "你已经开启了一个AutoCAD进程或网络端口被其他进程占用。此次无法激活通讯服务。")
                     Catch ex As Exception
