@@ -284,7 +284,7 @@ Public Class DuoTab
                 ' "@LIST" is sent with the Online flag as a broadcast request, and the replies
                 ' arrive separately.
                 If msg = "@LIST" Then
-                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(SendTo, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr.StringResult, MessageClass.MsgFlags.Online, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).CovertToString) Then
+                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(SendTo, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr.StringResult, MessageClass.MsgFlags.Online, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).ConvertToString) Then
                         ed.WriteMessage("等待在线信息反馈√" & vbLf)
                     Else
                         ed.WriteMessage("指令没有发送成功×" & vbLf)
@@ -292,7 +292,7 @@ Public Class DuoTab
                 Else
                     ' "|" is replaced with a space, so ordinary messages never contain that
                     ' character.
-                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(SendTo, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr.StringResult.Replace("|", " "), MessageClass.MsgFlags.Message, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).CovertToString) Then
+                    If Global.AutoCAD_DuoTab.UDP.Send((New System.Net.IPEndPoint(SendTo, Global.AutoCAD_DuoTab.UDP.UsePort)), (New MessageClass(pr.StringResult.Replace("|", " "), MessageClass.MsgFlags.Message, Global.AutoCAD_DuoTab.UDP.WorkName, Nothing, "", "", "")).ConvertToString) Then
                         ed.WriteMessage("√" & vbLf)
                     Else
                         ed.WriteMessage("×" & vbLf)

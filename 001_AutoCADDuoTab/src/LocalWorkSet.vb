@@ -134,7 +134,7 @@ Public Class LocalWorkSet
 			' Sent to the address in SendTo, the broadcast address unless it is set.
 			UDP.Send(New Net.IPEndPoint(UDP.SendToAddress(), UDP.UsePort),
 					 New MessageClass("L", MessageClass.MsgFlags.Online, _
-									  UDP.WorkName, Nothing, "", "", "").CovertToString)
+									  UDP.WorkName, Nothing, "", "", "").ConvertToString)
 			ShowOne = False
 		End If
 	End Sub

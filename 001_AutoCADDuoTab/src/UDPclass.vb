@@ -9,7 +9,7 @@ Imports System.Threading
 Imports System.Net.NetworkInformation
 
 ''' <summary>
-''' One message on the wire. CovertToString writes seven '|'-separated fields in constructor
+''' One message on the wire. ConvertToString writes seven '|'-separated fields in constructor
 ''' order, and ConvertToMessageClass reads them back by position. The two must change together,
 ''' and no field text may contain '|'.
 ''' </summary>
@@ -103,7 +103,7 @@ Public Class MessageClass
     ''' Nothing fields become empty text. For example, a Respond from host PC1 with no tags
     ''' gives "i|1|PC1||||".
     ''' </summary>
-    Friend Function CovertToString() As String
+    Friend Function ConvertToString() As String
         Return Msg1 & "|" & Flags1 & "|" & SenderName1 & "|" & Remarks & "|" & Tag11 & "|" & Tag21 & "|" & Tag31
     End Function
 End Class
@@ -242,7 +242,7 @@ Friend Module UDP
     Private Sub OnlineArrival(ByVal msg As MessageClass, ByVal senderIp As IPAddress)
         ' Answers an Online probe directly to the prober on UsePort. The text "i" only keeps
         ' the message non-empty, so Send does not drop it.
-        Send(New IPEndPoint(senderIp, UsePort), New MessageClass("i", MessageClass.MsgFlags.Respond, WorkName, Nothing).CovertToString)
+        Send(New IPEndPoint(senderIp, UsePort), New MessageClass("i", MessageClass.MsgFlags.Respond, WorkName, Nothing).ConvertToString)
     End Sub
 
 
@@ -326,7 +326,7 @@ Friend Module UDP
             i = i + 1
         Loop Until i > 2
         ipText = ipText & (CInt(ipParts(3)) Or (255 - mask(3)))
-        Send(New IPEndPoint(IPAddress.Parse(ipText), UsePort), New MessageClass(msg, MessageClass.MsgFlags.Message, WorkName, Nothing).CovertToString)
+        Send(New IPEndPoint(IPAddress.Parse(ipText), UsePort), New MessageClass(msg, MessageClass.MsgFlags.Message, WorkName, Nothing).ConvertToString)
     End Sub
 
 End Module
