@@ -16,7 +16,7 @@ Public Class PureNice
 
     End Sub
 
-    Private Sub SeteBar_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub PureNice_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' Hands the foreground back to the main window, so clicking the bar never keeps focus away
         ' from the drawing.
         SetForegroundWindow(Autodesk.AutoCAD.ApplicationServices.Application.MainWindow.Handle)
