@@ -5,24 +5,24 @@ Public Class DllManeger
     Dim Dlls() As String
     Dim Path As String
     Dim RegPath As String = HostApplicationServices.Current.RegistryProductRootKey & "\Applications"
-    Dim KK As Microsoft.Win32.RegistryKey
+    Dim RegKey As Microsoft.Win32.RegistryKey
     Dim TempK() As String
     Dim OldDes As String
-    Private Sub Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DllManeger_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Icon = My.Resources.acad_exe
-        KK = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath)
-        Dim Dlls() As String = KK.GetSubKeyNames()
-        KK.Close()
+        RegKey = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath)
+        Dim Dlls() As String = RegKey.GetSubKeyNames()
+        RegKey.Close()
         Dim arrItem(2) As System.Windows.Forms.ListViewItem.ListViewSubItem
         For Each dll As String In Dlls
             ' Skips this add-in's own key and two other keys. The names are compared in lower
             ' case.
             If LCase(dll) <> "acadappload" And LCase(dll) <> "acmr" And LCase(dll) <> "autocad duotab.dll" Then
                 Dim DllPath As String = RegPath & "\" & dll
-                KK = My.Computer.Registry.CurrentUser.OpenSubKey(DllPath)
+                RegKey = My.Computer.Registry.CurrentUser.OpenSubKey(DllPath)
                 ' Only entries with MANAGED = 1 are listed, so keys without that value stay
                 ' hidden.
-                If KK.GetValue("MANAGED") = 1 Then
+                If RegKey.GetValue("MANAGED") = 1 Then
                     Dim TmpItem = Dlllist.Items.Add(dll)
                     arrItem(0) = New System.Windows.Forms.ListViewItem.ListViewSubItem
                     arrItem(1) = New System.Windows.Forms.ListViewItem.ListViewSubItem
@@ -36,19 +36,18 @@ Public Class DllManeger
                     arrItem(0).Font = Me.Font
                     arrItem(1).Font = Me.Font
                     arrItem(2).Font = Me.Font
-                    arrItem(0).Text = KK.GetValue("LOADER")
-                    arrItem(2).Text = KK.GetValue("LOADCTRLS")
-                    arrItem(1).Text = KK.GetValue("DESCRIPTION")
-                    Dim subitemrows As System.Windows.Forms.ListViewItem.ListViewSubItemCollection = TmpItem.SubItems
-                    subitemrows.AddRange(arrItem)
+                    arrItem(0).Text = RegKey.GetValue("LOADER")
+                    arrItem(2).Text = RegKey.GetValue("LOADCTRLS")
+                    arrItem(1).Text = RegKey.GetValue("DESCRIPTION")
+                    TmpItem.SubItems.AddRange(arrItem)
                 End If
-                KK.Close()
+                RegKey.Close()
             End If
         Next
 
     End Sub
  
-    Private Sub CANcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CanCel.Click
+    Private Sub CanCel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CanCel.Click
         Me.Close()
     End Sub
 
@@ -91,46 +90,46 @@ Public Class DllManeger
             txt.Tag = tmpItem
             Dlllist.Controls.Add(txt)
             txt.Select()
-            AddHandler txt.LostFocus, AddressOf txt_lostF
-            AddHandler txt.KeyDown, AddressOf txt_keyP
+            AddHandler txt.LostFocus, AddressOf txt_LostFocus
+            AddHandler txt.KeyDown, AddressOf txt_KeyDown
 
         End If
     End Sub
-    Private Sub txt_lostF(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
         If sender.Disposing Then Exit Sub
-        Dim iTm As System.Windows.Forms.ListViewItem = sender.tag
-        iTm.SubItems(2).Text = sender.text
-        KK = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath & "\" & iTm.Text, True)
-        KK.SetValue("DESCRIPTION", sender.text, Microsoft.Win32.RegistryValueKind.String)
-        KK.Close()
+        Dim item As System.Windows.Forms.ListViewItem = sender.tag
+        item.SubItems(2).Text = sender.text
+        RegKey = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath & "\" & item.Text, True)
+        RegKey.SetValue("DESCRIPTION", sender.text, Microsoft.Win32.RegistryValueKind.String)
+        RegKey.Close()
         sender.dispose()
     End Sub
-    Private Sub txt_keyP(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txt_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         ' 27 is Esc (cancel) and 13 is Enter (commit).
-        If e.KeyValue = 27 Then
+        If e.KeyValue = Keys.Escape Then
             ' The original text is put back before the box is disposed, so the box never holds the
             ' abandoned edit.
             sender.text = OldDes
             sender.dispose()
-        ElseIf e.KeyValue = 13 Then
-            Dim iTm As System.Windows.Forms.ListViewItem = sender.tag
-            iTm.SubItems(2).Text = sender.text
-            KK = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath & "\" & iTm.Text, True)
-            KK.SetValue("DESCRIPTION", sender.text, Microsoft.Win32.RegistryValueKind.String)
-            KK.Close()
+        ElseIf e.KeyValue = Keys.Enter Then
+            Dim item As System.Windows.Forms.ListViewItem = sender.tag
+            item.SubItems(2).Text = sender.text
+            RegKey = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath & "\" & item.Text, True)
+            RegKey.SetValue("DESCRIPTION", sender.text, Microsoft.Win32.RegistryValueKind.String)
+            RegKey.Close()
             sender.dispose()
         End If
     End Sub
 
     Private Sub DelDll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelDll.Click
         ' 6 is the Yes result.
-        If MsgBox("确定删除该 " & Dlllist.SelectedItems.Count & " 个插件？", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = 6 Then
-            KK = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath, True)
+        If MsgBox("确定删除该 " & Dlllist.SelectedItems.Count & " 个插件？", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+            RegKey = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath, True)
             For Each itm As ListViewItem In Dlllist.SelectedItems
-                KK.DeleteSubKeyTree(itm.Text)
+                RegKey.DeleteSubKeyTree(itm.Text)
                 itm.Remove()
             Next
-            KK.Close()
+            RegKey.Close()
         End If
     End Sub
 
@@ -152,7 +151,7 @@ Public Class DllManeger
             Dim arrItem(2) As System.Windows.Forms.ListViewItem.ListViewSubItem
             Dim SubK As Microsoft.Win32.RegistryKey
             Dim Dllname As String
-            KK = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath, True)
+            RegKey = My.Computer.Registry.CurrentUser.OpenSubKey(RegPath, True)
             For Each dllpath As String In d.FileNames
                 ' The file name with its extension becomes the registry key name. A DLL whose name
                 ' matches a listed one in any case is refused, even if it is in another folder.
@@ -163,11 +162,11 @@ Public Class DllManeger
                         GoTo skip
                     End If
                 Next
-                SubK = KK.CreateSubKey(Dllname)
+                SubK = RegKey.CreateSubKey(Dllname)
                 SubK.SetValue("DESCRIPTION", "未指定", Microsoft.Win32.RegistryValueKind.String)
                 SubK.SetValue("LOADCTRLS", 14, Microsoft.Win32.RegistryValueKind.DWord)
                 SubK.SetValue("LOADER", dllpath, Microsoft.Win32.RegistryValueKind.String)
-                ' MANAGED = 1 is what lets this entry pass the filter in Main_Load next time.
+                ' MANAGED = 1 is what lets this entry pass the filter in DllManeger_Load next time.
                 SubK.SetValue("MANAGED", 1, Microsoft.Win32.RegistryValueKind.DWord)
                 SubK.Close()
                 Dim TmpItem = Dlllist.Items.Add(Dllname)
@@ -184,11 +183,10 @@ Public Class DllManeger
                 ' Shows the same 14 that was written to LOADCTRLS.
                 arrItem(2).Text = 14
                 arrItem(1).Text = "未指定"
-                Dim subitemrows As System.Windows.Forms.ListViewItem.ListViewSubItemCollection = TmpItem.SubItems
-                subitemrows.AddRange(arrItem)
+                TmpItem.SubItems.AddRange(arrItem)
 skip:
             Next
-            KK.Close()
+            RegKey.Close()
         End If
     End Sub
 
