@@ -9,9 +9,8 @@ Public Class BakManagerForm
     End Sub
 
     Private Sub Panel1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint, Panel2.Paint, Panel3.Paint
-        Dim g As Graphics = e.Graphics
         ' One pixel less keeps the right and bottom edges inside the control.
-        g.DrawRectangle(New Pen(Color.FromArgb(196, 196, 196)), 0, 0, sender.Width - 1, sender.Height - 1)
+        e.Graphics.DrawRectangle(New Pen(Color.FromArgb(196, 196, 196)), 0, 0, sender.Width - 1, sender.Height - 1)
     End Sub
 
     Private Sub loadFile()
@@ -50,8 +49,7 @@ Public Class BakManagerForm
                 subItems(1).Text = BtoGB(finfo.Length)
                 ' This collection wraps item, so AddRange appends the modified-time and size
                 ' columns to item itself.
-                Dim subItemCollection As System.Windows.Forms.ListViewItem.ListViewSubItemCollection = item.SubItems
-                subItemCollection.AddRange(subItems)
+                item.SubItems.AddRange(subItems)
             Next
         End If
     End Sub
@@ -94,7 +92,7 @@ Public Class BakManagerForm
         Dim res As MsgBoxResult = MsgBox("确定删除该 " & BakList.SelectedItems.Count & " 个备份？", _
         MsgBoxStyle.Question + MsgBoxStyle.YesNo)
         If res = MsgBoxResult.Yes Then
-            Dim sucnum As Integer = BakList.SelectedItems.Count
+            Dim totalnum As Integer = BakList.SelectedItems.Count
             Dim failnum As Integer = 0
             For i As Integer = 0 To BakList.SelectedItems.Count - 1
                 Try
@@ -107,7 +105,7 @@ Public Class BakManagerForm
                     failnum = failnum + 1
                 End Try
             Next
-            MsgBox("共删除 " & sucnum - failnum & " 个备份， " & failnum & " 个暂时不能删除。", MsgBoxStyle.Information)
+            MsgBox("共删除 " & totalnum - failnum & " 个备份， " & failnum & " 个暂时不能删除。", MsgBoxStyle.Information)
         End If
     End Sub
 
