@@ -15,12 +15,12 @@ Friend Class AutoSweeperClass
 
     Public Shared Function GetASStyle() As ASHandleStyle
         Dim RegKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll")
-        Dim t As Object = RegKey.GetValue("AutoSweeperHandle", 0)
+        Dim StyleValue As Object = RegKey.GetValue("AutoSweeperHandle", 0)
         RegKey.Close()
         ' Any value other than 1 or 2, including a missing one, means Clear.
-        If (t = 1) Then
+        If (StyleValue = 1) Then
             Return ASHandleStyle.SendToBin
-        ElseIf (t = 2) Then
+        ElseIf (StyleValue = 2) Then
             Return ASHandleStyle.Rename
         Else
             Return ASHandleStyle.Clear
@@ -28,19 +28,19 @@ Friend Class AutoSweeperClass
     End Function
     Public Shared Function GetASFile() As String()
         Dim RegKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll")
-        Dim t As String = RegKey.GetValue("AutoSweeper", "").ToString
+        Dim Patterns As String = RegKey.GetValue("AutoSweeper", "").ToString
         RegKey.Close()
         ' Empty entries are dropped, so a missing value yields no patterns and nothing is swept.
-        Return t.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
+        Return Patterns.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
     End Function
-    Public Shared Function FindFileAndTryDel(ByVal source As String, ByVal ss() As String) As String()
+    Public Shared Function FindFileAndTryDel(ByVal source As String, ByVal patterns() As String) As String()
         Dim ErrorString As String = String.Empty
         Dim SuccessString As String = String.Empty
-        For Each inss As String In ss
+        For Each pattern As String In patterns
             ' "@me" stands for the drawing's name without extension, so a pattern like "@me.bak"
             ' matches only this drawing's leftovers.
-            inss = inss.Replace("@me", GetFileNameWithoutExtension(source))
-            Dim files() As String = GetFiles(GetParent(source).FullName, inss, SearchOption.TopDirectoryOnly)
+            pattern = pattern.Replace("@me", GetFileNameWithoutExtension(source))
+            Dim files() As String = GetFiles(GetParent(source).FullName, pattern, SearchOption.TopDirectoryOnly)
             For Each file As String In files
                 Try
                     Select Case Com.ASHStyle
