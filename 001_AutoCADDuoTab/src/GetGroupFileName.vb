@@ -1,7 +1,6 @@
 Imports Microsoft.Win32
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.ApplicationServices
-Imports AutoCAD_DuoTab.AcadExtensionFunc
 Public Class GetGroupFileName
     Friend KeyName As String = ""
     Private Sub CeTextbox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CeTextbox1.KeyDown
@@ -22,14 +21,14 @@ Public Class GetGroupFileName
 
     Private Sub CeButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CeButton1.Click
         Dim Key As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey + "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
-        Dim Values As String() = Key.GetValueNames()
-        For n As Integer = 0 To Values.Length - 1
-            Dim tmp As String() = Key.GetValue(Values(n)).ToString.Split("|"c)
+        Dim ValueNames As String() = Key.GetValueNames()
+        For n As Integer = 0 To ValueNames.Length - 1
+            Dim Fields As String() = Key.GetValue(ValueNames(n)).ToString.Split("|"c)
             ' Only values with a separator count; the first field is the group name.
-            If tmp.Length > 1 AndAlso tmp(0) = CeTextbox1.Text Then
+            If Fields.Length > 1 AndAlso Fields(0) = CeTextbox1.Text Then
                 If MsgBox("存在相同的文件组名称，是否覆盖？", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "提示") = MsgBoxResult.Yes Then
                     ' KeyName stays empty when no match is found, meaning a new entry.
-                    KeyName = Values(n)
+                    KeyName = ValueNames(n)
                     Me.DialogResult = System.Windows.Forms.DialogResult.OK
                     Me.Close()
                     Exit Sub
