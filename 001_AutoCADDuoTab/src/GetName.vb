@@ -10,13 +10,13 @@ Public Class GetName
         Me.CheckName = CheckName
         Me.DialogResult = DialogResult.None
     End Sub
-    Private SName1 As String
+    Private _SName As String
     Property SName() As String
         Get
-            Return SName1
+            Return _SName
         End Get
         Set(ByVal Value As String)
-            SName1 = Value
+            _SName = Value
         End Set
     End Property
 
