@@ -32,8 +32,8 @@ Public Class GetRemarkName
         Else
             ' The extension is the text after the last dot of the original name. For example,
             ' "b.v2.dwg" gives "dwg".
-            Dim S() As String = OrName.Text.Split(".")
-            Tbn.Remarks = RemarkName.Text & "." & S(S.Length - 1)
+            Dim NameParts() As String = OrName.Text.Split("."c)
+            Tbn.Remarks = RemarkName.Text & "." & NameParts(NameParts.Length - 1)
         End If
         Me.Close()
     End Sub
