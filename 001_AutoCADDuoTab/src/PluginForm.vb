@@ -13,14 +13,14 @@ Public Class PluginForm
 
         ' The last two menu items are left out; with two or fewer items the loop does not run.
         For i As Integer = 0 To Com.TP.pluginMenu.Items.Count - 3
-            Dim pluginMenu As ToolStripMenuItem = Com.TP.pluginMenu.Items(i)
+            Dim PluginMenuItem As ToolStripMenuItem = Com.TP.pluginMenu.Items(i)
             Dim Pitem As New ListViewItem
             Pitem.Text = i + 1
-            Pitem.SubItems.Add(pluginMenu.Text)
+            Pitem.SubItems.Add(PluginMenuItem.Text)
             ' Tag must start with PluginPath; only the rest is shown, e.g. ...\AutoCAD DuoTab
             ' Plugin\A\A.dll gives A\A.dll.
-            Pitem.SubItems.Add(pluginMenu.Tag.ToString.Substring(PluginPath.Length, CStr(pluginMenu.Tag).Length - PluginPath.Length))
-            Dim PInfo As Microsoft.VisualBasic.ApplicationServices.AssemblyInfo = PluginClass.GetPlugInfo(pluginMenu.Tag)
+            Pitem.SubItems.Add(PluginMenuItem.Tag.ToString.Substring(PluginPath.Length, CStr(PluginMenuItem.Tag).Length - PluginPath.Length))
+            Dim PInfo As Microsoft.VisualBasic.ApplicationServices.AssemblyInfo = PluginClass.GetPlugInfo(PluginMenuItem.Tag)
             Pitem.SubItems.AddRange({PInfo.CompanyName, PInfo.Version.ToString, PInfo.Description})
             Me.PluginList.Items.Add(Pitem)
         Next
