@@ -155,18 +155,18 @@ Partial Public Class DocumentsTabPanel
 
 
             Dim vs As String() = C.GetValueNames
-            Dim num As Integer = vs.Length
-            For i As Int16 = 0 To num - 1
+            Dim count As Integer = vs.Length
+            For i As Int16 = 0 To count - 1
                 ' An already stored path skips the write below but still runs the timer and the
                 ' message after Done.
                 If (L = C.GetValue(vs(i))) Then C.Close() : GoTo Done '有就走,显然已经有文件在收藏中了
             Next
             ' Value names take the current value count padded to three digits, so 3 existing
             ' values give "Stick003", or the next number not taken after an entry was removed.
-            Do While Array.IndexOf(vs, "Stick" & Format(num, "000")) >= 0
-                num += 1
+            Do While Array.IndexOf(vs, "Stick" & Format(count, "000")) >= 0
+                count += 1
             Loop
-            C.SetValue("Stick" & (Format(num, "000")), L)
+            C.SetValue("Stick" & (Format(count, "000")), L)
             C.Close()
         Else
             Dim ap() As ToolstripButtonWithCloseButton = {}
@@ -182,14 +182,14 @@ Partial Public Class DocumentsTabPanel
                     (Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
 
                     Dim vs As String() = Key.GetValueNames
-                    Dim num As Integer = vs.Length
-                    For i As Int16 = 0 To num - 1
+                    Dim count As Integer = vs.Length
+                    For i As Int16 = 0 To count - 1
                         If (L = Key.GetValue(vs(i))) Then Key.Close() : GoTo NextItem
                     Next
-                    Do While Array.IndexOf(vs, "Stick" & Format(num, "000")) >= 0
-                        num += 1
+                    Do While Array.IndexOf(vs, "Stick" & Format(count, "000")) >= 0
+                        count += 1
                     Loop
-                    Key.SetValue("Stick" & (Format(num, "000")), L)
+                    Key.SetValue("Stick" & (Format(count, "000")), L)
                     Key.Close()
                 End If
 NextItem:
@@ -200,18 +200,18 @@ NextItem:
         End If
 Done:
         Try
-            ' T is Nothing before the first animation, so Dispose sits in a Try; disposing also
+            ' AniTimer is Nothing before the first animation, so Dispose sits in a Try; disposing also
             ' stops any animation still running.
-            T.Dispose()
+            AniTimer.Dispose()
         Catch ex As Exception
         End Try
 
-        T = New Timer
-        T.Interval = 40
-        AddHandler T.Tick, AddressOf ticked5
-        ' XX restarts at zero for every new animation.
-        XX = 0.0
-        T.Start()
+        AniTimer = New Timer
+        AniTimer.Interval = 40
+        AddHandler AniTimer.Tick, AddressOf FlashWorkGroup_Tick
+        ' AniStep restarts at zero for every new animation.
+        AniStep = 0.0
+        AniTimer.Start()
 
         Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf & "选定文件已添加到收藏夹" & vbLf)
 
@@ -363,16 +363,16 @@ Done:
     Private Sub ExtraEdit_Opening(ByVal sender As Object, ByVal e As CancelEventArgs) Handles ExtraEdit.Opening
         If ShowMenuAni Then
             Try
-                T.Dispose()
+                AniTimer.Dispose()
             Catch ex As Exception
             End Try
-            ' The menu opens nearly transparent and ticked6 runs every 20 ms.
+            ' The menu opens nearly transparent and FadeInExtraEdit_Tick runs every 20 ms.
             ExtraEdit.Opacity = 0.1
-            T = New Timer
-            T.Interval = 20
-            AddHandler T.Tick, AddressOf ticked6
-            XX = 0.0
-            T.Start()
+            AniTimer = New Timer
+            AniTimer.Interval = 20
+            AddHandler AniTimer.Tick, AddressOf FadeInExtraEdit_Tick
+            AniStep = 0.0
+            AniTimer.Start()
         End If
     End Sub
     Private Sub CmdEditer_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmdEditer.Click
@@ -453,15 +453,15 @@ Done:
         DeltY = (Rmenu.Height - IniRmenuSize(1)) \ 10
 
         Try
-            T.Dispose()
+            AniTimer.Dispose()
         Catch ex As Exception
         End Try
 
-        T = New Timer
-        T.Interval = 10
-        AddHandler T.Tick, AddressOf ticked9
-        XX = 0.0
-        T.Start()
+        AniTimer = New Timer
+        AniTimer.Interval = 10
+        AddHandler AniTimer.Tick, AddressOf GrowRmenu_Tick
+        AniStep = 0.0
+        AniTimer.Start()
 
     End Sub
 

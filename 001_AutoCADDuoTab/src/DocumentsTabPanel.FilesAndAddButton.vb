@@ -31,13 +31,13 @@ Partial Public Class DocumentsTabPanel
     ''' Grows the menu's visible region by DeltX and DeltY per tick for 10 ticks. After that it
     ''' shows the full menu and stops.
     ''' </summary>
-    Private Sub ticked9(sender As Object, e As EventArgs)
-        If XX >= 10 Then
+    Private Sub GrowRmenu_Tick(sender As Object, e As EventArgs)
+        If AniStep >= 10 Then
             RMenu.Region = New Region(New Rectangle(0, 0, RMenu.Width, RMenu.Height))
-            T.Stop()
+            AniTimer.Stop()
         Else
-            XX += 1
-            RMenu.Region = New Region(New Rectangle(0, 0, IniRmenuSize(0) + DeltX * XX, IniRmenuSize(1) + DeltY * XX))
+            AniStep += 1
+            RMenu.Region = New Region(New Rectangle(0, 0, IniRmenuSize(0) + DeltX * AniStep, IniRmenuSize(1) + DeltY * AniStep))
         End If
 
     End Sub
@@ -110,18 +110,18 @@ Partial Public Class DocumentsTabPanel
     Private Sub SysDwg_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles SysDwg.Opening
         If ShowMenuAni Then
             ' Disposes the previous animation timer so only one runs. The Try covers the first
-            ' opening, when T is still Nothing.
+            ' opening, when AniTimer is still Nothing.
             Try
-                T.Dispose()
+                AniTimer.Dispose()
             Catch ex As Exception
 
             End Try
             SysDwg.Opacity = 0.1
-            T = New Timer
-            T.Interval = 20
-            AddHandler T.Tick, AddressOf ticked7
-            XX = 0
-            T.Start()
+            AniTimer = New Timer
+            AniTimer.Interval = 20
+            AddHandler AniTimer.Tick, AddressOf FadeInSysDwg_Tick
+            AniStep = 0
+            AniTimer.Start()
         Else
             SysDwg.Opacity = 1
         End If

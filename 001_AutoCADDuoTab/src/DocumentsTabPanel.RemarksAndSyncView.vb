@@ -253,19 +253,19 @@ Partial Public Class DocumentsTabPanel
         End If
         reg.Close()
         Try
-            ' Disposing the old timer stops any animation still running. On the first call T is
+            ' Disposing the old timer stops any animation still running. On the first call AniTimer is
             ' Nothing and the error is ignored.
-            T.Dispose()
+            AniTimer.Dispose()
         Catch ex As Exception
 
         End Try
-        T = New System.Windows.Forms.Timer
-        ' Ticks every 40 ms, about 25 frames a second. XX is the animation progress that ticked5
+        AniTimer = New System.Windows.Forms.Timer
+        ' Ticks every 40 ms, about 25 frames a second. AniStep is the animation progress that FlashWorkGroup_Tick
         ' starts from 0.
-        T.Interval = 40
-        AddHandler T.Tick, AddressOf ticked5
-        XX = 0
-        T.Start()
+        AniTimer.Interval = 40
+        AddHandler AniTimer.Tick, AddressOf FlashWorkGroup_Tick
+        AniStep = 0
+        AniTimer.Start()
     End Sub
     Private Sub GetRemarkName(ByVal tbn As ToolstripButtonWithCloseButton)
         If SaveRemarkName = True Then
@@ -311,16 +311,16 @@ Partial Public Class DocumentsTabPanel
         End Try
 
         Try
-            T.Dispose()
+            AniTimer.Dispose()
         Catch ex As Exception
 
         End Try
 
-        T = New System.Windows.Forms.Timer
-        T.Interval = 40
-        AddHandler T.Tick, AddressOf ticked5
-        XX = 0
-        T.Start()
+        AniTimer = New System.Windows.Forms.Timer
+        AniTimer.Interval = 40
+        AddHandler AniTimer.Tick, AddressOf FlashWorkGroup_Tick
+        AniStep = 0
+        AniTimer.Start()
         ' Clearing the drag tab also ends the preview that DragTips draws.
         DragTbn = Nothing
         DocsPanels.Refresh()

@@ -31,8 +31,8 @@ Partial Public Class DocumentsTabPanel
     Dim DragTbn, DragTargetTbn, SrollTargetTbn As ToolstripButtonWithCloseButton
 
     Dim Panel2Scroll As Timer
-    Dim T As Timer
-    Dim XX As Double
+    Dim AniTimer As Timer
+    Dim AniStep As Double
 
     Friend Sub Panel2Scroll2Tbn()
 
@@ -509,17 +509,17 @@ Partial Public Class DocumentsTabPanel
         If ShowMenuAni Then
 
             Try
-                T.Dispose()
+                AniTimer.Dispose()
             Catch ex As Exception
             End Try
-            ' The fade starts at 0.1 and adds 0.1 on each of ten 20 ms ticks. XX is reset first
-            ' because ticked3, ticked6 and ticked7 share XX and T.
+            ' The fade starts at 0.1 and adds 0.1 on each of ten 20 ms ticks. AniStep is reset first
+            ' because FadeInMainMenu_Tick, FadeInExtraEdit_Tick and FadeInSysDwg_Tick share AniStep and AniTimer.
             MainMenu.DropDown.Opacity = 0.1
-            T = New Timer
-            T.Interval = 20
-            AddHandler T.Tick, AddressOf ticked3
-            XX = 0
-            T.Start()
+            AniTimer = New Timer
+            AniTimer.Interval = 20
+            AddHandler AniTimer.Tick, AddressOf FadeInMainMenu_Tick
+            AniStep = 0
+            AniTimer.Start()
 
         End If
 
@@ -529,8 +529,8 @@ Partial Public Class DocumentsTabPanel
 
         If ShowMenuAni Then
             Try
-                ' Disposing T stops a fade that is still running when the menu closes.
-                T.Dispose()
+                ' Disposing AniTimer stops a fade that is still running when the menu closes.
+                AniTimer.Dispose()
             Catch ex As Exception
             End Try
         End If
@@ -538,35 +538,35 @@ Partial Public Class DocumentsTabPanel
     End Sub
 
 
-    Private Sub ticked6(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FadeInExtraEdit_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        If XX < 10 Then
-            XX += 1
+        If AniStep < 10 Then
+            AniStep += 1
             ExtraEdit.Opacity += 0.1
         Else
-            T.Stop()
+            AniTimer.Stop()
         End If
 
     End Sub
 
-    Private Sub ticked7(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FadeInSysDwg_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        If XX < 10 Then
-            XX += 1
+        If AniStep < 10 Then
+            AniStep += 1
             SysDwg.Opacity += 0.1
         Else
-            T.Stop()
+            AniTimer.Stop()
         End If
 
     End Sub
 
-    Private Sub ticked3(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FadeInMainMenu_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        If XX < 10 Then
-            XX += 1
+        If AniStep < 10 Then
+            AniStep += 1
             MainMenu.DropDown.Opacity += 0.1
         Else
-            T.Stop()
+            AniTimer.Stop()
         End If
 
     End Sub

@@ -15,12 +15,12 @@ Partial Public Class DocumentsTabPanel
     Friend Sub DelDocs(ByVal s1 As String)
         ' Removes the crash-recovery entry for this drawing; DeleteValue throws when no such value
         ' exists, and that is ignored.
-        crashs = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\" & "AutoCAD Duotab.dll\CrashDeal", True)
+        crashKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\" & "AutoCAD Duotab.dll\CrashDeal", True)
         Try
-            crashs.DeleteValue(s1)
+            crashKey.DeleteValue(s1)
         Catch ex As Exception
         End Try
-        If crashs IsNot Nothing Then crashs.Close()
+        If crashKey IsNot Nothing Then crashKey.Close()
         Dim SdiMode As Integer = CInt(Application.GetSystemVariable("SDI"))
         If SdiMode = 0 Then
             ' Only the first tab whose document has an empty name, or throws when its Name is
@@ -60,7 +60,7 @@ Partial Public Class DocumentsTabPanel
         MouseMiddlePoint = e.Location             '当前按下位置
         Panel2Left = Panel2.Left
         MouseMiddleTbn = CType(sender, ToolstripButtonWithCloseButton)
-        PO = Control.MousePosition
+        MouseDownPosition = Control.MousePosition
         If e.Button = MouseButtons.Left Then
             If Control.ModifierKeys = Keys.Control Then
                 CType(sender, ToolstripButtonWithCloseButton).Choosed = Not CType(sender, ToolstripButtonWithCloseButton).Choosed
@@ -91,7 +91,7 @@ Partial Public Class DocumentsTabPanel
                     Panel2.Left = Panel2Left
                 Else
                     '拖拽处理
-                    If Point2Point(PO, Control.MousePosition) > 2 Then
+                    If Point2Point(MouseDownPosition, Control.MousePosition) > 2 Then
 
                         ' Offers the drawing's name as a file-drop list with Copy only; DoDragDrop
                         ' does not return until the drop ends.
@@ -114,7 +114,7 @@ Partial Public Class DocumentsTabPanel
 
             ' If the pointer moved more than 2 since the press, the right button was used to
             ' scroll the tabs, so no menu is shown.
-            If Point2Point(PO, Control.MousePosition) > 2 Then Exit Sub
+            If Point2Point(MouseDownPosition, Control.MousePosition) > 2 Then Exit Sub
 
             Pare = CType(sender, ToolstripButtonWithCloseButton)
             ' Right-clicking a tab outside the multi-selection drops the whole selection; only the
@@ -268,7 +268,7 @@ Partial Public Class DocumentsTabPanel
             If MidClose AndAlso Not sender.CloseLock Then
                 ' Middle-click closes only when the pointer has moved less than 2, so a
                 ' middle-button scroll does not close the tab.
-                If Point2Point(PO, Control.MousePosition) < 2 Then
+                If Point2Point(MouseDownPosition, Control.MousePosition) < 2 Then
 #Region "关闭"
                     If sender.choosed = False Then
                         '如果不是选择状态
@@ -424,9 +424,9 @@ Partial Public Class DocumentsTabPanel
             Next
             ' Records the newly active drawing's name as "Opened" under CrashDeal; DelDocs removes
             ' the value again.
-            crashs = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\" & "AutoCAD Duotab.dll\CrashDeal", True)
-            crashs.SetValue(s.Name, "Opened")
-            crashs.Close()
+            crashKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\" & "AutoCAD Duotab.dll\CrashDeal", True)
+            crashKey.SetValue(s.Name, "Opened")
+            crashKey.Close()
         Catch ex As Exception
         End Try
         Try

@@ -86,44 +86,44 @@ Partial Public Class DocumentsTabPanel
         ' from 0.1.
         If ShowMenuAni Then
             Try
-                ' Any earlier timer is disposed first; on the first open T is Nothing and the Try
+                ' Any earlier timer is disposed first; on the first open AniTimer is Nothing and the Try
                 ' absorbs the error.
-                T.Dispose()
+                AniTimer.Dispose()
             Catch ex As Exception
             End Try
 
             Rmenu.Opacity = 0.1
-            T = New Timer()
-            T.Interval = 20 'ms
-            ' T and XX are shared with ticked5, so starting one animation ends the other.
-            AddHandler T.Tick, AddressOf ticked2
-            XX = 0
-            T.Start()
+            AniTimer = New Timer()
+            AniTimer.Interval = 20 'ms
+            ' AniTimer and AniStep are shared with FlashWorkGroup_Tick, so starting one animation ends the other.
+            AddHandler AniTimer.Tick, AddressOf FadeInRmenu_Tick
+            AniStep = 0
+            AniTimer.Start()
         End If
 
     End Sub
-    Private Sub ticked2(ByVal sender As Object, ByVal e As System.EventArgs)
-        If XX >= 10 Then
-            T.Stop()
+    Private Sub FadeInRmenu_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+        If AniStep >= 10 Then
+            AniTimer.Stop()
 
         Else
-            XX += 1
+            AniStep += 1
             Rmenu.Opacity += 0.1
         End If
     End Sub
     ''' <summary>
-    ''' Steps the WorkGroup image up to WG(3) and back down, then shows WG(0) and stops once XX
+    ''' Steps the WorkGroup image up to WG(3) and back down, then shows WG(0) and stops once AniStep
     ''' reaches 6.
     ''' </summary>
-    Private Sub ticked5(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FlashWorkGroup_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        If XX = 6 Then
+        If AniStep = 6 Then
             WorkGroup.Image = WG(0)
-            T.Stop()
+            AniTimer.Stop()
         Else
-            XX += 1
+            AniStep += 1
 
-            Select Case XX
+            Select Case AniStep
                 Case 0
                     WorkGroup.Image = WG(0)
                 Case 1, 5
@@ -193,7 +193,7 @@ Partial Public Class DocumentsTabPanel
 
         ShowSysPro.Visible = True
         Try
-            T.Dispose()
+            AniTimer.Dispose()
         Catch ex As Exception
         End Try
 
@@ -531,7 +531,7 @@ Partial Public Class DocumentsTabPanel
 #End Region
 
 #Region "崩溃"
-    Dim crashs As Microsoft.Win32.RegistryKey
+    Dim crashKey As Microsoft.Win32.RegistryKey
 
     ''' <summary>
     ''' Value names under CrashDeal are file paths; a name counts as a path only if it contains a folder.
@@ -540,13 +540,13 @@ Partial Public Class DocumentsTabPanel
     Private Sub LoadCrashfiles()
 
 
-        crashs = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey + "\Applications\AutoCAD Duotab.dll", True).CreateSubKey("CrashDeal")
-        Dim n As Short = crashs.GetValueNames.Length
+        crashKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey + "\Applications\AutoCAD Duotab.dll", True).CreateSubKey("CrashDeal")
+        Dim n As Short = crashKey.GetValueNames.Length
         If n = 0 Then
             Crashdeal.Enabled = False
         Else
             Dim One As ToolStripItem
-            Dim names As String() = crashs.GetValueNames
+            Dim names As String() = crashKey.GetValueNames
             For I As Integer = 0 To names.Length - 1
                 ' Only paths that still exist on disk get a menu entry.
                 If names(I).Contains(IO.Path.DirectorySeparatorChar) AndAlso File.Exists(names(I)) Then
@@ -558,7 +558,7 @@ Partial Public Class DocumentsTabPanel
             Next
             Crashdeal.Enabled = True
         End If
-        crashs.Close()
+        crashKey.Close()
         ' CrashFiles holds two fixed items ahead of the file entries, so a count of 2 means no
         ' crash file is left to open.
         If CrashFiles.Items.Count = 2 Then

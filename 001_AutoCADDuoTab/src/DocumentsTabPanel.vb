@@ -48,7 +48,7 @@ Partial Public Class DocumentsTabPanel
     Private ActiveTbn1 As ToolstripButtonWithCloseButton
     Friend OneHide, HideMenu, IsShowFileIcon, ShowVer, ShowCloseButton, ShortLab, ShortLabLength, HideExtension, MidClose As Boolean
     Friend Averagewidth, MaxLabLength As Integer
-    Private MouseMiddlePoint, PO As Point
+    Private MouseMiddlePoint, MouseDownPosition As Point
     Private MouseMiddleTbn As ToolstripButtonWithCloseButton
     Private DropFile As DataObject
     Private PreCheck, IsDropping, NeedInit As Boolean
@@ -223,10 +223,10 @@ Partial Public Class DocumentsTabPanel
             c.Checked = True
             c.AutoToolTip = False
             ActiveTbn = c
-            ' Edits mark the tab changed through Nots, and finished commands refresh it after a
-            ' save through Sats.
-            AddHandler d.Database.ObjectModified, AddressOf Nots
-            AddHandler d.CommandEnded, AddressOf Sats
+            ' Edits mark the tab changed through Database_ObjectModified, and finished commands refresh it after a
+            ' save through Document_CommandEnded.
+            AddHandler d.Database.ObjectModified, AddressOf Database_ObjectModified
+            AddHandler d.CommandEnded, AddressOf Document_CommandEnded
             AddHandler d.CommandWillStart, AddressOf StartCommand
             AddHandler d.Editor.PointMonitor, AddressOf BuffTipsClass.ed_PointMonitor
             GestureClass.AddGesture(d.Window.Handle)
@@ -270,20 +270,20 @@ Partial Public Class DocumentsTabPanel
 
         c.Padding = BTpadding
         If ShowDataChange Then
-            Dim stri As String
-            stri = My.Computer.FileSystem.GetParentPath(s.Name)
-            If stri.Contains(IO.Path.DirectorySeparatorChar) Then
+            Dim folder As String
+            folder = My.Computer.FileSystem.GetParentPath(s.Name)
+            If folder.Contains(IO.Path.DirectorySeparatorChar) Then
                 ' Walk backwards to find the last tab whose drawing is in the same folder, and
                 ' insert after it so drawings from one folder stay together. Names without a folder
                 ' are not on disk, so they are never grouped and go to the end.
-                For num As Integer = DocsPanels.Items.Count - 1 To 0 Step -1
-                    Dim doc As Document = DirectCast(DocsPanels.Items(num).Tag.doc, Document)
-                    Dim strr As String
-                    strr = My.Computer.FileSystem.GetParentPath(doc.Name)
-                    If strr.Contains(IO.Path.DirectorySeparatorChar) AndAlso strr = stri Then
-                        DocsPanels.Items.Insert(num + 1, CType(c, ToolStripItem))
+                For i As Integer = DocsPanels.Items.Count - 1 To 0 Step -1
+                    Dim doc As Document = DirectCast(DocsPanels.Items(i).Tag.doc, Document)
+                    Dim tabFolder As String
+                    tabFolder = My.Computer.FileSystem.GetParentPath(doc.Name)
+                    If tabFolder.Contains(IO.Path.DirectorySeparatorChar) AndAlso tabFolder = folder Then
+                        DocsPanels.Items.Insert(i + 1, c)
                         ' Jump past the fallback Add below so the tab is not added twice.
-                        GoTo sad
+                        GoTo TabAdded
                     End If
                 Next
                 DocsPanels.Items.Add(c)
@@ -293,20 +293,20 @@ Partial Public Class DocumentsTabPanel
         Else
             DocsPanels.Items.Add(c)
         End If
-sad:
+TabAdded:
         GetRemarkName(c)
         c.ActiveDoc = True
         c.Checked = True
-        AddHandler s.Database.ObjectModified, AddressOf Nots
-        AddHandler s.CommandEnded, AddressOf Sats
+        AddHandler s.Database.ObjectModified, AddressOf Database_ObjectModified
+        AddHandler s.CommandEnded, AddressOf Document_CommandEnded
         AddHandler s.CommandWillStart, AddressOf StartCommand
         AddHandler s.Editor.PointMonitor, AddressOf BuffTipsClass.ed_PointMonitor
         ' The key is opened for writing. The value name is the drawing's full path and the data is
         ' "Opened", so one entry is kept per file. OpenSubKey returns Nothing if CrashDeal is
         ' missing, and SetValue would then throw outside any Try.
-        crashs = My.Computer.Registry.CurrentUser.OpenSubKey(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\CrashDeal", True)
-        crashs.SetValue(s.Name, "Opened")
-        crashs.Close()
+        crashKey = My.Computer.Registry.CurrentUser.OpenSubKey(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\CrashDeal", True)
+        crashKey.SetValue(s.Name, "Opened")
+        crashKey.Close()
         ' A failed thumbnail is ignored so that the tab, its handlers and the gesture hook are
         ' still set up.
         Try
@@ -317,7 +317,7 @@ sad:
         GestureClass.AddGesture(s.Window.Handle)
 
     End Sub
-    Private Sub Nots(ByVal sender As Object, ByVal e As Autodesk.AutoCAD.DatabaseServices.ObjectEventArgs)
+    Private Sub Database_ObjectModified(ByVal sender As Object, ByVal e As Autodesk.AutoCAD.DatabaseServices.ObjectEventArgs)
         ' Each tooltip step has its own Try, so a failure in one does not skip the other or the
         ' change mark.
         Try
@@ -337,7 +337,7 @@ sad:
     End Sub
 
 
-    Private Sub Sats(ByVal sender As Object, ByVal e As Autodesk.AutoCAD.ApplicationServices.CommandEventArgs)
+    Private Sub Document_CommandEnded(ByVal sender As Object, ByVal e As Autodesk.AutoCAD.ApplicationServices.CommandEventArgs)
         Dim s As String
 
         ' Substring matching catches every command containing SAVE or NEW, e.g. QSAVE and SAVEAS,
