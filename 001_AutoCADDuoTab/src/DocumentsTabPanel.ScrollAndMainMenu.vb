@@ -42,10 +42,9 @@ Partial Public Class DocumentsTabPanel
             Exit Sub
         End If
 
-        Dim tbnBounds As Rectangle = SrollTargetTbn.Bounds
         ' The visible part of Panel2 runs from -Panel2.Left to Panel1.Width - Panel2.Left, in
         ' Panel2 coordinates. A tab that lies fully inside that span needs no animation.
-        If tbnBounds.X >= -Panel2.Left + DocsPanels.Padding.Left And SrollTargetTbn.Bounds.Right <= Panel1.Width - Panel2.Left - DocsPanels.Padding.Right Then
+        If SrollTargetTbn.Bounds.X >= -Panel2.Left + DocsPanels.Padding.Left And SrollTargetTbn.Bounds.Right <= Panel1.Width - Panel2.Left - DocsPanels.Padding.Right Then
             Exit Sub
         End If
 
@@ -121,8 +120,7 @@ Partial Public Class DocumentsTabPanel
             Exit Sub
         End If
 
-        Dim tbnBounds As Rectangle = DragTargetTbn.Bounds
-        If tbnBounds.X >= -Panel2.Left + 3 And DragTargetTbn.Bounds.Right <= Panel1.Width - Panel2.Left - 3 Then
+        If DragTargetTbn.Bounds.X >= -Panel2.Left + 3 And DragTargetTbn.Bounds.Right <= Panel1.Width - Panel2.Left - 3 Then
             Exit Sub
         End If
 
@@ -268,8 +266,7 @@ Partial Public Class DocumentsTabPanel
                 Exit Sub
             End If
 
-            Dim stepSize As Integer = SW \ 3
-            Panel2.Left += stepSize
+            Panel2.Left += SW \ 3
 
         Catch ex As Exception
             Panel2Scroll.Stop()
@@ -291,8 +288,7 @@ Partial Public Class DocumentsTabPanel
                 Exit Sub
             End If
 
-            Dim stepSize As Integer = SW \ 3
-            Panel2.Left -= stepSize
+            Panel2.Left -= SW \ 3
 
         Catch ex As Exception
             Panel2Scroll.Stop()
@@ -455,13 +451,13 @@ Partial Public Class DocumentsTabPanel
         ' These are the key codes for S, V, C and A. Each one only fires its item if that item is
         ' enabled.
         Select Case e.KeyValue
-            Case 83
+            Case Keys.S
                 If SaveAll.Enabled Then SaveAll.PerformClick()
-            Case 86
+            Case Keys.V
                 If SynViewButton.Enabled Then SynViewButton.PerformClick()
-            Case 67
+            Case Keys.C
                 If ClipB.Enabled Then ClipB.PerformClick()
-            Case 65
+            Case Keys.A
                 If Settings.Enabled Then Settings.PerformClick()
         End Select
 
@@ -590,7 +586,6 @@ Partial Public Class DocumentsTabPanel
 
             If Pare.Tag.doc.name.ToString.Contains(IO.Path.DirectorySeparatorChar) Then
                 Try
-                    Dim doc As Document = Pare.Tag.doc
                     Pare.Tag.doc.SendStringToExecute("qsave ", False, True, False)
 
                 Catch ex As Exception

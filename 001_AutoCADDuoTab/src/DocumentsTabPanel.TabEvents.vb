@@ -12,12 +12,12 @@ Imports Autodesk.AutoCAD.Colors
 Partial Public Class DocumentsTabPanel
     Inherits UserControl
 
-    Friend Sub DelDocs(ByVal s1 As String)
+    Friend Sub DelDocs(ByVal dwgName As String)
         ' Removes the crash-recovery entry for this drawing; DeleteValue throws when no such value
         ' exists, and that is ignored.
         crashKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\" & "AutoCAD Duotab.dll\CrashDeal", True)
         Try
-            crashKey.DeleteValue(s1)
+            crashKey.DeleteValue(dwgName)
         Catch ex As Exception
         End Try
         If crashKey IsNot Nothing Then crashKey.Close()
@@ -96,10 +96,7 @@ Partial Public Class DocumentsTabPanel
                         ' Offers the drawing's name as a file-drop list with Copy only; DoDragDrop
                         ' does not return until the drop ends.
                         DropFile = New DataObject(DataFormats.FileDrop)
-                        Dim sc As New Specialized.StringCollection
-                        sc.Add(sender.tag.doc.name)
-
-                        DropFile.SetData(DataFormats.FileDrop, New String() {sc(0)})
+                        DropFile.SetData(DataFormats.FileDrop, New String() {sender.tag.doc.name})
                         DragTbn = CType(sender, ToolstripButtonWithCloseButton)
                         Me.DoDragDrop(DropFile, DragDropEffects.Copy)
                     End If
@@ -355,7 +352,7 @@ Partial Public Class DocumentsTabPanel
     Private Sub DocsPanels_ItemRemoved(sender As Object, e As System.Windows.Forms.ToolStripItemEventArgs) Handles DocsPanels.ItemRemoved
         ChangeItem()
     End Sub
-    Private Sub DocsPanels_LayoutCompleted(sender As Object, e As EventArgs) Handles Panel1.SizeChanged
+    Private Sub Panel1_SizeChanged(sender As Object, e As EventArgs) Handles Panel1.SizeChanged
         Try
             Averagewidth = (Panel1.Width - DocsPanels.Padding.Right - DocsPanels.Padding.Left) \ DocsPanels.Items.Count
             For i As Integer = 0 To Com.TP.DocsPanels.Items.Count - 1
