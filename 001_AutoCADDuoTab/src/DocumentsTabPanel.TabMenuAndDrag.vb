@@ -16,8 +16,8 @@ Partial Public Class DocumentsTabPanel
         ' When the right-clicked tab is not chosen, only its drawing closes, even if other tabs
         ' are chosen. Unsaved changes are discarded.
         If Pare.Choosed = False Then
-            Dim dd As Document = Pare.Tag.doc
-            dd.CloseAndDiscard()
+            Dim doc As Document = Pare.Tag.doc
+            doc.CloseAndDiscard()
         Else
             ' The chosen tabs are copied into an array first, so no document is closed inside the
             ' For Each over DocsPanels.Items.
@@ -32,8 +32,8 @@ Partial Public Class DocumentsTabPanel
             Dim I As Integer
             For I = 0 To Tbns.Length - 1
                 TBN = Tbns(I)
-                Dim dd As Document = TBN.Tag.doc
-                dd.CloseAndDiscard()
+                Dim doc As Document = TBN.Tag.doc
+                doc.CloseAndDiscard()
             Next
         End If
 
@@ -286,7 +286,6 @@ Partial Public Class DocumentsTabPanel
                 If ToIndex <> FromIndex AndAlso ToIndex <> FromIndex + 1 Then
                     Dim oneTbn As ToolstripButtonWithCloseButton
                     oneTbn = New ToolstripButtonWithCloseButton()
-                    oneTbn = New ToolstripButtonWithCloseButton()
 
                     oneTbn.AutoToolTip = False
                     AddHandler oneTbn.MouseEnter, AddressOf Tbn_MouseEnter
@@ -366,7 +365,6 @@ Partial Public Class DocumentsTabPanel
         If ToIndex <> FromIndex AndAlso (dropFiles.Length = 1 And dropFiles(0) = DragTbn.Tag.doc.name) Then
 
             Dim oneTbn As ToolstripButtonWithCloseButton
-            oneTbn = New ToolstripButtonWithCloseButton()
             oneTbn = New ToolstripButtonWithCloseButton()
 
             oneTbn.AutoToolTip = False
@@ -628,10 +626,10 @@ Partial Public Class DocumentsTabPanel
 
         Next
 
-        For Each i As Document In DocList
+        For Each doc As Document In DocList
             ' Unlike DisCardMeExit, which calls CloseAndDiscard, this closes through the document
             ' window.
-            i.Window.Close()
+            doc.Window.Close()
         Next
 
 
