@@ -106,12 +106,12 @@ Partial Public Class DocumentsTabPanel
         If Not Pare.Choosed Then
             Pare.Visible = False
         Else
-            Dim ap() As ToolstripButtonWithCloseButton = {}
+            Dim chosen() As ToolstripButtonWithCloseButton = {}
             For Each c As ToolstripButtonWithCloseButton In DocsPanels.Items
                 ' Chosen tabs are gathered first, then changed in a second loop.
-                If c.Choosed Then ReDim Preserve ap(ap.Length) : ap(ap.Length - 1) = c
+                If c.Choosed Then ReDim Preserve chosen(chosen.Length) : chosen(chosen.Length - 1) = c
             Next
-            For Each c As ToolstripButtonWithCloseButton In ap
+            For Each c As ToolstripButtonWithCloseButton In chosen
                 c.Visible = False : c.Choosed = False : c.Checked = False
                 ' The active document's tab stays checked after the selection is cleared.
                 If c.ActiveDoc Then c.Checked = True
@@ -136,11 +136,11 @@ Partial Public Class DocumentsTabPanel
         Com.WGS = New FavGroup
 
         ' The anchor is the bottom right corner of WorkGroup, moved 25 pixels left and 13 up.
-        Dim waga As Point = New Point(WorkGroup.Bounds.Location.X + WorkGroup.Bounds.Width - 25, WorkGroup.Bounds.Location.Y + WorkGroup.Bounds.Height - 13)
+        Dim anchor As Point = New Point(WorkGroup.Bounds.Location.X + WorkGroup.Bounds.Width - 25, WorkGroup.Bounds.Location.Y + WorkGroup.Bounds.Height - 13)
         ' With Com.IsBase and a nonzero Com.IsBaseLoc the window opens 484 pixels higher.
-        If Com.IsBase AndAlso Com.IsBaseLoc <> 0 Then waga.Y -= 484
+        If Com.IsBase AndAlso Com.IsBaseLoc <> 0 Then anchor.Y -= 484
 
-        Com.WGS.Location = Me.PointToScreen(waga)
+        Com.WGS.Location = Me.PointToScreen(anchor)
 
         Com.WGS.Show()
     End Sub
@@ -148,48 +148,48 @@ Partial Public Class DocumentsTabPanel
     Private Sub PasteToTicks_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PasteToSTicks.Click
         If Not Pare.Choosed Then
 
-            Dim L As String = Pare.Tag.doc.name
+            Dim dwgName As String = Pare.Tag.doc.name
 
-            Dim C As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey _
+            Dim Key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey _
                     (Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
 
 
-            Dim vs As String() = C.GetValueNames
+            Dim vs As String() = Key.GetValueNames
             Dim count As Integer = vs.Length
             For i As Int16 = 0 To count - 1
                 ' An already stored path skips the write below but still runs the timer and the
                 ' message after Done.
-                If (L = C.GetValue(vs(i))) Then C.Close() : GoTo Done '有就走,显然已经有文件在收藏中了
+                If (dwgName = Key.GetValue(vs(i))) Then Key.Close() : GoTo Done '有就走,显然已经有文件在收藏中了
             Next
             ' Value names take the current value count padded to three digits, so 3 existing
             ' values give "Stick003", or the next number not taken after an entry was removed.
             Do While Array.IndexOf(vs, "Stick" & Format(count, "000")) >= 0
                 count += 1
             Loop
-            C.SetValue("Stick" & (Format(count, "000")), L)
-            C.Close()
+            Key.SetValue("Stick" & (Format(count, "000")), dwgName)
+            Key.Close()
         Else
-            Dim ap() As ToolstripButtonWithCloseButton = {}
+            Dim chosen() As ToolstripButtonWithCloseButton = {}
             For Each c As ToolstripButtonWithCloseButton In DocsPanels.Items
-                If c.Choosed Then ReDim Preserve ap(ap.Length) : ap(ap.Length - 1) = c
+                If c.Choosed Then ReDim Preserve chosen(chosen.Length) : chosen(chosen.Length - 1) = c
             Next
-            For Each c As ToolstripButtonWithCloseButton In ap
+            For Each c As ToolstripButtonWithCloseButton In chosen
                 ' Only tabs whose name has a folder are stored; the others still have their
                 ' selection cleared.
                 If CStr(c.Tag.doc.name).Contains(IO.Path.DirectorySeparatorChar) Then
-                    Dim L As String = c.Tag.doc.name
+                    Dim dwgName As String = c.Tag.doc.name
                     Dim Key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey _
                     (Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
 
                     Dim vs As String() = Key.GetValueNames
                     Dim count As Integer = vs.Length
                     For i As Int16 = 0 To count - 1
-                        If (L = Key.GetValue(vs(i))) Then Key.Close() : GoTo NextItem
+                        If (dwgName = Key.GetValue(vs(i))) Then Key.Close() : GoTo NextItem
                     Next
                     Do While Array.IndexOf(vs, "Stick" & Format(count, "000")) >= 0
                         count += 1
                     Loop
-                    Key.SetValue("Stick" & (Format(count, "000")), L)
+                    Key.SetValue("Stick" & (Format(count, "000")), dwgName)
                     Key.Close()
                 End If
 NextItem:
@@ -287,29 +287,29 @@ Done:
                 Dim Valu As String = DuoTabK.GetValue(vs(i))
                 ' Only values with exactly five "|" fields are loaded; a second field that is not
                 ' a Short drops the entry through the outer Catch.
-                Dim ExtraB() As String = Valu.Split("|")
+                Dim fields() As String = Valu.Split("|")
 
-                If ExtraB.Length = 5 Then
+                If fields.Length = 5 Then
                     Try
-                        Dim Info As New Com.ExtraButtonInfo(ExtraB(0), CShort(ExtraB(1)), ExtraB(2), ExtraB(3), ExtraB(4))
+                        Dim Info As New Com.ExtraButtonInfo(fields(0), CShort(fields(1)), fields(2), fields(3), fields(4))
 
-                        Dim a As ToolStripButton = New ToolStripButton
-                        a.DisplayStyle = ToolStripItemDisplayStyle.Image
-                        a.Image = My.Resources.Resources.Default_Button
-                        a.ImageScaling = ToolStripItemImageScaling.SizeToFit
-                        a.Margin = New Padding(0)
-                        a.ToolTipText = ExtraB(4)
+                        Dim button As ToolStripButton = New ToolStripButton
+                        button.DisplayStyle = ToolStripItemDisplayStyle.Image
+                        button.Image = My.Resources.Resources.Default_Button
+                        button.ImageScaling = ToolStripItemImageScaling.SizeToFit
+                        button.Margin = New Padding(0)
+                        button.ToolTipText = fields(4)
 
                         Try
                             ' If the file in the fourth field cannot be loaded, the default image
                             ' stays.
-                            a.Image = Image.FromFile(ExtraB(3))
+                            button.Image = Image.FromFile(fields(3))
                         Catch ex As Exception
                         End Try
 
-                        a.Tag = Info
-                        AddHandler a.Click, AddressOf ExtraButton_Click
-                        ExtraCMD.Items.Add(a)
+                        button.Tag = Info
+                        AddHandler button.Click, AddressOf ExtraButton_Click
+                        ExtraCMD.Items.Add(button)
 
                     Catch ex As Exception
                     End Try
@@ -331,27 +331,27 @@ Done:
     Public Shared Sub ExtraButton_Click(ByVal sender As Object, ByVal e As EventArgs)
 
         Try
-            Dim RunA As Com.ExtraButtonInfo = CType(sender.tag, Com.ExtraButtonInfo)
-            Select Case RunA.Kind
+            Dim info As Com.ExtraButtonInfo = CType(sender.tag, Com.ExtraButtonInfo)
+            Select Case info.Kind
 
                 Case Com.ExtraButtonKind.Command
-                    Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.SendStringToExecute(RunA.Args, False, True, True)
+                    Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.SendStringToExecute(info.Args, False, True, True)
 
                 Case Com.ExtraButtonKind.ExternalProgram
                     Try
                         ' Process.Start is tried first and Shell second; the message appears only
                         ' when both fail.
-                        System.Diagnostics.Process.Start(RunA.Args)
+                        System.Diagnostics.Process.Start(info.Args)
                     Catch ex As Exception
                         Try
-                            Shell(RunA.Args, AppWinStyle.NormalFocus)
+                            Shell(info.Args, AppWinStyle.NormalFocus)
                         Catch ex1 As Exception
                             MsgBox("该命令已经损坏，请在编辑器中修改或删除。", MsgBoxStyle.Exclamation)
                         End Try
                     End Try
                 Case Com.ExtraButtonKind.URL
                     ' A URL that fails to start falls to the outer Catch and shows both messages.
-                    System.Diagnostics.Process.Start(RunA.Args)
+                    System.Diagnostics.Process.Start(info.Args)
             End Select
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -402,45 +402,45 @@ Done:
         End If
 
         MoreDwgs.Text = "相关文件（" & FileIO.FileSystem.GetName(Curf) & "）"
-        ' Atry is sized Length - 1, so a folder with no drawings gives an empty array and AddRange
+        ' dwgItems is sized Length - 1, so a folder with no drawings gives an empty array and AddRange
         ' adds nothing.
         Dim MoreDwgsGroup As String() = IO.Directory.GetFiles(Curf, "*.dwg", IO.SearchOption.TopDirectoryOnly),
-            Atry(MoreDwgsGroup.Length - 1) As ToolStripMenuItem
+            dwgItems(MoreDwgsGroup.Length - 1) As ToolStripMenuItem
 
         For i As Integer = 0 To MoreDwgsGroup.Length - 1
-            Atry(i) = New ToolStripMenuItem(FileIO.FileSystem.GetName(MoreDwgsGroup(i)), Nothing, AddressOf Dwgs_Click)
-            Atry(i).ForeColor = Color.Black
-            Atry(i).Tag = MoreDwgsGroup(i)
+            dwgItems(i) = New ToolStripMenuItem(FileIO.FileSystem.GetName(MoreDwgsGroup(i)), Nothing, AddressOf Dwgs_Click)
+            dwgItems(i).ForeColor = Color.Black
+            dwgItems(i).Tag = MoreDwgsGroup(i)
             For Each Tbn As Object In DocsPanels.Items
                 If Tbn.tag.doc.name = MoreDwgsGroup(i) Then
-                    Atry(i).Enabled = False
+                    dwgItems(i).Enabled = False
                     Exit For
                 End If
             Next
 
         Next
 
-        Rmenu.Items.AddRange(Atry)
+        Rmenu.Items.AddRange(dwgItems)
 
         Dim MoreDxfsGroup As String() = IO.Directory.GetFiles(Curf, "*.dxf", IO.SearchOption.TopDirectoryOnly)
         Dim MoreDxfsGroup_l As Integer = MoreDxfsGroup.Length
         If Not MoreDxfsGroup_l = 0 Then
             Rmenu.Items.Add(New ToolStripSeparator)
-            Dim Altry(MoreDxfsGroup_l - 1) As ToolStripMenuItem
+            Dim dxfItems(MoreDxfsGroup_l - 1) As ToolStripMenuItem
             For i As Integer = 0 To MoreDxfsGroup_l - 1
-                Altry(i) = New ToolStripMenuItem(FileIO.FileSystem.GetName(MoreDxfsGroup(i)), Nothing, AddressOf Dwgs_Click)
-                Altry(i).ForeColor = Color.Black
-                Altry(i).Tag = MoreDxfsGroup(i)
+                dxfItems(i) = New ToolStripMenuItem(FileIO.FileSystem.GetName(MoreDxfsGroup(i)), Nothing, AddressOf Dwgs_Click)
+                dxfItems(i).ForeColor = Color.Black
+                dxfItems(i).Tag = MoreDxfsGroup(i)
 
                 For Each Tbn As Object In DocsPanels.Items
                     If Tbn.tag.doc.name = MoreDxfsGroup(i) Then
-                        Altry(i).Enabled = False
+                        dxfItems(i).Enabled = False
                         Exit For
                     End If
                 Next
             Next
 
-            Rmenu.Items.AddRange(Altry)
+            Rmenu.Items.AddRange(dxfItems)
             ' dwgsNum ends up one less than the items added to Rmenu: 3 drawings and 2 DXF files
             ' give 5, while 6 items are added counting the separator; 3 drawings alone give 2.
             dwgsNum = MoreDwgsGroup.Length + MoreDxfsGroup_l
