@@ -11,11 +11,11 @@ Partial Public Class DocumentsTabPanel
     ''' </summary>
     Private Sub Dwgs_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         If ClosedFile.IndexOf(sender.tag) >= 0 Then ClosedFile.Remove(sender.tag)
-        For Each stbwc As ToolstripButtonWithCloseButton In DocsPanels.Items
+        For Each tbn As ToolstripButtonWithCloseButton In DocsPanels.Items
 
-            If stbwc.Tag.doc.name = sender.tag Then
+            If tbn.Tag.doc.name = sender.tag Then
                 Try
-                    Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument = stbwc.Tag.doc
+                    Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument = tbn.Tag.doc
                     Return
                 Catch ex As Exception
                     ' On a failed activation it returns instead of falling through, so the same
@@ -99,7 +99,7 @@ Partial Public Class DocumentsTabPanel
         Dim BAKF As New BakManagerForm
         BAKF.ShowDialog()
     End Sub
-    Private Sub ReNameMe_Click(sender As Object, e As EventArgs) Handles CopyToSys.Click
+    Private Sub CopyToSys_Click(sender As Object, e As EventArgs) Handles CopyToSys.Click
         Dim VS As Array = Array.CreateInstance(Type.GetType("System.String"), 1)
         VS.SetValue(Pare.Tag.doc.name, 0)
         ' Puts the drawing path on the clipboard as a one-element string array in the "FileNameW"
@@ -171,7 +171,7 @@ Partial Public Class DocumentsTabPanel
                     ReList.Add(dr)
             End Select
         Next
-        Dim rrr As ToolStripMenuItem = Nothing
+        Dim driveItem As ToolStripMenuItem = Nothing
         ' Item 0 is the Nothins placeholder and is kept. The rest are disposed from the end so the
         ' indices still left stay valid.
         For i = RemoteDisk.Items.Count - 1 To 1 Step -1
@@ -191,12 +191,12 @@ Partial Public Class DocumentsTabPanel
                         CanRead = False
                     End Try
                     If VolName = "" Then VolName = "可移动磁盘"
-                    rrr = .Items.Add(VolName + " (" + DriverInf.Name + ")")
+                    driveItem = .Items.Add(VolName + " (" + DriverInf.Name + ")")
                     If CanRead Then
-                        rrr.Tag = DriverInf.RootDirectory.FullName
-                        AddHandler rrr.Click, AddressOf SendToRD
+                        driveItem.Tag = DriverInf.RootDirectory.FullName
+                        AddHandler driveItem.Click, AddressOf SendToRD
                     Else
-                        rrr.Enabled = False
+                        driveItem.Enabled = False
                     End If
                 Next
             End With
@@ -213,8 +213,8 @@ Partial Public Class DocumentsTabPanel
         Dim Dwgname As String = Pare.Tag.doc.name
         ' The drive tag is a root path such as "E:\", which already ends in a backslash, so the
         ' file name is appended directly.
-        Dim DisNa As String = sender.tag & FileIO.FileSystem.GetName(Dwgname)
-        Thr.Start(New String() {Dwgname, DisNa})
+        Dim target As String = sender.tag & FileIO.FileSystem.GetName(Dwgname)
+        Thr.Start(New String() {Dwgname, target})
     End Sub
     Private Sub Copyto(ByVal s() As String)
         ' AllDialogs shows the shell's progress and overwrite prompts. DoNothing makes a user
@@ -261,8 +261,8 @@ Partial Public Class DocumentsTabPanel
         If DocsPanels.Items.Count = 0 Then
             Lx = 0
         Else
-            For Each sic As ToolstripButtonWithCloseButton In DocsPanels.Items
-                If sic.Visible Then
+            For Each tbn As ToolstripButtonWithCloseButton In DocsPanels.Items
+                If tbn.Visible Then
                     ' The add button sits right after the last tab. Paint and MouseMove must
                     ' compute Lx the same way, or the hot zone drifts from the drawn button.
                     Lx = DocsPanels.GetPreferredSize(Size.Empty).Width - DocsPanels.Padding.Right
@@ -298,8 +298,8 @@ Partial Public Class DocumentsTabPanel
         If DocsPanels.Items.Count = 0 Then
             Lx = 0
         Else
-            For Each sic As ToolstripButtonWithCloseButton In DocsPanels.Items
-                If sic.Visible Then
+            For Each tbn As ToolstripButtonWithCloseButton In DocsPanels.Items
+                If tbn.Visible Then
                     Lx = DocsPanels.GetPreferredSize(Size.Empty).Width - DocsPanels.Padding.Right
                     Exit For
                 End If
@@ -344,19 +344,19 @@ Partial Public Class DocumentsTabPanel
                 ' The template menu is rebuilt on every right-click so newly added .dwt files
                 ' appear. The default template always comes first.
                 DwtFiles.Items.Clear()
-                Dim Rr = DwtFiles.Items.Add("默认模板(acadiso.dwt)", FileIcon.Images(".dwt"))
-                Rr.ForeColor = Color.Black
-                Rr.Tag = "acadiso.dwt"
-                AddHandler Rr.Click, AddressOf Dwts_Click
+                Dim item = DwtFiles.Items.Add("默认模板(acadiso.dwt)", FileIcon.Images(".dwt"))
+                item.ForeColor = Color.Black
+                item.Tag = "acadiso.dwt"
+                AddHandler item.Click, AddressOf Dwts_Click
                 If IO.Directory.Exists(My.Application.Info.DirectoryPath + "\AutoCAD DuoTab Template") Then
                     Dim DWTs() As String = IO.Directory.GetFiles(My.Application.Info.DirectoryPath + "\AutoCAD DuoTab Template", "*.dwt", IO.SearchOption.AllDirectories)
                     If DWTs.Length Then
                         DwtFiles.Items.Add(New ToolStripSeparator)
                         For Each dw As String In DWTs
-                            Rr = DwtFiles.Items.Add(FileIO.FileSystem.GetName(dw), FileIcon.Images(".dwt"))
-                            Rr.ForeColor = Color.Black
-                            Rr.Tag = dw
-                            AddHandler Rr.Click, AddressOf Dwts_Click
+                            item = DwtFiles.Items.Add(FileIO.FileSystem.GetName(dw), FileIcon.Images(".dwt"))
+                            item.ForeColor = Color.Black
+                            item.Tag = dw
+                            AddHandler item.Click, AddressOf Dwts_Click
 
                         Next
                     End If
@@ -386,15 +386,15 @@ Partial Public Class DocumentsTabPanel
         ' Mono gives no drop list at all when the clipboard holds no files, nor for a list
         ' that another program copied.
         If Not Clipboard.ContainsFileDropList OrElse Clipboard.GetFileDropList Is Nothing Then Return
-        ' An empty drop list gives cbstr(-1), an empty array, so no menu is shown.
-        Dim cbstr(Clipboard.GetFileDropList.Count - 1) As String
-        Clipboard.GetFileDropList.CopyTo(cbstr, 0)
-        For Each Strss As String In cbstr
-            If LCase(Strss).EndsWith(".dwg") AndAlso IO.File.Exists(Strss) Then
-                Dim Rr = SysDwg.Items.Add(FileIO.FileSystem.GetName(Strss))
-                Rr.ForeColor = Color.Black
-                Rr.Tag = Strss
-                AddHandler Rr.Click, AddressOf Dwgs_Click
+        ' An empty drop list gives clipFiles(-1), an empty array, so no menu is shown.
+        Dim clipFiles(Clipboard.GetFileDropList.Count - 1) As String
+        Clipboard.GetFileDropList.CopyTo(clipFiles, 0)
+        For Each clipFile As String In clipFiles
+            If LCase(clipFile).EndsWith(".dwg") AndAlso IO.File.Exists(clipFile) Then
+                Dim item = SysDwg.Items.Add(FileIO.FileSystem.GetName(clipFile))
+                item.ForeColor = Color.Black
+                item.Tag = clipFile
+                AddHandler item.Click, AddressOf Dwgs_Click
             End If
         Next
         If SysDwg.Items.Count > 0 Then
@@ -417,10 +417,10 @@ Partial Public Class DocumentsTabPanel
         For P As Integer = ClosedFile.Count - 1 To 0 Step -1
             Dim pa As String = ClosedFile(P)
             If IO.File.Exists(pa) Then
-                Dim Rr = SysDwg.Items.Add(FileIO.FileSystem.GetName(pa))
-                Rr.ForeColor = Color.Black
-                Rr.Tag = pa
-                AddHandler Rr.Click, AddressOf Dwgs_Click
+                Dim item = SysDwg.Items.Add(FileIO.FileSystem.GetName(pa))
+                item.ForeColor = Color.Black
+                item.Tag = pa
+                AddHandler item.Click, AddressOf Dwgs_Click
             End If
         Next
 
