@@ -75,7 +75,7 @@ Partial Public Class DocumentsTabPanel
 
     Private Sub AddNewDwg_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim DwtPath As String
-        Dim ToolStripItem1 As ToolStripItem
+        Dim item As ToolStripItem
         If e.Button = MouseButtons.Left Then
             Try
                 Application.DocumentManager.Add("acadiso.dwt")
@@ -90,10 +90,10 @@ Partial Public Class DocumentsTabPanel
             ' Rebuilt on every right click so templates added to the folder since the last showing
             ' appear.
             DwtFiles.Items.Clear()
-            ToolStripItem1 = DwtFiles.Items.Add("默认模板(acadiso.dwt)", FileIcon.Images(".dwt"))
-            ToolStripItem1.ForeColor = Color.Black
-            ToolStripItem1.Tag = "acadiso.dwt"
-            AddHandler ToolStripItem1.Click, AddressOf Dwts_Click
+            item = DwtFiles.Items.Add("默认模板(acadiso.dwt)", FileIcon.Images(".dwt"))
+            item.ForeColor = Color.Black
+            item.Tag = "acadiso.dwt"
+            AddHandler item.Click, AddressOf Dwts_Click
 
             If IO.Directory.Exists(My.Application.Info.DirectoryPath + "\AutoCAD DuoTab Template") Then
                 ' Subfolders are searched too. Items show only the file name, so the full path is
@@ -103,10 +103,10 @@ Partial Public Class DocumentsTabPanel
                 If FILES.Length Then
                     DwtFiles.Items.Add(New System.Windows.Forms.ToolStripSeparator)
                     For Each DwtPath In FILES
-                        ToolStripItem1 = DwtFiles.Items.Add(FileIO.FileSystem.GetName(DwtPath), FileIcon.Images(".dwt"))
-                        ToolStripItem1.ForeColor = Color.Black
-                        ToolStripItem1.Tag = DwtPath
-                        AddHandler ToolStripItem1.Click, AddressOf Dwts_Click
+                        item = DwtFiles.Items.Add(FileIO.FileSystem.GetName(DwtPath), FileIcon.Images(".dwt"))
+                        item.ForeColor = Color.Black
+                        item.Tag = DwtPath
+                        AddHandler item.Click, AddressOf Dwts_Click
                     Next
                 End If
             Else
@@ -120,27 +120,27 @@ Partial Public Class DocumentsTabPanel
 
     Private Sub ChooseChain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChooseChain.Click
         Dim PathName As String = FileIO.FileSystem.GetParentPath(Pare.Tag.doc.Name)
-        Dim ToolstripButtonWithCloseButton1 As ToolstripButtonWithCloseButton
+        Dim tbn As ToolstripButtonWithCloseButton
         ' Unsaved drawings have no folder, so a name without one means the drawing is not on
         ' disk and nothing is selected.
         If PathName.Contains(IO.Path.DirectorySeparatorChar) Then
-            For Each ToolstripButtonWithCloseButton1 In DocsPanels.Items
-                If FileIO.FileSystem.GetParentPath(ToolstripButtonWithCloseButton1.Tag.doc.name) = PathName Then
-                    ToolstripButtonWithCloseButton1.Choosed = True
-                    ToolstripButtonWithCloseButton1.Checked = True
+            For Each tbn In DocsPanels.Items
+                If FileIO.FileSystem.GetParentPath(tbn.Tag.doc.name) = PathName Then
+                    tbn.Choosed = True
+                    tbn.Checked = True
                 Else
                     ' Only Choosed is cleared here; Checked is left as it was.
-                    ToolstripButtonWithCloseButton1.Choosed = False
+                    tbn.Choosed = False
                 End If
             Next
         End If
     End Sub
 
     Private Sub ChooseAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChooseAll.Click
-        Dim ToolstripButtonWithCloseButton1 As ToolstripButtonWithCloseButton
-        For Each ToolstripButtonWithCloseButton1 In DocsPanels.Items
-            ToolstripButtonWithCloseButton1.Choosed = True
-            ToolstripButtonWithCloseButton1.Checked = True
+        Dim tbn As ToolstripButtonWithCloseButton
+        For Each tbn In DocsPanels.Items
+            tbn.Choosed = True
+            tbn.Checked = True
         Next
     End Sub
 
@@ -170,8 +170,8 @@ Partial Public Class DocumentsTabPanel
             Pare.Remarks = ""
             Try
                 ' Remarks live under the product's own root key, one value per full drawing name.
-                Dim Tem As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\Remark", RegistryKeyPermissionCheck.ReadWriteSubTree)
-                Tem.DeleteValue(Pare.Tag.doc.name)
+                Dim remarkKey As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\Remark", RegistryKeyPermissionCheck.ReadWriteSubTree)
+                remarkKey.DeleteValue(Pare.Tag.doc.name)
             Catch ex As Exception
             End Try
         Else
@@ -179,17 +179,17 @@ Partial Public Class DocumentsTabPanel
             GRF.ShowDialog()
             If Pare.Remarks = "" Then
                 Try
-                    Dim Tem As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\Remark", RegistryKeyPermissionCheck.ReadWriteSubTree)
-                    Tem.DeleteValue(Pare.Tag.doc.name)
+                    Dim remarkKey As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\Remark", RegistryKeyPermissionCheck.ReadWriteSubTree)
+                    remarkKey.DeleteValue(Pare.Tag.doc.name)
                 Catch ex As Exception
 
                 End Try
             ElseIf SaveRemarkName = True Then
                 Try
-                    Dim Tem As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\Remark", RegistryKeyPermissionCheck.ReadWriteSubTree)
+                    Dim remarkKey As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\Remark", RegistryKeyPermissionCheck.ReadWriteSubTree)
                     If CStr(Pare.Tag.doc.name).Contains(IO.Path.DirectorySeparatorChar) Then
                         ' Only drawings saved on disk keep their remark across sessions.
-                        Tem.SetValue(Pare.Tag.doc.name, Pare.Remarks)
+                        remarkKey.SetValue(Pare.Tag.doc.name, Pare.Remarks)
                     End If
                 Catch ex As Exception
 
@@ -220,22 +220,21 @@ Partial Public Class DocumentsTabPanel
         Next
         Dim DocFiles As New System.Collections.Generic.List(Of String)
         Dim ArrNum As Integer
-        Dim Tem As ToolstripButtonWithCloseButton
+        Dim chosen As ToolstripButtonWithCloseButton
         For ArrNum = 0 To ChoosedTbns.Length - 1
-            Tem = ChoosedTbns(ArrNum)
+            chosen = ChoosedTbns(ArrNum)
             ' Unsaved drawings are left out of the group but are still deselected.
-            If CStr(Tem.Tag.doc.name).Contains(IO.Path.DirectorySeparatorChar) Then
-                Dim DocP As String = Tem.Tag.doc.name
-                DocFiles.Add(DocP)
+            If CStr(chosen.Tag.doc.name).Contains(IO.Path.DirectorySeparatorChar) Then
+                DocFiles.Add(chosen.Tag.doc.name)
             End If
-            Tem.Choosed = False
-            Tem.Checked = False
+            chosen.Choosed = False
+            chosen.Checked = False
             ' The active drawing's tab stays checked after deselection.
-            If Tem.ActiveDoc Then Tem.Checked = True
+            If chosen.ActiveDoc Then chosen.Checked = True
         Next
         ' Stored as "name|path1|path2…". With no saved drawings selected the value is just
         ' "name|".
-        Dim DocFiles2 As String = GGF.CeTextbox1.Text + "|" + String.Join("|", DocFiles.ToArray)
+        Dim groupValue As String = GGF.CeTextbox1.Text + "|" + String.Join("|", DocFiles.ToArray)
 
 
         Dim reg As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
@@ -247,9 +246,9 @@ Partial Public Class DocumentsTabPanel
             count += 1
         Loop
         If DocFileKeyName = "" Then
-            reg.SetValue("Stick" & Format(count, "000"), DocFiles2)
+            reg.SetValue("Stick" & Format(count, "000"), groupValue)
         Else
-            reg.SetValue(DocFileKeyName, DocFiles2)
+            reg.SetValue(DocFileKeyName, groupValue)
         End If
         reg.Close()
         Try
@@ -270,11 +269,11 @@ Partial Public Class DocumentsTabPanel
     Private Sub GetRemarkName(ByVal tbn As ToolstripButtonWithCloseButton)
         If SaveRemarkName = True Then
             Dim doc As Document = tbn.Tag.doc
-            Dim Tem As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\Remark", RegistryKeyPermissionCheck.ReadWriteSubTree)
-            If Not (Tem.GetValue(doc.Name) Is Nothing) Then
-                tbn.Remarks = Tem.GetValue(doc.Name)
+            Dim remarkKey As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\Remark", RegistryKeyPermissionCheck.ReadWriteSubTree)
+            If Not (remarkKey.GetValue(doc.Name) Is Nothing) Then
+                tbn.Remarks = remarkKey.GetValue(doc.Name)
             End If
-            Tem.Close()
+            remarkKey.Close()
         End If
     End Sub
 
@@ -283,10 +282,9 @@ Partial Public Class DocumentsTabPanel
             Dim fileNames As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
             ' Only a drop of exactly the tab being dragged is pinned, not files from elsewhere.
             If fileNames.Length = 1 And fileNames(0) = DragTbn.Tag.doc.name Then
-                Dim TbnStr As ToolstripButtonWithCloseButton = DragTbn
-                Dim Check As String = DragTbn.Tag.doc.name
-                Dim Tem As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
-                Dim valueNames As String() = Tem.GetValueNames()
+                Dim dwgName As String = DragTbn.Tag.doc.name
+                Dim stickKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD Duotab.dll\WorkGroupStick", True)
+                Dim valueNames As String() = stickKey.GetValueNames()
                 Dim count As Integer = valueNames.Length
 
 
@@ -294,8 +292,8 @@ Partial Public Class DocumentsTabPanel
                 For I = 0 To count - 1
                     ' A path already pinned ends the block without writing, but the animation
                     ' below still runs.
-                    If Check = Tem.GetValue(valueNames(I)) Then
-                        Tem.Close()
+                    If dwgName = stickKey.GetValue(valueNames(I)) Then
+                        stickKey.Close()
                         Exit Try
                     End If
                 Next
@@ -303,8 +301,8 @@ Partial Public Class DocumentsTabPanel
                     count += 1
                 Loop
                 ' A single pinned drawing is stored as a bare path with no group name in front.
-                Tem.SetValue("Stick" & Format(count, "000"), Check)
-                Tem.Close()
+                stickKey.SetValue("Stick" & Format(count, "000"), dwgName)
+                stickKey.Close()
             End If
         Catch ex As Exception
 
@@ -464,23 +462,21 @@ Partial Public Class DocumentsTabPanel
     End Property
 
     Private Sub SynViewButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SynViewButton.Click
-        Dim Tem As SynchronousRollingSelect
+        Dim selectForm As SynchronousRollingSelect
         If SynViewButton.Checked Then
             ' A checked button means syncing is on, so this click ends it.
             SynDocs.Clear()
         Else
-            Tem = New SynchronousRollingSelect
+            selectForm = New SynchronousRollingSelect
 
-            If Tem.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If selectForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' Each new pair starts with no offset.
                 SynOffset = New Point3d(0, 0, 0)
                 SynDocs.CurDoc = Application.DocumentManager.MdiActiveDocument
-                SynDocs.SynDoc = Tem.DocTbn.Tag.doc
+                SynDocs.SynDoc = selectForm.DocTbn.Tag.doc
                 SetScrollDocPos()
-                Dim ViewCenter As Point3d = Application.GetSystemVariable("ViewCTR")
-                Dim CenterPoint As Point3d
+                Dim CenterPoint As Point3d = Application.GetSystemVariable("ViewCTR")
                 Dim ViewSize As Double
-                CenterPoint = ViewCenter
 
                 OldPoint = CenterPoint
                 ViewSize = Application.GetSystemVariable("ViewSize")
@@ -493,7 +489,7 @@ Partial Public Class DocumentsTabPanel
                 End Try
                 ' Both tabs are flagged before IsSyning starts the timer.
                 ActiveTbn.IsSyn = True
-                Tem.DocTbn.IsSyn = True
+                selectForm.DocTbn.IsSyn = True
                 IsSyning = True
             End If
 
