@@ -67,7 +67,6 @@ Partial Public Class DocumentsTabPanel
         If SetSynOffset Then Exit Sub
         Dim CrPoint As Point3d
         If Object.Equals(SynDocs.CurDoc, Application.DocumentManager.MdiActiveDocument) Then
-            Dim CDoc As Document = SynDocs.CurDoc
             CrPoint = Application.GetSystemVariable("ViewCTR")
             ' Resends only when the view centre moved more than 1e-8 units or the last send threw.
             ' A zoom that keeps the same centre is not passed on.
@@ -223,9 +222,9 @@ Partial Public Class DocumentsTabPanel
 
     Private Sub SetOpenInNewProcess()
         GetCADs()
-        For Each its As CADs In CADsList
+        For Each cad As CADs In CADsList
             Dim m As New ToolStripMenuItem
-            m.Text = its.Name : m.Tag = its.Path : m.AutoToolTip = False
+            m.Text = cad.Name : m.Tag = cad.Path : m.AutoToolTip = False
             AddHandler m.Click, AddressOf OpenInNewProcess_Click
             OpenInNewProcess.DropDown.Items.Add(m)
         Next
