@@ -4,25 +4,25 @@ Imports System.Threading
 
 
 ''' <summary>
-''' Tab button whose top-right 14×14 corner is a close button. IC means the pointer is over that
-''' corner; IB means a mouse button is down.
+''' Tab button whose top-right 14×14 corner is a close button. InClose means the pointer is over that
+''' corner; IsPressed means a mouse button is down.
 ''' </summary>
 Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
 
-    Private IC As Boolean
-    Private IB As Boolean
+    Private InClose As Boolean
+    Private IsPressed As Boolean
     ''' <summary>
     ''' HTextS is the full drawing name; setting HText raises HtextChanged.
     ''' </summary>
     Public HTextS As String
     Public ReadOnly Property InCloseRegionA As Boolean
         Get
-            Return IC
+            Return InClose
         End Get
     End Property
     Public ReadOnly Property InCloseRegionB As Boolean
         Get
-            Return IB
+            Return IsPressed
         End Get
     End Property
     Event HtextChanged(sender As Object, e As EventArgs)
@@ -171,23 +171,23 @@ Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
 
         If Com.TP.ShortLab AndAlso MaxLength > 0 Then
 
-            ' The last dot piece is the extension. A name with no dot has an empty Temp, so only
+            ' The last dot piece is the extension. A name with no dot has an empty Stem, so only
             ' the extension is shown.
-            Dim Str() As String = S.Split("."c)
-            Dim Temp As String = String.Empty
-            Dim Exten As String = Str(Str.Length - 1)
+            Dim Parts() As String = S.Split("."c)
+            Dim Stem As String = String.Empty
+            Dim Exten As String = Parts(Parts.Length - 1)
             Dim NowStr As String
             If Com.TP.HideExtension = False Then
                 If LoadSaved Then NowStr = Exten Else NowStr = Exten & "*"
-                For i As Integer = 0 To Str.Length - 2
-                    Temp &= Str(i) & "."
+                For i As Integer = 0 To Parts.Length - 2
+                    Stem &= Parts(i) & "."
                 Next
 
 
                 ' Unsaved "drawing.dwg" tries "drawing.dwg*", then "drawing...dwg*", then
                 ' "drawin...dwg*". At i = 0 the loop ends regardless of width.
-                For i As Integer = Temp.Length To 0 Step -1
-                    If i < Temp.Length Then
+                For i As Integer = Stem.Length To 0 Step -1
+                    If i < Stem.Length Then
                         If LoadSaved Then
                             NowStr = "..." & Exten
                         Else
@@ -195,15 +195,15 @@ Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
                         End If
 
                     End If
-                    Text = Temp.Substring(0, i) & NowStr
+                    Text = Stem.Substring(0, i) & NowStr
                     If Width <= Math.Max(120, MaxLength) Then Exit For
                 Next
             Else
                 If LoadSaved Then NowStr = "" Else NowStr = "*"
                 ' Rejoins all but the last piece, so "a.b.dwg" keeps "a.b".
-                Temp &= String.Join(".", Str, 0, Str.Length - 1)
-                For i As Integer = Temp.Length To 0 Step -1
-                    If i < Temp.Length Then
+                Stem &= String.Join(".", Parts, 0, Parts.Length - 1)
+                For i As Integer = Stem.Length To 0 Step -1
+                    If i < Stem.Length Then
                         If LoadSaved Then
                             NowStr = "..."
                         Else
@@ -211,7 +211,7 @@ Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
                         End If
 
                     End If
-                    Text = Temp.Substring(0, i) & NowStr
+                    Text = Stem.Substring(0, i) & NowStr
                     If Width <= Math.Max(120, MaxLength) Then Exit For
                 Next
             End If
@@ -246,12 +246,12 @@ Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
     End Property
     Private WW As Double
     ''' <summary>
-    ''' Redraws the pressed close image every 40 ms while IB stays True. It ends when IB clears or
+    ''' Redraws the pressed close image every 40 ms while IsPressed stays True. It ends when IsPressed clears or
     ''' the thread is aborted, and exceptions are ignored.
     ''' </summary>
     Private Sub Drawme()
         Try
-            While IB
+            While IsPressed
 
                 Dim G As Graphics = GetCurrentParent.CreateGraphics()
                 ' Image index 2 is used while pressed, 1 while hovering and 0 otherwise.
@@ -265,28 +265,28 @@ Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
         End Try
 
     End Sub
-    Private Ts As Thread
+    Private DrawThread As Thread
     ''' <summary>
-    ''' A CloseLock tab ignores all mouse handling. IB is set on any press; IC only in the close
+    ''' A CloseLock tab ignores all mouse handling. IsPressed is set on any press; InClose only in the close
     ''' corner.
     ''' </summary>
     Private Sub ToolstripButtonWithCloseButton_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         If CloseLock1 = True Then Exit Sub
         If IsInCloseRegion(e.Location) Then
-            IB = True
+            IsPressed = True
 
             Try
-                Ts = New System.Threading.Thread(AddressOf Drawme)
-                Ts.IsBackground = True
-                Ts.Start()
+                DrawThread = New System.Threading.Thread(AddressOf Drawme)
+                DrawThread.IsBackground = True
+                DrawThread.Start()
             Catch ex As Exception
             End Try
 
-            IC = True
+            InClose = True
 
         Else
-            IB = True
-            IC = False
+            IsPressed = True
+            InClose = False
         End If
     End Sub
     Private Sub ToolstripButtonWithCloseButton_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
@@ -295,18 +295,18 @@ Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
         If IsInCloseRegion(e.Location) Then
             g.DrawImage(Com.CloseB(1), Bounds.Left + Me.Width - 14, Bounds.Top, 14, 14)
 
-            IC = True
+            InClose = True
         Else
             g.DrawImage(Com.CloseB(0), Bounds.Left + Me.Width - 14, Bounds.Top, 14, 14)
 
-            IC = False
+            InClose = False
         End If
-        IB = False
+        IsPressed = False
 
 
-        ' Ts is Nothing until the first press inside the close corner, so Abort can throw.
+        ' DrawThread is Nothing until the first press inside the close corner, so Abort can throw.
         Try
-            Ts.Abort()
+            DrawThread.Abort()
         Catch ex As Exception
         End Try
     End Sub
@@ -315,11 +315,11 @@ Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
         Dim g As Graphics = GetCurrentParent.CreateGraphics()
         If IsInCloseRegion(e.Location) Then
             g.DrawImage(Com.CloseB(1), Bounds.Left + Me.Width - 14, Bounds.Top, 14, 14)
-            IC = True
+            InClose = True
 
         Else
             g.DrawImage(Com.CloseB(0), Bounds.Left + Me.Width - 14, Bounds.Top, 14, 14)
-            IC = False
+            InClose = False
         End If
     End Sub
     Public Function IsInCloseRegion(ByVal loc As Point) As Boolean
@@ -335,10 +335,10 @@ Public Class ToolstripButtonWithCloseButton : Inherits ToolStripButton
 
     Private Sub ToolstripButtonWithCloseButton_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
         If CloseLock1 = True Then Exit Sub
-        IC = False
-        IB = False
+        InClose = False
+        IsPressed = False
         Try
-            Ts.Abort()
+            DrawThread.Abort()
         Catch ex As Exception
         End Try
         ' The close images are drawn straight onto the parent, so a full repaint removes them.
