@@ -57,9 +57,9 @@ Partial Public Class DocumentsTabPanel
         Catch
         End Try
         TbnisMouseDown = True '按下标志
-        MouseMiddlePoint = e.Location             '当前按下位置
+        MouseDownLocation = e.Location             '当前按下位置
         Panel2Left = Panel2.Left
-        MouseMiddleTbn = CType(sender, ToolstripButtonWithCloseButton)
+        MouseDownTbn = CType(sender, ToolstripButtonWithCloseButton)
         MouseDownPosition = Control.MousePosition
         If e.Button = MouseButtons.Left Then
             If Control.ModifierKeys = Keys.Control Then
@@ -79,11 +79,11 @@ Partial Public Class DocumentsTabPanel
     End Sub
     Private Sub Tbn_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If TbnisMouseDown Then
-            If sender Is MouseMiddleTbn Then
+            If sender Is MouseDownTbn Then
 
                 If e.Button <> MouseButtons.Left Then
                     '拖动处理
-                    Panel2Left = Panel2Left + (e.X - MouseMiddlePoint.X)
+                    Panel2Left = Panel2Left + (e.X - MouseDownLocation.X)
                     ' Clamps the scrolled strip between Panel1.Width - Panel2.Width and 0, e.g.
                     ' Panel1 500 and Panel2 800 give -300 to 0.
                     If Panel2Left > 0 Then Panel2Left = 0

@@ -48,8 +48,8 @@ Partial Public Class DocumentsTabPanel
     Private ActiveTbn1 As ToolstripButtonWithCloseButton
     Friend OneHide, HideMenu, IsShowFileIcon, ShowVer, ShowCloseButton, ShortLab, ShortLabLength, HideExtension, MidClose As Boolean
     Friend Averagewidth, MaxLabLength As Integer
-    Private MouseMiddlePoint, MouseDownPosition As Point
-    Private MouseMiddleTbn As ToolstripButtonWithCloseButton
+    Private MouseDownLocation, MouseDownPosition As Point
+    Private MouseDownTbn As ToolstripButtonWithCloseButton
     Private DropFile As DataObject
     Private PreCheck, IsDropping, NeedInit As Boolean
 
