@@ -83,7 +83,7 @@ Class AboutTab
     ''' </summary>
     Private Sub UninstallButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UninstallButton.Click
         If MsgBox("DuoTab将在AutoCAD退出时卸载，确定卸载？", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "卸载DuoTab") = MsgBoxResult.Yes Then
-            Unistalled = True
+            Uninstalled = True
             HoldInis = HoldInisBox.Checked
             MsgBox("退出AutoCAD后完成卸载。", MsgBoxStyle.Information, "卸载DuoTab")
         End If

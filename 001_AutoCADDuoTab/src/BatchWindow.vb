@@ -528,7 +528,7 @@ NextFile:
 
     Private Sub SaveasPreset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveasPreset.Click
         Dim PresetName As New GetPresetName
-        PresetName.Pars = Me
+        PresetName.BatchOwner = Me
         If PresetName.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' The name comes back in the dialog's Tag.
             If Saveas(PresetName.Tag) Then

@@ -109,7 +109,7 @@ Partial Public Class BuffTipsClass
     ''' type's qualified name in the same assembly.
     ''' </summary>
     Public Shared AssemblyQualifiedName As String = GetType(Circle).AssemblyQualifiedName.Replace(GetType(Circle).Name, "{0}")
-    Public Shared T As New BuffDrawTips
+    Public Shared Tip As New BuffDrawTips
     Public Shared BuffTips As New List(Of TypeWithPropeties)
     Public Shared TimeOut As Integer = 500
     Public Shared Show As Boolean = False
@@ -124,11 +124,11 @@ Partial Public Class BuffTipsClass
             Case WM_ENTERIDLE, WM_FLOATSTATUS, WM_INITMENUPOPUP
                 GestureClass.IsRbuttonHold = False
                 Try
-                    Timers.Stop()
+                    TipTimer.Stop()
                 Catch ex As Exception
                 End Try
                 Try
-                    T.RemoveAll()
+                    Tip.RemoveAll()
                 Catch ex As Exception
                 End Try
         End Select
@@ -151,8 +151,8 @@ Partial Public Class BuffTipsClass
         AutoCADOldProc = If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(hwnd, GestureClass.GWL_WNDPROC), PureSpace.Common.GetWindowLong(hwnd, GestureClass.GWL_WNDPROC))
         AcadCallWProc = New BuffTipsClass.CallProc(AddressOf CallWndProc)
         If IntPtr.Size = 8 Then SetWindowLongPtr(hwnd, GestureClass.GWL_WNDPROC, AcadCallWProc) Else SetWindowLong(hwnd, GestureClass.GWL_WNDPROC, AcadCallWProc)
-        Timers.Interval = 500
-        AddHandler Timers.Tick, AddressOf Timers_tick
+        TipTimer.Interval = 500
+        AddHandler TipTimer.Tick, AddressOf TipTimer_Tick
         LoadBuffTips()
     End Sub
 
@@ -175,7 +175,7 @@ Partial Public Class BuffTipsClass
             Sens = regKey.GetValue("sens", 20)
         Catch ex As Exception
         End Try
-        Timers.Interval = TimeOut
+        TipTimer.Interval = TimeOut
         BuffTips.Clear()
         For Each ty As String In regKey.GetSubKeyNames()
             Try
@@ -199,9 +199,9 @@ Partial Public Class BuffTipsClass
         regKey.Close()
     End Sub
 
-    Public Shared Timers As New Windows.Forms.Timer
+    Public Shared TipTimer As New Windows.Forms.Timer
 
-    Private Shared Sub Timers_tick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Shared Sub TipTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim p As Drawing.Point = TP.PointToScreen(TP.Location)
         p.X = Windows.Forms.Control.MousePosition.X - p.X + 15
         p.Y = Windows.Forms.Control.MousePosition.Y - p.Y + 15
@@ -213,9 +213,9 @@ Partial Public Class BuffTipsClass
         ' The tip shows only if the cursor has stayed within Sens pixels of where it was picked.
         ' For example, a 12 pixel move still shows it and a 25 pixel move does not. If Point2Point
         ' throws, Dis stays 0 and the tip shows anyway.
-        If Dis < Sens Then T.Show(ShowText, TP, p)
+        If Dis < Sens Then Tip.Show(ShowText, TP, p)
         ' Stopping here makes the timer one-shot; only the next pick restarts it.
-        Timers.Stop()
+        TipTimer.Stop()
     End Sub
 
     Public Shared ShowText As String = ""
@@ -405,8 +405,8 @@ Partial Public Class BuffTipsClass
             Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument
             ' While a command runs, the tip is hidden and nothing is looked up.
             If doc.CommandInProgress <> "" Then
-                Try : Timers.Stop() : Catch ex As Exception : End Try
-                Try : T.RemoveAll() : Catch ex As Exception : End Try
+                Try : TipTimer.Stop() : Catch ex As Exception : End Try
+                Try : Tip.RemoveAll() : Catch ex As Exception : End Try
                 Exit Sub
             End If
         Catch ex As Exception
@@ -427,19 +427,19 @@ Partial Public Class BuffTipsClass
 
                     Dim Title As String = "" : Dim Text As String = ""
                     GetBuffTitleAndString(Ob, Title, Text)
-                    T.ToolTipTitle = Title
+                    Tip.ToolTipTitle = Title
                     ShowText = Text
-                    Try : Timers.Stop() : Catch ex As Exception : End Try
-                    Try : T.RemoveAll() : Catch ex As Exception : End Try
+                    Try : TipTimer.Stop() : Catch ex As Exception : End Try
+                    Try : Tip.RemoveAll() : Catch ex As Exception : End Try
                     ' Restarting after RemoveAll means the tip appears only after the cursor has
                     ' rested one timer interval (500 ms) on the object.
-                    Timers.Start()
+                    TipTimer.Start()
 
                     mytrans.Commit()
                 End Using
             Else
                 LastOB = Nothing
-                Try : T.RemoveAll() : Catch ex As Exception : End Try
+                Try : Tip.RemoveAll() : Catch ex As Exception : End Try
             End If
         Catch ex As Exception
         End Try

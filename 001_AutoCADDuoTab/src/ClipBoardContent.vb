@@ -119,7 +119,7 @@ Public Class ClipBoardContent
                 SendMessage(nextClipboardViewer, m.Msg, m.WParam, m.LParam)
             End If
         End If
-        If Not Unistalled Then
+        If Not Uninstalled Then
             If OSVersion >= 6 Then
                 ' 0x31D is WM_CLIPBOARDUPDATE, which is sent to format listeners.
                 If m.Msg = WM_CLIPBOARDUPDATE Then
@@ -140,7 +140,7 @@ Public Class ClipBoardContent
                     End If
                     ' Drawing objects are stored only together with a snapshot image. Without one,
                     ' no entry is made.
-                    If Clipboard.ContainsData(Fs) Then
+                    If Clipboard.ContainsData(AcadClipFormat) Then
                         Dim CopySnapShot As Bitmap = Nothing
                         Try
                             CopySnapShot = Clipboard.GetImage
@@ -211,7 +211,7 @@ Public Class ClipBoardContent
                         GetClipBoard = True
                         Exit Sub
                     End If
-                    If Clipboard.ContainsData(Fs) Then
+                    If Clipboard.ContainsData(AcadClipFormat) Then
                         Dim CopySnapShot As Bitmap = Nothing
                         Try
                             CopySnapShot = Clipboard.GetImage

@@ -22,7 +22,7 @@ Public Function DestroyIcon(ByVal hIcon As IntPtr) As Integer
 End Function
 
 Public DTP As Autodesk.AutoCAD.Windows.PaletteSet
-Public Unistalled As Boolean = False
+Public Uninstalled As Boolean = False
 Public HoldInis As Boolean = False
 Public TP As DocumentsTabPanel = Nothing
 Public C_R, C_G, C_B, C_W As Single

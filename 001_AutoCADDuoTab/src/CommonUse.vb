@@ -15,7 +15,7 @@ Module CommonUse
     ''' <summary>
     ''' Built from the host's major version number.
     ''' </summary>
-    Public Fs As String = "AutoCAD.r" & Application.Version.Major
+    Public AcadClipFormat As String = "AutoCAD.r" & Application.Version.Major
     Public AllClip As Integer = 0
     Public SelSty As Integer = 0
 

@@ -298,7 +298,7 @@ Partial Public Class DocumentsTabPanel
     End Sub
 
     Private Sub ShowSysPro_Click(sender As System.Object, e As System.EventArgs) Handles ShowSysPro.Click
-        SHFileCtrl.ShowPropertie(Me.Handle, Pare.Tag.doc.name)
+        SHFileCtrl.ShowProperties(Me.Handle, Pare.Tag.doc.name)
     End Sub
 
     Private Sub MouseGesture_Click(sender As System.Object, e As System.EventArgs) Handles MouseGesture.Click

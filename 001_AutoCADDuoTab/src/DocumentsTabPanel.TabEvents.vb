@@ -365,7 +365,7 @@ Partial Public Class DocumentsTabPanel
     End Sub
 
     Friend Sub ChangeItem()
-        If Unistalled = False Then
+        If Uninstalled = False Then
             If OneHide Then
                 ' With OneHide, the bar hides at one tab or fewer; when IsBase is set, visibility
                 ' is never changed here.
@@ -435,7 +435,7 @@ Partial Public Class DocumentsTabPanel
             SynDocs.ChangeDoc(s)
         End If
         Panel2Scroll2Cur()
-        GestureClass.ChageGesture(s.Window.Handle)
+        GestureClass.ChangeGesture(s.Window.Handle)
     End Sub
 
     Private Sub GetThum()

@@ -321,12 +321,12 @@ TabAdded:
         ' Each tooltip step has its own Try, so a failure in one does not skip the other or the
         ' change mark.
         Try
-            BuffTipsClass.Timers.Stop()
+            BuffTipsClass.TipTimer.Stop()
         Catch ex As Exception
 
         End Try
         Try
-            BuffTipsClass.T.RemoveAll()
+            BuffTipsClass.Tip.RemoveAll()
         Catch ex As Exception
 
         End Try

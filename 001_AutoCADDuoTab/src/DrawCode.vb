@@ -22,11 +22,11 @@ Public Function ReleaseDC(ByVal Wnd As IntPtr, ByVal DCHwnd As IntPtr) As Intege
     End Function
     Public AlipayG As Graphics
     ''' <summary>
-    ''' Window procedure for the subclassed client window. Once Com.Unistalled is set, every message
+    ''' Window procedure for the subclassed client window. Once Com.Uninstalled is set, every message
     ''' goes straight to Code_OldP.
     ''' </summary>
     Public Function AlipayWndProc(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
-        If Com.Unistalled = False Then
+        If Com.Uninstalled = False Then
             ' With no tabs open, the image is drawn on KILLFOCUS, SIZE, SETCURSOR, PAINT and
             ' SETFOCUS. All other messages pass through unchanged.
             If Com.TP.DocsPanels.Items.Count = 0 Then

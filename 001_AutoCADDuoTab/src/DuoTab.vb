@@ -123,7 +123,7 @@ Public Class DuoTab
     ''' </summary>
     Friend Sub AppQuit(ByVal sender As Object, ByVal e As EventArgs)
         If Com.UseHotKey Then Com.UnHook()
-        If Com.Unistalled Then
+        If Com.Uninstalled Then
             If Com.HoldInis Then
                 Dim AppKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(HostApplicationServices.Current.RegistryProductRootKey & "\Applications\AutoCAD DuoTab.dll", True)
                 AppKey.SetValue("LOADER", "", RegistryValueKind.String) '软件的位置

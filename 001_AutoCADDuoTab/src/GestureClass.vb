@@ -138,7 +138,7 @@ Public Class GestureClass
         OldWndProc.Add(hwndafx, If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(hwndafx, GWL_WNDPROC), Api.GetWindowLong(hwndafx, GWL_WNDPROC)))
         If IntPtr.Size = 8 Then Api.SetWindowLongPtr(hwndafx, GWL_WNDPROC, CallWndP) Else Api.SetWindowLong(hwndafx, GWL_WNDPROC, CallWndP)
     End Sub
-    Public Shared Sub ChageGesture(ByVal Hwnd As IntPtr)
+    Public Shared Sub ChangeGesture(ByVal Hwnd As IntPtr)
         Try
 
             Dim hwndafx As IntPtr = AfxIntptrTable(Hwnd)
@@ -155,7 +155,7 @@ Public Class GestureClass
 
     Private Shared Function CallWndProc(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
         ' After uninstalling, every message passes straight to the original procedure.
-        If Com.Unistalled Then
+        If Com.Uninstalled Then
             Return CallWindowProc(OldWndProc(hWnd), hWnd, msg, wParam, lParam)
         End If
 

@@ -1,8 +1,8 @@
 Public Class GetPresetName
-    Public Property Pars As BatchWindow
+    Public Property BatchOwner As BatchWindow
     Private Sub CeButton1_Click(sender As System.Object, e As System.EventArgs) Handles CeButton1.Click
         ' Exact, case-sensitive match against every preset; on a hit the dialog stays open.
-        For Each I As String In Pars.PresetList.Items
+        For Each I As String In BatchOwner.PresetList.Items
             If I = CeTextbox1.Text Then
                 MsgBox("该名称已经存在！", MsgBoxStyle.Information, "提示")
                 Exit Sub

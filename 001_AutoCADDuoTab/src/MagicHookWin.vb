@@ -211,8 +211,8 @@ Public Class MagicHookWin
 
     Private Sub Commit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Commit.Click
         ' A combination needs at least one modifier and exactly one main key.
-        If Not Ctrl.Checked AndAlso Not Alt.Checked AndAlso Not Shift.Checked Then ShowTips1.TipsText = "没有指定修改键" : ShowTips1.Debug() : Exit Sub
-        If NomalKey.Text = Nothing AndAlso Not BackSpace.Checked AndAlso Not DEL.Checked AndAlso Not Tab.Checked Then ShowTips1.TipsText = "没有指定通用键" : ShowTips1.Debug() : Exit Sub
+        If Not Ctrl.Checked AndAlso Not Alt.Checked AndAlso Not Shift.Checked Then ShowTips1.TipsText = "没有指定修改键" : ShowTips1.Blink() : Exit Sub
+        If NomalKey.Text = Nothing AndAlso Not BackSpace.Checked AndAlso Not DEL.Checked AndAlso Not Tab.Checked Then ShowTips1.TipsText = "没有指定通用键" : ShowTips1.Blink() : Exit Sub
 
         If Commit.Tag = "add" Then
 
@@ -225,7 +225,7 @@ Public Class MagicHookWin
             For Each item As ListViewItem In MGview.Items
                 If item.SubItems(0).Text = theKey Then
                     ShowTips1.TipsText = "该组合键已经被指定"
-                    ShowTips1.Debug()
+                    ShowTips1.Blink()
                     Exit Sub
                 End If
             Next

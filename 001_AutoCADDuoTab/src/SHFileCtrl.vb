@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' The shell's file dialogs: ShowPropertie opens a file's Properties dialog through
+''' The shell's file dialogs: ShowProperties opens a file's Properties dialog through
 ''' ShellExecuteEx with the verb "properties".
 ''' </summary>
 Class SHFileCtrl
@@ -33,7 +33,7 @@ Class SHFileCtrl
     Private Shared Function ShellExecuteEx(ByRef lpExecInfo As SHELLEXECUTEINFO) As Boolean
     End Function
 
-    Public Shared Sub ShowPropertie(ByVal hwnd As IntPtr, ByVal path As String)
+    Public Shared Sub ShowProperties(ByVal hwnd As IntPtr, ByVal path As String)
         Dim info As New SHELLEXECUTEINFO
         info.cbSize = Marshal.SizeOf(info)
         info.fMask = SEE_MASK_INVOKEIDLIST

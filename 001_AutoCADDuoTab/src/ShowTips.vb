@@ -38,7 +38,7 @@ Public Class ShowTips
     Private Sub ShowTips_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         e.Graphics.DrawString(Text1, Me.Font, New SolidBrush(Me.ForeColor), 2, 2)
     End Sub
-    Friend Sub Debug()
+    Friend Sub Blink()
         ' Restarts any blink already running. On the first call BlinkTimer is Nothing, and the Catch
         ' absorbs that.
         Try

@@ -123,7 +123,7 @@ Friend Module UDP
     Public UsePort As Integer = 3628
     Public UDPSet As LocalWorkSet = Nothing
     Public notShowMsgTip As Boolean = False
-    Public Udpsever As System.Net.Sockets.UdpClient
+    Public UdpServer As System.Net.Sockets.UdpClient
     Public tListener As Threading.Thread
 
     '开启本地工作组服务
@@ -131,17 +131,17 @@ Friend Module UDP
         Dim rc As stucts.RECT
         Ip = GetIp()
         If Ip Is Nothing Then Return False
-        ' A new start replaces any earlier socket. On the first start Udpsever is Nothing, and
+        ' A new start replaces any earlier socket. On the first start UdpServer is Nothing, and
         ' the exception from Close is swallowed.
         Try
-            Udpsever.Close()
+            UdpServer.Close()
         Catch ex As System.Exception
 
         End Try
         Try
             ' Binds to the chosen adapter's address rather than to any address, so only
             ' packets reaching that address on UsePort are received.
-            Udpsever = New System.Net.Sockets.UdpClient(New IPEndPoint(Ip, UsePort))
+            UdpServer = New System.Net.Sockets.UdpClient(New IPEndPoint(Ip, UsePort))
         Catch er As System.Net.Sockets.SocketException
             Dim _hwnd As IntPtr
             Dim tip As New LocalMsgForm(350)
@@ -185,10 +185,10 @@ Friend Module UDP
     Private Sub ReceiveMsg()
         Dim e As New IPEndPoint(Ip, UsePort)
         Dim s As New UdpState()
-        s.udpClient = Udpsever
+        s.udpClient = UdpServer
         s.ipEndPoint = e
         ' Only one receive is pending at a time, and ReceiveCallback issues the next one.
-        Udpsever.BeginReceive(New AsyncCallback(AddressOf ReceiveCallback), s)
+        UdpServer.BeginReceive(New AsyncCallback(AddressOf ReceiveCallback), s)
     End Sub
     Private Sub ReceiveCallback(ByVal ar As IAsyncResult)
         Dim s As UdpState = CType(ar.AsyncState, UdpState)
@@ -308,7 +308,7 @@ Friend Module UDP
             ' not sent and False is returned. Send errors also give False.
             If Not Message = "" Then
                 Dim sendBytes() As Byte = Encoding.GetEncoding("gb2312").GetBytes(Message)
-                Udpsever.Send(sendBytes, sendBytes.Length, RemotePoint)
+                UdpServer.Send(sendBytes, sendBytes.Length, RemotePoint)
                 Return True
             End If
         Catch ex As System.Exception

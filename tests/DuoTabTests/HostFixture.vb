@@ -159,7 +159,7 @@ Public Class HostFixture
            End Sub)
         UiAsync(Sub() f.UninstallButton.PerformClick())
         AnswerMessageBox(DialogResult.Yes)
-        WaitUntil(Function() Com.Unistalled)
+        WaitUntil(Function() Com.Uninstalled)
         AnswerMessageBox()
         Ui(Sub() f.CancelButton1.PerformClick())
     End Sub

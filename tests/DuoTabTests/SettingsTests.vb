@@ -117,7 +117,7 @@ Public Class SettingsTests
     Private Shared Sub UninstallAndQuit(ByVal hold As Boolean)
         HostFixture.Type("NEW")
         HostFixture.Uninstall(hold)
-        Assert.True(Com.Unistalled AndAlso Com.HoldInis = hold)
+        Assert.True(Com.Uninstalled AndAlso Com.HoldInis = hold)
         HostFixture.Ui(Sub() Call New DuoTab().AppQuit(Nothing, EventArgs.Empty))
         HostFixture.Type("CLOSE")
     End Sub
@@ -136,7 +136,7 @@ Public Class SettingsTests
             Assert.Null(Registry.CurrentUser.OpenSubKey(HostFixture.Key))
             Assert.DoesNotContain("异常", HostFixture.CommandLine().Substring(history))
         Finally
-            Com.Unistalled = False
+            Com.Uninstalled = False
             Com.HoldInis = False
             Registry.CurrentUser.DeleteSubKeyTree(HostFixture.Key, False)
             CopyKey(copy, HostFixture.Key)

@@ -29,13 +29,13 @@ Public Class TipsTests
     Private Sub WithTips(ByVal name As String, ByVal entity As String, ByVal test As Action)
         Dim file As String = HostFixture.Drawing(name, "AC1024", entity)
         HostFixture.Type("OPEN " & file)
-        AddHandler BuffTipsClass.T.Popup, AddressOf Popped
+        AddHandler BuffTipsClass.Tip.Popup, AddressOf Popped
         Try
             test()
         Finally
-            RemoveHandler BuffTipsClass.T.Popup, AddressOf Popped
+            RemoveHandler BuffTipsClass.Tip.Popup, AddressOf Popped
             HostFixture.Ui(Sub()
-                               BuffTipsClass.T.RemoveAll()
+                               BuffTipsClass.Tip.RemoveAll()
                                Registry.CurrentUser.DeleteSubKeyTree(Key, False)
                                BuffTipsClass.Show = False
                                BuffTipsClass.BuffTips.Clear()
@@ -66,10 +66,10 @@ Public Class TipsTests
                                End Sub)
                 ' Closing saved the settings and read them back.
                 Assert.Null(BuffTipsClass.BuffTipsF)
-                Assert.Equal(300, HostFixture.Ui(Function() BuffTipsClass.Timers.Interval))
+                Assert.Equal(300, HostFixture.Ui(Function() BuffTipsClass.TipTimer.Interval))
                 Hover(10, 0)
                 HostFixture.WaitUntil(Function() Popups = 1)
-                Assert.Equal("圆", BuffTipsClass.T.ToolTipTitle)
+                Assert.Equal("圆", BuffTipsClass.Tip.ToolTipTitle)
                 Assert.Equal("颜色|绿(3)" & vbLf & "图层|0" & vbLf & "线形|Continuous" & vbLf & "半径|10", BuffTipsClass.ShowText)
             End Sub)
     End Sub
@@ -153,11 +153,11 @@ Public Class TipsTests
                 HostFixture.WaitUntil(Function() Popups = 1)
                 Assert.Equal("NAME|Part A" & vbLf & "NO|001", BuffTipsClass.ShowText)
                 ' Moved off the block before the tip's delay is over: no tip.
-                HostFixture.Ui(Sub() BuffTipsClass.T.RemoveAll())
+                HostFixture.Ui(Sub() BuffTipsClass.Tip.RemoveAll())
                 Hover(5, 5)
-                HostFixture.WaitUntil(Function() BuffTipsClass.Timers.Enabled)
+                HostFixture.WaitUntil(Function() BuffTipsClass.TipTimer.Enabled)
                 HostFixture.Ui(Sub() Cursor.Position = p + New Size(200, 0))
-                HostFixture.WaitUntil(Function() Not BuffTipsClass.Timers.Enabled)
+                HostFixture.WaitUntil(Function() Not BuffTipsClass.TipTimer.Enabled)
                 Assert.Equal(1, Popups)
             End Sub)
     End Sub

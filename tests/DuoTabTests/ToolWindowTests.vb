@@ -161,7 +161,7 @@ Public Class ToolWindowTests
         ' Drawing objects whose picture is narrower than 60 pixels, as another AutoCAD copies them.
         HostFixture.Ui(Sub()
                            Dim data As New DataObject
-                           data.SetData(CommonUse.Fs, "Line|0|1|Continuous|0,0,0|3,2,0" & vbLf)
+                           data.SetData(CommonUse.AcadClipFormat, "Line|0|1|Continuous|0,0,0|3,2,0" & vbLf)
                            data.SetData(DataFormats.Bitmap, picture(Color.Yellow))
                            Clipboard.SetDataObject(data, True)
                        End Sub)

@@ -30,7 +30,7 @@ Public Class WorkGroupTests
             test()
         Finally
             HostFixture.Ui(Sub()
-                               If UDP.Udpsever IsNot Nothing Then UDP.Udpsever.Close()
+                               If UDP.UdpServer IsNot Nothing Then UDP.UdpServer.Close()
                                Com.TP.LocalMsg.Visible = False
                                Com.TP.ToolStripSeparator6.Visible = False
                            End Sub)
@@ -103,7 +103,7 @@ Public Class WorkGroupTests
                 HostFixture.WaitUntil(Function() HostFixture.CommandLine().Contains("▼ peer(127.0.0.1)"))
                 Assert.EndsWith("]:still here", HostFixture.CommandLine().TrimEnd())
                 ' With the service closed the send fails and says so.
-                HostFixture.Ui(Sub() UDP.Udpsever.Close())
+                HostFixture.Ui(Sub() UDP.UdpServer.Close())
                 HostFixture.Type(":")
                 HostFixture.Type("lost")
                 Assert.EndsWith("×", HostFixture.CommandLine().TrimEnd())

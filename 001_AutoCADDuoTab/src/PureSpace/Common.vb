@@ -85,7 +85,7 @@ Friend Class Common
 
         ' 3 is WM_MOVE. When the main window moves, the bar is moved back onto the drawing area.
         If msg = 3 Then
-            If Not Com.Unistalled Then
+            If Not Com.Uninstalled Then
                 If Com.IsBaseLoc = RibbonBaseLoc.tool_top Then
                     Dim cPoint As Point, cPointRect As New stucts.RECT
                     GetClientRect(hWnd, cPointRect)
@@ -143,7 +143,7 @@ Friend Class Common
 
     Private Shared Function ctCallWndProc(ByVal hWnd As IntPtr, ByVal msg As Int32, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
         Dim ctRect As New stucts.RECT
-        If Not Com.Unistalled Then
+        If Not Com.Uninstalled Then
             Select Case msg
                 ' 5 is WM_SIZE. The bar takes the drawing area's width and is positioned again.
                 Case 5
