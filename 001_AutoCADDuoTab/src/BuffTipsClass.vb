@@ -148,7 +148,7 @@ Partial Public Class BuffTipsClass
         Dim hwnd As IntPtr = Autodesk.AutoCAD.ApplicationServices.Application.MainWindow.Handle
         ' -4 is GWL_WNDPROC. The previous procedure is saved before the replacement so CallWndProc
         ' can forward every message to it. A 64-bit process needs the pointer-sized calls.
-        AutoCADOldProc = If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(hwnd, GestureClass.GWL_WNDPROC), PureSpace.Common.GetWindowLong(hwnd, GestureClass.GWL_WNDPROC))
+        AutoCADOldProc = PureSpace.Common.GetWindowProc(hwnd)
         AcadCallWProc = New BuffTipsClass.CallProc(AddressOf CallWndProc)
         If IntPtr.Size = 8 Then SetWindowLongPtr(hwnd, GestureClass.GWL_WNDPROC, AcadCallWProc) Else SetWindowLong(hwnd, GestureClass.GWL_WNDPROC, AcadCallWProc)
         TipTimer.Interval = 500

@@ -163,9 +163,7 @@ Partial Public Class DocumentsTabPanel
             Next
             ' Value names take the current value count padded to three digits, so 3 existing
             ' values give "Stick003", or the next number not taken after an entry was removed.
-            Do While Array.IndexOf(vs, "Stick" & Format(count, "000")) >= 0
-                count += 1
-            Loop
+            count = FreeStickNumber(vs, count)
             Key.SetValue("Stick" & (Format(count, "000")), dwgName)
             Key.Close()
         Else
@@ -186,9 +184,7 @@ Partial Public Class DocumentsTabPanel
                     For i As Int16 = 0 To count - 1
                         If (dwgName = Key.GetValue(vs(i))) Then Key.Close() : GoTo NextItem
                     Next
-                    Do While Array.IndexOf(vs, "Stick" & Format(count, "000")) >= 0
-                        count += 1
-                    Loop
+                    count = FreeStickNumber(vs, count)
                     Key.SetValue("Stick" & (Format(count, "000")), dwgName)
                     Key.Close()
                 End If
@@ -216,6 +212,17 @@ Done:
         Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf & "选定文件已添加到收藏夹" & vbLf)
 
     End Sub
+
+    ''' <summary>
+    ''' The first number from count on whose favourite name ("Stick" and three digits) no value
+    ''' holds, as a removed entry leaves its number free while a later one is still taken.
+    ''' </summary>
+    Private Shared Function FreeStickNumber(ByVal valueNames As String(), ByVal count As Integer) As Integer
+        Do While Array.IndexOf(valueNames, "Stick" & Format(count, "000")) >= 0
+            count += 1
+        Loop
+        Return count
+    End Function
 
     Private Sub OnlyICON_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OnlyICON.Click
         If Pare.DisplayStyle = ToolStripItemDisplayStyle.ImageAndText Then Pare.DisplayStyle = ToolStripItemDisplayStyle.Image _

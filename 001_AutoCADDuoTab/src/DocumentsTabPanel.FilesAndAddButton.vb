@@ -74,16 +74,12 @@ Partial Public Class DocumentsTabPanel
                     ReDim wr(remainder - 1)
                     B.Read(wr, 0, wr.Length)
                     newFileStream.Write(wr, 0, wr.Length)
-                    B.Dispose()
-                    newFileStream.Dispose()
                 Else
                     ' A zero-length file also gives an empty array here, so an empty backup is still
                     ' created.
                     Dim wr(CInt(lenB - 1)) As Byte
                     B.Read(wr, 0, wr.Length)
                     newFileStream.Write(wr, 0, wr.Length)
-                    B.Dispose()
-                    newFileStream.Dispose()
                 End If
             End Using
             ' The backup keeps the source's last write time, while its name records when the backup

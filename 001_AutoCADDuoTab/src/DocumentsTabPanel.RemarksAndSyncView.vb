@@ -242,9 +242,7 @@ Partial Public Class DocumentsTabPanel
         Dim count As Integer = valueNames.Length
         ' The generated name starts from the current value count, e.g. 3 existing values give
         ' "Stick003", and moves on past a name still taken after an entry was removed.
-        Do While Array.IndexOf(valueNames, "Stick" & Format(count, "000")) >= 0
-            count += 1
-        Loop
+        count = FreeStickNumber(valueNames, count)
         If DocFileKeyName = "" Then
             reg.SetValue("Stick" & Format(count, "000"), groupValue)
         Else
@@ -297,9 +295,7 @@ Partial Public Class DocumentsTabPanel
                         Exit Try
                     End If
                 Next
-                Do While Array.IndexOf(valueNames, "Stick" & Format(count, "000")) >= 0
-                    count += 1
-                Loop
+                count = FreeStickNumber(valueNames, count)
                 ' A single pinned drawing is stored as a bare path with no group name in front.
                 stickKey.SetValue("Stick" & Format(count, "000"), dwgName)
                 stickKey.Close()

@@ -78,9 +78,6 @@ Public Class GestureClass
        ByVal lParam As IntPtr) As IntPtr
         End Function
         <DllImport("user32.dll")> _
-        Public Shared Function GetWindowLong(ByVal hwnd As IntPtr, ByVal nIndex As Integer) As IntPtr
-        End Function
-        <DllImport("user32.dll")> _
         Public Shared Function SetWindowLong(ByVal hwnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As CallProc) As Integer
         End Function
         <DllImport("user32.dll")> _
@@ -135,14 +132,14 @@ Public Class GestureClass
         AfxIntptrTable.Add(Hwnd, hwndafx)
         ' The original procedure must be saved before it is replaced, because CallWndProc forwards
         ' every unhandled message through this table. A 64-bit process needs the pointer-sized calls.
-        OldWndProc.Add(hwndafx, If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(hwndafx, GWL_WNDPROC), Api.GetWindowLong(hwndafx, GWL_WNDPROC)))
+        OldWndProc.Add(hwndafx, PureSpace.Common.GetWindowProc(hwndafx))
         If IntPtr.Size = 8 Then Api.SetWindowLongPtr(hwndafx, GWL_WNDPROC, CallWndP) Else Api.SetWindowLong(hwndafx, GWL_WNDPROC, CallWndP)
     End Sub
     Public Shared Sub ChangeGesture(ByVal Hwnd As IntPtr)
         Try
 
             Dim hwndafx As IntPtr = AfxIntptrTable(Hwnd)
-            Dim wndProc As IntPtr = If(IntPtr.Size = 8, PureSpace.Common.GetWindowLongPtr(hwndafx, GWL_WNDPROC), Api.GetWindowLong(hwndafx, GWL_WNDPROC))
+            Dim wndProc As IntPtr = PureSpace.Common.GetWindowProc(hwndafx)
 
             ' The hook is reinstalled only when the procedure has been reset to the saved
             ' original. Any other procedure installed since then is left in place.

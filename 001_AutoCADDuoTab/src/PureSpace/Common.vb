@@ -36,6 +36,14 @@ Friend Class Common
     Public Shared Function GetWindowLongPtr(ByVal hwnd As IntPtr, ByVal nIndex As Integer) As IntPtr
     End Function
 
+    ''' <summary>
+    ''' A window's procedure, read with the call that fits the process: the pointer-sized one in a
+    ''' 64-bit process.
+    ''' </summary>
+    Public Shared Function GetWindowProc(ByVal hwnd As IntPtr) As IntPtr
+        Return If(IntPtr.Size = 8, GetWindowLongPtr(hwnd, GestureClass.GWL_WNDPROC), GetWindowLong(hwnd, GestureClass.GWL_WNDPROC))
+    End Function
+
     <DllImport("user32.dll")> _
     Public Shared Function GetWindowRect(ByVal hwnd As IntPtr, ByRef lpRect As stucts.RECT) As Boolean
     End Function
@@ -120,11 +128,11 @@ Friend Class Common
     Public Shared Sub AddPureN()
         ' -4 is GWL_WNDPROC. The old procedure is read before it is replaced so that messages can
         ' be forwarded. A 64-bit process needs the pointer-sized calls.
-        acOldWPro = If(IntPtr.Size = 8, GetWindowLongPtr(AcadApp.MainWindow.Handle, GestureClass.GWL_WNDPROC), GetWindowLong(AcadApp.MainWindow.Handle, GestureClass.GWL_WNDPROC))
+        acOldWPro = GetWindowProc(AcadApp.MainWindow.Handle)
         acCallWProc = AddressOf acCallWndProc
         If IntPtr.Size = 8 Then SetWindowLongPtr(AcadApp.MainWindow.Handle, GestureClass.GWL_WNDPROC, acCallWProc) Else SetWindowLong(AcadApp.MainWindow.Handle, GestureClass.GWL_WNDPROC, acCallWProc)
 
-        ctOldWPro = If(IntPtr.Size = 8, GetWindowLongPtr(acClientHwnd, GestureClass.GWL_WNDPROC), GetWindowLong(acClientHwnd, GestureClass.GWL_WNDPROC))
+        ctOldWPro = GetWindowProc(acClientHwnd)
         ctCallWProc = AddressOf ctCallWndProc
         If IntPtr.Size = 8 Then SetWindowLongPtr(acClientHwnd, GestureClass.GWL_WNDPROC, ctCallWProc) Else SetWindowLong(acClientHwnd, GestureClass.GWL_WNDPROC, ctCallWProc)
 
