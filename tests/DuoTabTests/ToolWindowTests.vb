@@ -103,7 +103,7 @@ Public Class ToolWindowTests
         HostFixture.WaitUntil(Function() Session.IsWaiting AndAlso Com.TP.SetSynOffset)
         HostFixture.Ui(Sub() third.CloseAndDiscard())
         HostFixture.Type("0,0")
-        Assert.True(HostFixture.Ui(Function() Com.TP.Enabled AndAlso Not Com.TP.SetSynOffset))
+        HostFixture.WaitUntil(Function() Com.TP.Enabled AndAlso Not Com.TP.SetSynOffset)
         Activate(second)
         HostFixture.Type("ZOOM C 0,0 100")
         HostFixture.Ui(Sub()
