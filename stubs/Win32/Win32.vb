@@ -178,7 +178,10 @@ Namespace Stubs.Win32
                 Dim f As Form = TryCast(Win(m.HWnd), Form)
                 If m.Msg <> &H6 OrElse m.WParam <> IntPtr.Zero OrElse f Is Nothing Then Return False
                 If Not VirtualParents.ContainsKey(m.HWnd) AndAlso Not VirtualParents.ContainsValue(m.HWnd) Then Return False
-                If Form.ActiveForm IsNot Nothing AndAlso Top(Form.ActiveForm.Handle) <> Top(m.HWnd) Then Return False
+                ' Read once: the active window is the X server's, which the window manager may change
+                ' between two reads.
+                Dim active As Form = Form.ActiveForm
+                If active IsNot Nothing AndAlso Top(active.Handle) <> Top(m.HWnd) Then Return False
                 IsActive.SetValue(f, False, Nothing)
                 Return True
             End Function
